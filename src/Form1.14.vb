@@ -1,0 +1,674 @@
+Option Explicit On
+Imports NationalInstruments
+Imports System.IO
+Imports System.Timers
+Imports System.Text
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+#Region "SCPI command handling"
+
+    ''' <summary>
+    ''' Updates SCPI field and list of commands with a focus on the given command (at the end of the list).
+    ''' </summary>
+    Private Sub UpdateSCPICommands(NewCommand As String)
+        Dim DeleteSCPICmdIndex As Integer = -1
+        Try
+            For i = 0 To SCPICommands.Count - 1
+                ' The list never holds a duplicate, so at most one entry can match. That entry is
+                ' removed and the command goes back at the end as the newest.
+                If SCPICommands(i) = NewCommand Then
+                    DeleteSCPICmdIndex = i
+                End If
+            Next
+            If DeleteSCPICmdIndex > -1 Then SCPICommands.RemoveAt(DeleteSCPICmdIndex)
+            SCPICommands.Add(NewCommand)
+            ' Only one entry is added per call, so dropping the oldest once keeps the list within
+            ' MaxSCPICommandsCount.
+            If SCPICommands.Count > MaxSCPICommandsCount Then SCPICommands.RemoveAt(0)
+            UpdateSCPICommands()
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Updates SCPI command(s) list.
+    ''' </summary>
+    Private Sub UpdateSCPICommands()
+
+        CommandComboBox.Items.Clear()
+
+        For Each ListEntry As String In SCPICommands
+            CommandComboBox.Items.Add(ListEntry)
+        Next
+
+    End Sub
+
+    ''' <summary>
+    ''' Checks SCPI string against blacklist.
+    ''' </summary>
+    Private Function CommandAllowed(SCPIString As String) As Boolean
+
+        Dim CheckOK As Boolean = True
+
+        Try
+            For Each ProhibitedSCPI In Prohibited
+                ' Matching is case-insensitive and by substring, so a blocked word inside a longer
+                ' command also blocks it. The first hit shows one message and stops the loop.
+                If SCPIString.ToLower.Contains(ProhibitedSCPI.ToLower) Then
+                    MessageBox.Show("Command blocked by blacklist!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    CheckOK = False
+                    Exit For
+                End If
+            Next
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+
+        Return CheckOK 'SCPI command Ok to send
+    End Function
+
+    ''' <summary>
+    ''' Opens a VISA session and sends *IDN? to the selected NGx; 
+    ''' </summary>
+    Private Sub NGMIDQuery() ' *IDN? query only
+        Dim ResponseString As String = ""
+
+        Try
+            ' Controls stay disabled while the instrument is busy, so no second command starts.
+            EnableControls(False)
+            ' Get response string.
+            If NGx.IsOpen = True OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
+                ' write ID string
+                CommandComboBox.Text = "*IDN?"
+                SCPIQuery(NGx, "*IDN?", ResponseString)
+                TORNETRAResponseTextBox.Text = ResponseString
+                VISAClose(NGx)
+            Else
+                ' Error if you could not open the ID
+                MessageBox.Show("Could not open connection to the NGx." _
+                                 + vbNewLine + "Check connection and resource string!", Me.Text _
+                                , MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
+        Catch ex As AbortException
+            ' Error="Error" if you could not connect to the TORNETRA
+            MessageBox.Show(ex.Message, Me.Text _
+                            , MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString(), "*IDN?", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        ' Runs after the Try because every exception is caught above, so the controls are always
+        ' enabled again.
+        UpdateNGMVISAStatusLabel()
+        EnableControls(True)
+
+    End Sub
+
+#End Region
+
+#Region "File Handling"
+
+    ''' <summary>
+    ''' Opens .log file and writes header.
+    ''' </summary>
+    Private Sub StartLogFile(PathName As String, FileNumber As Integer, Instrument As InstrumentConnection, Optional Channel As Integer = -1)
+        Dim ChannelIndex As Integer
+        Dim CountMode As String
+        Try
+            'open log file
+            If File.Exists(PathName) Then File.Delete(PathName)
+            ' LockWrite lets other programs read the log while logging runs but stops them writing
+            ' to it.
+            FileOpen(FileNumber, PathName, OpenMode.Output, OpenAccess.Default, OpenShare.LockWrite)
+
+            'write header
+            PrintLine(FileNumber, "#Device" + Separator + InstrumentTypeTextBox.Text)
+            PrintLine(FileNumber, "#Device Name" + Separator + "Generated by 1GP122")
+            PrintLine(FileNumber, "#Format" + Separator + "LOG")
+            PrintLine(FileNumber, "#Date" + Separator + DateTime.Now.ToString("yyyy-MM-dd"))
+            PrintLine(FileNumber, "#Version" + Separator + SoftwareTextBox.Text)
+            PrintLine(FileNumber, "#Serial No." + Separator + SerialTextBox.Text)
+            PrintLine(FileNumber, "#Logging Interval[s]" + Separator + DCIntervalNumericUpDown.Value.ToString)
+            If DCUnlimitedModeRadioButton.Checked Then
+                CountMode = "Unlimited"
+            ElseIf DCCountModeRadioButton.Checked Then
+                CountMode = "Count"
+            ElseIf DCDurationModeRadioButton.Checked Then
+                CountMode = "Duration"
+            Else
+                ' If none of the other three mode buttons is checked, the mode is written as
+                ' "Span".
+                CountMode = "Span"
+            End If
+            PrintLine(FileNumber, "#" & "Mode" + Separator + CountMode)
+            PrintLine(FileNumber, "#" & "Start Time" + Separator + DateTime.Now.ToString("HH:mm:ss"))
+            ' Stop Time, Actual Count and the calibration lines are written with empty values.
+            PrintLine(FileNumber, "#" & "Stop Time" + Separator)
+            PrintLine(FileNumber, "#" & "Actual Count" + Separator)
+            PrintLine(FileNumber, "#" & "Calibration Ch1" + Separator)
+            PrintLine(FileNumber, "#" & "Calibration Date Ch1" + Separator)
+            PrintLine(FileNumber, "#" & "Calibration Ch2" + Separator)
+            PrintLine(FileNumber, "#" & "Calibration Date Ch2" + Separator)
+            'add header for each channel
+            Print(FileNumber, "Timestamp")
+            ' A Channel of -1 writes columns for every channel. Example: with two channels the
+            ' header row is Timestamp, U1[V], I1[A], P1[W], U2[V], I2[A], P2[W], joined by
+            ' Separator.
+            If Channel = -1 Then
+                For ChannelIndex = 1 To (Instrument.ChannelCount)
+                    Print(FileNumber, Separator + "U" + ChannelIndex.ToString() + "[V]" + Separator _
+                           + "I" + ChannelIndex.ToString() + "[A]" + Separator _
+                           + "P" + ChannelIndex.ToString() + "[W]")
+                Next
+            Else
+                Print(FileNumber, Separator + "U" + Channel.ToString() + "[V]" + Separator _
+                        + "I" + Channel.ToString() + "[A]" + Separator _
+                        + "P" + Channel.ToString() + "[W]")
+            End If
+            ' Ends the column header row, which was built up with Print.
+            PrintLine(FileNumber)
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+    End Sub
+
+#End Region
+
+#Region "Directly run SCPI command(s)"
+
+    Private Sub RunScript()
+        Dim DelayTime As Long
+        Dim DateTimeString As String
+        Dim Response As String = ""
+        Dim ScriptPath As String
+        Dim ScriptLine As String
+        Dim StringParts() As String
+        Dim InstrumentIDString() As String
+        Dim SCPI As New RunSCPI
+        Dim Status As String = ""
+        Dim Comment As String = ""
+
+        Try
+            ' A leading "...\" stands for DataFolder. Any other text is used as the path
+            ' unchanged.
+            If ScriptFileTextBox.Text.StartsWith("...\") Then ' full path file name
+                ScriptPath = ScriptFileTextBox.Text.Replace("...\", DataFolder)
+            Else
+                ScriptPath = ScriptFileTextBox.Text
+            End If
+
+            If NGx.IsOpen = True OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
+
+                FileOpen(22, ScriptPath, OpenMode.Input)
+
+                StringParts = NGx.IDString.Split(",")
+                ' The ID string needs at least three comma fields, and the third must contain a
+                ' "/". Otherwise the index fails and the script ends through the outer Catch.
+                InstrumentIDString = StringParts(2).Split("/")
+
+                ' The window title is ID field 2 plus the part of field 3 after its first "/".
+                SCPI.Title = StringParts(1) + " " + InstrumentIDString(1)
+                SCPI.Show()
+
+                While Not EOF(22)
+                    ScriptLine = LineInput(22)
+                    ' Empty lines and lines starting with "#" are skipped.
+                    If (Not ScriptLine = "") And (Not ScriptLine.StartsWith("#")) Then
+                        ' A "wait N" line pauses by N. The match is case-insensitive. Val turns a
+                        ' non-numeric N into 0, and a missing N fails the split index and ends the
+                        ' script.
+                        If ScriptLine.ToLower.StartsWith("wait") Then
+                            StringParts = ScriptLine.Split(" ")
+                            DelayTime = Val(StringParts(1))
+                            Delay(DelayTime)
+                        Else
+
+                            DateTimeString = DateTime.Now.ToString("HH:mm:ss.fff")
+
+                            Comment = ""
+                            Status = "Ok"
+
+                            ' A "?" anywhere in the line makes it a query. Other lines are sent as
+                            ' plain writes.
+                            If ScriptLine.Contains("?") Then
+                                ' An SCPIException only marks its own row, so the script goes on.
+                                ' Any other exception ends the whole script.
+                                Try
+                                    SCPIQuery(NGx, ScriptLine, Response)
+                                Catch ex As SCPIException
+                                    Status = "SCPI Err"
+                                    Comment = ex.Message
+                                End Try
+                            Else
+                                Try
+                                    ' Cleared so the row for a write does not show the answer of
+                                    ' an earlier query.
+                                    Response = ""
+                                    SCPIWrite(NGx, ScriptLine)
+                                Catch ex As SCPIException
+                                    Status = "SCPI Err"
+                                    Comment = ex.Message
+                                End Try
+                            End If
+
+                            'Output
+                            SCPI.AddRow(DateTimeString, ScriptLine, Response, Status, Comment)
+
+                        End If
+                    End If
+                End While
+
+            End If
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+
+        ' Kept outside the Try so file number 22 is released whichever way the loop ends. That
+        ' number must not be used by another open file.
+        FileClose(22)
+
+    End Sub
+
+#End Region
+
+#Region "Publick subs and functions"
+
+    ''' <summary>
+    ''' Opens FTP for connected NGx.
+    ''' </summary>
+    Private Sub OpenFTP()
+        Dim FTPName As String
+        Dim _win As New Process
+        Dim _exe As String
+        Dim tempStr As String = ""
+        Dim Quote As String = ControlChars.Quote
+
+        FTPName = "ftp://"
+
+        ' Assumes a VISA resource of the form "TCPIP::host::INSTR". Skipping past the first ":"
+        ' plus one more character drops the "::", and the next line cuts at the following ":" to
+        ' leave just "host".
+        tempStr = NGx.Resource.Substring(NGx.Resource.IndexOf(":") + 2)
+        tempStr = tempStr.Remove(tempStr.IndexOf(":"))
+        ' The instrument type is the FTP user name and the serial number is the password.
+        FTPName = FTPName & NGx.Type & ":" & NGx.Serial & "@" & tempStr
+
+        _exe = "explorer.exe"
+        _win.StartInfo.FileName = _exe
+        ' The quotes keep the whole URL as a single argument to explorer.exe.
+        _win.StartInfo.Arguments = Quote & FTPName & Quote
+        _win.Start()
+
+    End Sub
+
+    Private Sub EditAutorangeSettings()
+        Dim RangingSettingsForm As New RangingSettings
+        With RangingSettingsForm
+            .StartPosition = FormStartPosition.Manual
+            .Location = CenterWindow(Me, RangingSettingsForm)
+            ' The read button is offered only on NGU models.
+            .ReadButtonEnabled = NGx.IsNGU
+            .AllSettings = AutorangeSettings
+            ' Cancel leaves AutorangeSettings unchanged. Accepting disables logging start and
+            ' marks the set button yellow.
+            If .ShowDialog = Windows.Forms.DialogResult.OK Then
+                AutorangeSettings = .AllSettings
+                LoggingStartButton.Enabled = False
+                FLogSetButton.BackColor = Color.Yellow
+            End If 'NOT ESCAPE
+        End With
+    End Sub
+
+    Private Sub EnableControls(Enable As Boolean)
+
+        'TORNETRA tab
+        TORNETRAResourceComboBox.Enabled = Enable
+        CommandComboBox.Enabled = Enable
+        TORNETRASndCommandButton.Enabled = Enable
+        TORNETRASndQueryButton.Enabled = Enable
+        NGMIDNButton.Enabled = Enable
+        TORNETRAErrButton.Enabled = Enable
+        TORNETRATimeSetButton.Enabled = Enable
+        OpenWorkingFolderButton.Enabled = Enable
+
+        ' Data Logging
+        LoggingCh1CheckBox.Enabled = Enable
+        ' Channels beyond ChannelCount stay disabled even when Enable is True.
+        If NGx.ChannelCount > 1 Then
+            LoggingCh2CheckBox.Enabled = Enable
+        Else
+            LoggingCh2CheckBox.Enabled = False
+        End If
+        If NGx.ChannelCount > 2 Then
+            LoggingCh3CheckBox.Enabled = Enable
+        Else
+            LoggingCh3CheckBox.Enabled = False
+        End If
+        If NGx.ChannelCount > 3 Then
+            LoggingCh4CheckBox.Enabled = Enable
+        Else
+            LoggingCh4CheckBox.Enabled = False
+        End If
+
+        LoggingConfigureGroupBox.Enabled = Enable
+        LoggingStartButton.Enabled = Enable
+        LoggingStopButton.Enabled = Enable
+        LoggingDataGroupBox.Enabled = Enable
+
+
+    End Sub
+
+    Private Sub UpdateNGMVISAStatusLabel()
+        Dim TORNETRAErrorList As New StringBuilder
+
+        Try
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+    End Sub
+
+    Private Sub UpdateRemoteProtocol(ProtocolString As String)
+        Dim FormattedString As String = DateTime.Now.ToString("HH:mm:ss.fff") + "   " + ProtocolString
+
+        ProtocolComboBox.Items.Add(FormattedString)
+
+        ' Keeps at most MaxProtocolLength entries by dropping the oldest. The newest entry is then
+        ' shown in the text field.
+        If ProtocolComboBox.Items.Count > MaxProtocolLength Then ProtocolComboBox.Items.RemoveAt(0)
+
+        ProtocolComboBox.Text = FormattedString
+
+    End Sub
+
+    Private Sub UpdateTORNETRAResourceItems()
+        TORNETRAResourceComboBox.Items.Clear()
+        For Each ResourceString As String In TORNETRA_Resources
+            TORNETRAResourceComboBox.Items.Add(ResourceString)
+        Next
+    End Sub
+
+    Private Sub UpdateDataLocationItems()
+        DataFolderComboBox.Items.Clear()
+        For Each LocationString As String In DataLocations
+            DataFolderComboBox.Items.Add(LocationString)
+        Next
+    End Sub
+
+    Private Sub CheckTORNETRAChannels()
+
+        If NGx.ChannelCount > 1 Then
+            LoggingCh2CheckBox.Visible = True
+            DCCh2CheckBox.Visible = True
+            LoggingCh2CheckBox.Enabled = True
+            DCCh2CheckBox.Enabled = True
+            DCCh2Button.Visible = True
+            DCCh2Button.Enabled = True
+        Else
+            LoggingCh2CheckBox.Visible = False
+            DCCh2CheckBox.Visible = False
+            LoggingCh2CheckBox.Enabled = False
+            DCCh2CheckBox.Enabled = False
+            ' Hiding a channel also unchecks its logging box, so it cannot stay selected for
+            ' logging.
+            LoggingCh2CheckBox.Checked = False
+            DCCh2Button.Visible = False
+            DCCh2Button.Enabled = False
+        End If
+        If NGx.ChannelCount > 2 Then
+            LoggingCh3CheckBox.Visible = True
+            DCCh3CheckBox.Visible = True
+            LoggingCh3CheckBox.Enabled = True
+            DCCh3CheckBox.Enabled = True
+            DCCh3Button.Visible = True
+            DCCh3Button.Enabled = True
+        Else
+            LoggingCh3CheckBox.Visible = False
+            DCCh3CheckBox.Visible = False
+            LoggingCh3CheckBox.Enabled = False
+            DCCh3CheckBox.Enabled = False
+            LoggingCh3CheckBox.Checked = False
+            DCCh3Button.Visible = False
+            DCCh3Button.Enabled = False
+        End If
+        If NGx.ChannelCount > 3 Then
+            LoggingCh4CheckBox.Visible = True
+            DCCh4CheckBox.Visible = True
+            LoggingCh4CheckBox.Enabled = True
+            DCCh4CheckBox.Enabled = True
+            DCCh4Button.Visible = True
+            DCCh4Button.Enabled = True
+        Else
+            LoggingCh4CheckBox.Visible = False
+            DCCh4CheckBox.Visible = False
+            LoggingCh4CheckBox.Enabled = False
+            DCCh4CheckBox.Enabled = False
+            LoggingCh4CheckBox.Checked = False
+            DCCh4Button.Visible = False
+            DCCh4Button.Enabled = False
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Rounds up given value (at .5).
+    ''' </summary>
+    ''' <param name="ExactValue">The value to round up.</param>
+    ''' <param name="TargetResolution">The resolution of rounding. </param>
+    ''' <returns>Function Value as Double. </returns>
+    Private Function RoundUp(ExactValue As Double, TargetResolution As Double) As Double
+        Dim RoundUpValue As Double = ExactValue
+        Try
+            ' Adding 0.49999 before rounding makes any remainder round up to the next step.
+            ' Example: 0.123 at 0.1 gives 1.23 + 0.49999 = 1.72999, which rounds to 2, so the
+            ' result is 0.2. An exact multiple stays unchanged (2 + 0.49999 rounds to 2). A
+            ' remainder below 0.00001 of a step is dropped.
+            RoundUpValue = Math.Round(ExactValue / TargetResolution + 0.49999) * TargetResolution
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+        Return RoundUpValue
+    End Function
+
+    ''' <summary>
+    ''' Rounds down given value (at &lt;.5).
+    ''' </summary>
+    ''' <param name="ExactValue">The value to round down.</param>
+    ''' <param name="TargetResolution">The resolution of rounding. </param>
+    ''' <returns>Function Value as Double. </returns>
+    Private Function RoundDown(ExactValue As Double, TargetResolution As Double) As Double
+        Dim RoundDownValue As Double = ExactValue
+        Try
+            ' Subtracting 0.499999 before rounding drops any remainder. Example: 0.123 at 0.1
+            ' gives 1.23 - 0.499999 = 0.730001, which rounds to 1, so the result is 0.1. An exact
+            ' multiple stays unchanged.
+            RoundDownValue = Math.Round(ExactValue / TargetResolution - 0.499999) * TargetResolution
+        Catch ex As Exception
+            ProgramLogging(ex.ToString)
+        End Try
+        Return RoundDownValue
+    End Function
+
+
+    Private Sub CheckNGLNGM()
+
+        ' TORNETRA and NGU support fast speed. The current-range buttons are reset here so that a
+        ' hidden button is never left selected.
+        If NGx.IDString.Contains("TORNETRA") Or NGx.IDString.Contains("NGU") Then
+            FastSpeedRadioButton.Enabled = True
+            If NGx.IDString.Contains("NGU") Then
+                RangeGroupBox.Size = New Size(524, 47)
+                ' primary channel only
+                If NGx.IDString.Contains("NGU411") Then
+                    Current10ARangeRadioButton.Visible = False
+                    Current3ARangeRadioButton.Visible = False
+                    Current2ARangeRadioButton.Visible = True
+                    ' The NGU411 offers only the 2 A range out of these, so any other selection
+                    ' moves to 2 A.
+                    If Current10ARangeRadioButton.Checked Or Current3ARangeRadioButton.Checked Or Current1ARangeRadioButton.Checked Then
+                        Current2ARangeRadioButton.Checked = True
+                    End If
+                Else
+                    Current10ARangeRadioButton.Visible = True
+                    Current3ARangeRadioButton.Visible = True
+                    Current2ARangeRadioButton.Visible = False
+                    If Current2ARangeRadioButton.Checked Or Current1ARangeRadioButton.Checked Then
+                        Current3ARangeRadioButton.Checked = True
+                    End If
+                End If
+                Current1ARangeRadioButton.Visible = False
+                AutoRangeSettingsButton.Visible = True
+            Else
+                RangeGroupBox.Size = New Size(303, 47)
+                Current1ARangeRadioButton.Visible = True
+                If Current3ARangeRadioButton.Checked Or Current2ARangeRadioButton.Checked Then
+                    Current1ARangeRadioButton.Checked = True
+                End If
+                Current3ARangeRadioButton.Visible = False
+                Current2ARangeRadioButton.Visible = False
+
+                If Current1mARangeRadioButton.Checked Or Current10uARangeRadioButton.Checked Then
+                    Current10mARangeRadioButton.Checked = True
+                End If
+                AutoRangeSettingsButton.Visible = False
+            End If
+            ' Triggered logging needs option K103. Without it, both boxes are unchecked as well as
+            ' disabled.
+            If NGx.HasOptionInstalled("K103") Then
+                TriggeredLoggingCheckBox.Enabled = True
+                TriggeredFLogCheckBox.Enabled = True
+            Else
+                TriggeredLoggingCheckBox.Checked = False
+                TriggeredLoggingCheckBox.Enabled = False
+                TriggeredFLogCheckBox.Checked = False
+                TriggeredFLogCheckBox.Enabled = False
+            End If
+        Else
+            FastSpeedRadioButton.Enabled = False
+            If FastSpeedRadioButton.Checked = True Then StandardSpeedRadioButton.Checked = True
+        End If
+
+        If NGx.IDString.Contains("NGP") Then
+            ' NGP models allow steps of 8 ms.
+            LoggingIntervalNumericUpDown.DecimalPlaces = 3
+            LoggingIntervalNumericUpDown.Minimum = 0.008D
+            LoggingIntervalNumericUpDown.Increment = 0.008D
+        Else
+            If LoggingIntervalNumericUpDown.DecimalPlaces = 3 Then
+                ' Leaving the 3-decimal mode, the value is rounded up onto the 0.1 grid before the
+                ' limits change. Example: 0.216 becomes 0.3, and the 0.008 minimum becomes 0.1.
+                LoggingIntervalNumericUpDown.Value = RoundUp(LoggingIntervalNumericUpDown.Value, 0.1)
+            End If
+            LoggingIntervalNumericUpDown.DecimalPlaces = 1
+            LoggingIntervalNumericUpDown.Minimum = 0.1D
+            LoggingIntervalNumericUpDown.Increment = 0.1D
+        End If
+
+        ' Runs after the TORNETRA/NGU block, so on these models both speed buttons end up disabled and
+        ' data collection is forced.
+        If NGx.IDString.Contains("NGE") Or NGx.IDString.Contains("NGA") Or NGx.IDString.Contains("NGC") Then
+            FastSpeedRadioButton.Enabled = False
+            StandardSpeedRadioButton.Enabled = False
+            DataCollectionRadioButton.Checked = True
+        End If
+
+    End Sub
+
+#End Region
+
+#Region "Event handlers"
+
+
+    Private Sub TORNETRASndCommandButton_Click(sender As Object, e As EventArgs) Handles TORNETRASndCommandButton.Click
+        Dim ResponseString As String = ""
+
+        Try
+            EnableControls(False)
+            TORNETRAResponseTextBox.Clear()
+
+            ' Check against blacklist and send for connected instrument
+            If AllCommands OrElse CommandAllowed(CommandComboBox.Text) Then
+                ' Get response string.
+                If NGx.IsOpen = True OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
+                    ' write ID string
+                    If CommandComboBox.Text.EndsWith("?") Then
+                        SCPIQuery(NGx, CommandComboBox.Text, ResponseString)
+                        TORNETRAResponseTextBox.Text = ResponseString
+                    Else
+                        SCPIWrite(NGx, CommandComboBox.Text)
+                    End If
+                    VISAClose(NGx)
+                    ' Added to the history only after the send succeeded. A failed send throws
+                    ' past this line.
+                    UpdateSCPICommands(CommandComboBox.Text)
+                Else
+                    ' Error if you could not open the ID
+                    MessageBox.Show("Could not open connection to the NGx." _
+                                     + vbNewLine + "Check connection and resource string!", Me.Text _
+                                    , MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                End If 'INITIALIZED
+
+            End If
+
+        Catch ex As AbortException
+            ' Error="Error" if you could not connect to the TORNETRA
+            MessageBox.Show(ex.Message, Me.Text _
+                            , MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString(), "Snd Command", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        UpdateNGMVISAStatusLabel()
+        EnableControls(True)
+
+    End Sub
+
+    Private Sub TORNETRASndQueryButton_Click(sender As Object, e As EventArgs) Handles TORNETRASndQueryButton.Click
+        Dim ResponseString As String = ""
+
+        Try
+            EnableControls(False)
+            ' A "?" is appended only when the text has none anywhere.
+            If Not CommandComboBox.Text.Contains("?") Then CommandComboBox.Text = CommandComboBox.Text + "?"
+
+            ' Check against blacklist and send for connected instrument
+            If AllCommands OrElse CommandAllowed(CommandComboBox.Text) Then
+                ' Get response string.
+                If NGx.IsOpen = True OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
+                    ' write ID string
+                    SCPIQuery(NGx, CommandComboBox.Text, ResponseString)
+                    TORNETRAResponseTextBox.Text = ResponseString
+                    VISAClose(NGx)
+                    UpdateSCPICommands(CommandComboBox.Text)
+                Else
+                    ' Error if you could not open the ID
+                    MessageBox.Show("Could not open connection to the NGx." _
+                                     + vbNewLine + "Check connection and resource string!", Me.Text _
+                                    , MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                End If 'INITIALIZED
+
+            End If
+
+        Catch ex As AbortException
+            ' Error="Error" if you could not connect to the TORNETRA
+            MessageBox.Show(ex.Message, Me.Text _
+                            , MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Catch ex As Exception
+            MessageBox.Show(ex.ToString(), "Snd Query", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+
+        UpdateNGMVISAStatusLabel()
+        EnableControls(True)
+
+    End Sub
+
+    Private Sub NGMIDNButton_Click(sender As Object, e As EventArgs) Handles NGMIDNButton.Click
+        NGMIDQuery()
+    End Sub
+
+
+#End Region
+
+End Class

@@ -1,0 +1,55 @@
+Partial Class MeasurementChart
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents WaveformGraph1 As NationalInstruments.UI.WindowsForms.WaveformGraph
+    Friend WithEvents WaveformPlot1 As NationalInstruments.UI.WaveformPlot
+    Friend WithEvents XAxis1 As NationalInstruments.UI.XAxis
+    Friend WithEvents YAxis1 As NationalInstruments.UI.YAxis
+    Friend WithEvents Legend1 As NationalInstruments.UI.WindowsForms.Legend
+    Friend WithEvents LegendItem1 As NationalInstruments.UI.LegendItem
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents XCursorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OCursorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SectionPanel As System.Windows.Forms.Panel
+    Friend WithEvents RightTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents LeftTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents ZoomOutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnzoomToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ChangeScaleToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem7 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem8 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem9 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents YAxis2 As NationalInstruments.UI.YAxis
+    Friend WithEvents ShowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CenterOfChartToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetToValueToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ShowToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CenterOfChartToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetToValueToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents XOToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CalculateValuesToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
+    Friend WithEvents OToRightButton As System.Windows.Forms.Button
+    Friend WithEvents SetOButton As System.Windows.Forms.Button
+    Friend WithEvents CenterOButton As System.Windows.Forms.Button
+    Friend WithEvents ShowOButton As System.Windows.Forms.Button
+    Friend WithEvents SetXButton As System.Windows.Forms.Button
+    Friend WithEvents XToLeftButton As System.Windows.Forms.Button
+    Friend WithEvents CenterXButton As System.Windows.Forms.Button
+    Friend WithEvents ShowXButton As System.Windows.Forms.Button
+    Friend WithEvents BetweenCursorsButton As System.Windows.Forms.Button
+    Friend WithEvents ChangeScaleButton As System.Windows.Forms.Button
+    Friend WithEvents RestoreIntervalButton As System.Windows.Forms.Button
+    Friend WithEvents ShowAllButton As System.Windows.Forms.Button
+    Friend WithEvents EnlargeButton As System.Windows.Forms.Button
+    Friend WithEvents ShrinkButton As System.Windows.Forms.Button
+    Friend WithEvents RightEndButton As System.Windows.Forms.Button
+    Friend WithEvents LeftEndButton As System.Windows.Forms.Button
+End Class
