@@ -86,6 +86,12 @@ Public Class FastSpecialCoefficients
     ''' carries a gain other than 1.0, so the overall scaling is applied once.
     ''' </summary>
     Public Shared Function ThirdOctaveFilters() As FastIIRFilterCoefficients()
+        ' Inside the function, ThirdOctaveFilters(ii) would call it again; in the Sub below the name is
+        ' the parameter, so the sets are built there.
+        FillThirdOctaveFilters(ThirdOctaveFilters)
+    End Function
+
+    Private Shared Sub FillThirdOctaveFilters(ByRef ThirdOctaveFilters() As FastIIRFilterCoefficients)
         Dim ii As Integer
         ' An upper bound of 20 gives 21 elements, one per band.
         ThirdOctaveFilters = New FastIIRFilterCoefficients(20) {}
@@ -180,7 +186,7 @@ Public Class FastSpecialCoefficients
         ThirdOctaveFilters(20).StageCoefficients(1) = New FastCoefficients(1.0, 0.5644871, -0.82836705, 1.0406977, 1.0)
         ThirdOctaveFilters(20).StageCoefficients(2) = New FastCoefficients(1.0, 0.22174458, -0.92781293, -1.6001252, 1.0)
         ThirdOctaveFilters(20).StageCoefficients(3) = New FastCoefficients(1.0, 0.7449677, -0.93277305, -2.0, 1.0)
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Oversampling must be 1, 2, 4, 8, 16, 32 or 64; any other Byte value throws. Stage 0 has a

@@ -1,0 +1,12 @@
+#!/usr/bin/env bash
+# Builds the program, its stand-ins and the tests, then runs the tests under Mono on a virtual display.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+dotnet build tests/NorteVan.Tests/NorteVan.Tests.vbproj -nologo -v q
+runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
+export MONO_IOMAP=all
+status=0
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/NorteVan.Tests/bin/Debug/net48/NorteVan.Tests.dll \
+  -noshadow -parallel none "$@" | tee /tmp/nortevan-tests.log || status=$?
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' /tmp/nortevan-tests.log | tail -1 | bash
+exit $status
