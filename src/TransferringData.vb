@@ -1,0 +1,2 @@
+Public Class TransferringData
+End Class
