@@ -2,7 +2,8 @@
 # Builds the program, its stand-ins and the tests, then runs the tests under Mono on a virtual display.
 set -euo pipefail
 cd "$(dirname "$0")/.."
-dotnet build tests/NorteVan.Tests/NorteVan.Tests.vbproj -nologo -v q
+dotnet build stubs/Instrument/Instrument.vbproj -nologo -v q -clp:ErrorsOnly
+dotnet build tests/NorteVan.Tests/NorteVan.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 export MONO_IOMAP=all
 status=0

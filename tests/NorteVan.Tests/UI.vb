@@ -1,12 +1,17 @@
+Imports System.Reflection
 Imports System.Threading
 
 ''' <summary>
 ''' Runs test code on one thread with a message loop, as the program's own UI thread would be, so
-''' that forms, default instances (My.Forms) and WinForms timers behave as in the program.
+''' that forms, default instances (My.Forms) and WinForms timers behave as in the program. Message
+''' boxes that the program shows are answered (first button, or MessageButton) and their texts
+''' kept in Messages, so that a modal box never hangs a test.
 ''' </summary>
 Public Module UI
     Private Pump As Form
     Private ReadOnly Lock As New Object
+    Public ReadOnly Messages As New List(Of String)
+    Public MessageButton As Integer = 0
 
     Private Sub Start()
         SyncLock Lock
@@ -15,6 +20,9 @@ Public Module UI
             Dim T As New Thread(Sub()
                                     Pump = New Form With {.ShowInTaskbar = False}
                                     Dim H = Pump.Handle
+                                    Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
+                                    AddHandler Watch.Tick, AddressOf AnswerMessageBoxes
+                                    Watch.Start()
                                     Ready.Set()
                                     Application.Run()
                                 End Sub)
@@ -24,6 +32,29 @@ Public Module UI
             Ready.WaitOne()
         End SyncLock
     End Sub
+
+    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+        For Each F As Form In Application.OpenForms
+            If F.GetType.Name = "MessageBoxForm" Then
+                Dim Flags = BindingFlags.NonPublic Or BindingFlags.Instance
+                SyncLock Messages
+                    Messages.Add(CStr(F.GetType.GetField("msgbox_text", Flags).GetValue(F)))
+                End SyncLock
+                Dim Buttons = CType(F.GetType.GetField("buttons", Flags).GetValue(F), Button())
+                Buttons(Math.Min(MessageButton, Buttons.Count(Function(B) B IsNot Nothing) - 1)).PerformClick()
+                Exit For
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Message boxes answered since the last call.</summary>
+    Public Function TakeMessages() As List(Of String)
+        SyncLock Messages
+            Dim Taken As New List(Of String)(Messages)
+            Messages.Clear()
+            Return Taken
+        End SyncLock
+    End Function
 
     Public Sub Run(ByVal Action As Action)
         Start()
@@ -40,4 +71,14 @@ Public Module UI
         Thread.Sleep(Milliseconds)
         Run(Sub() Application.DoEvents())
     End Sub
+
+    ''' <summary>Waits until the condition, checked on the UI thread, holds; False after the timeout.</summary>
+    Public Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal TimeoutMilliseconds As Integer = 10000) As Boolean
+        Dim Clock = Stopwatch.StartNew
+        Do
+            If Run(Condition) Then Return True
+            If Clock.ElapsedMilliseconds > TimeoutMilliseconds Then Return False
+            Thread.Sleep(50)
+        Loop
+    End Function
 End Module
