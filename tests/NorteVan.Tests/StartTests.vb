@@ -13,3 +13,17 @@ Public Class StartTests
         End Using
     End Sub
 End Class
+
+Public Class DataFolderTests
+    <Fact>
+    Public Sub BrowseSetsTheDataFolder()
+        App.NewAppData()
+        Dim Chosen = Path.Combine(App.AppData, "data")
+        Directory.CreateDirectory(Chosen)
+        Dim Main = App.Start()
+        UI.FileAnswers.Enqueue(Chosen)
+        UI.Run(Sub() Main.BrowseWorkingFolderButton.PerformClick())
+        Assert.Equal(Chosen, UI.Run(Function() Main.DataFolderComboBox.Text))
+        App.Close()
+    End Sub
+End Class

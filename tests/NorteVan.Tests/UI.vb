@@ -5,13 +5,15 @@ Imports System.Threading
 ''' Runs test code on one thread with a message loop, as the program's own UI thread would be, so
 ''' that forms, default instances (My.Forms) and WinForms timers behave as in the program. Message
 ''' boxes that the program shows are answered (first button, or MessageButton) and their texts
-''' kept in Messages, so that a modal box never hangs a test.
+''' kept in Messages, so that a modal box never hangs a test. File and folder dialogs take the next
+''' path queued in FileAnswers (OK), or are cancelled when none is queued.
 ''' </summary>
 Public Module UI
     Private Pump As Form
     Private ReadOnly Lock As New Object
     Public ReadOnly Messages As New List(Of String)
     Public MessageButton As Integer = 0
+    Public ReadOnly FileAnswers As New Queue(Of String)
 
     Private Sub Start()
         SyncLock Lock
@@ -21,7 +23,7 @@ Public Module UI
                                     Pump = New Form With {.ShowInTaskbar = False}
                                     Dim H = Pump.Handle
                                     Dim Watch As New System.Windows.Forms.Timer With {.Interval = 100}
-                                    AddHandler Watch.Tick, AddressOf AnswerMessageBoxes
+                                    AddHandler Watch.Tick, AddressOf AnswerDialogs
                                     Watch.Start()
                                     Ready.Set()
                                     Application.Run()
@@ -33,10 +35,27 @@ Public Module UI
         End SyncLock
     End Sub
 
-    Private Sub AnswerMessageBoxes(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        Dim Flags = BindingFlags.NonPublic Or BindingFlags.Instance
         For Each F As Form In Application.OpenForms
-            If F.GetType.Name = "MessageBoxForm" Then
-                Dim Flags = BindingFlags.NonPublic Or BindingFlags.Instance
+            If F.GetType.Name = "DialogForm" Then
+                Dim Dialog = F.GetType.GetField("owner", Flags).GetValue(F)
+                Dim Kind = If(TypeOf Dialog Is FileDialog, GetType(FileDialog), Dialog.GetType)
+                Dim Answer As String = Nothing
+                SyncLock FileAnswers
+                    If FileAnswers.Count > 0 Then Answer = FileAnswers.Dequeue
+                End SyncLock
+                If Answer Is Nothing Then
+                    CType(Kind.GetField("cancelButton", Flags).GetValue(Dialog), Button).PerformClick()
+                ElseIf TypeOf Dialog Is FileDialog Then
+                    CType(Kind.GetField("fileNameComboBox", Flags).GetValue(Dialog), ComboBox).Text = Answer
+                    CType(Kind.GetField("openSaveButton", Flags).GetValue(Dialog), Button).PerformClick()
+                Else
+                    CType(Dialog, FolderBrowserDialog).SelectedPath = Answer
+                    CType(Kind.GetField("okButton", Flags).GetValue(Dialog), Button).PerformClick()
+                End If
+                Exit For
+            ElseIf F.GetType.Name = "MessageBoxForm" Then
                 SyncLock Messages
                     Messages.Add(CStr(F.GetType.GetField("msgbox_text", Flags).GetValue(F)))
                 End SyncLock
