@@ -1,4 +1,5 @@
 ' Stand-in for the WinForms Chart control, written for NorteVan from the project's calls: the Chart control and its collections.
+Option Strict On
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     ' A plain chart: it stores what the code sets, draws the enabled series of the first chart

@@ -1,4 +1,5 @@
 ' Stand-in for the WinForms Chart control, written for NorteVan from the project's calls: chart area, axes, cursors.
+Option Strict On
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     ' A plot area. Axes and cursors exist from the constructor on: the designers configure them

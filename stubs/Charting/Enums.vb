@@ -1,5 +1,6 @@
 ' Stand-in for the WinForms Chart control, written for NorteVan from the project's calls: the enumerations.
 ' Only the values the project names, plus those that serve as defaults, with the real ordinals.
+Option Strict On
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     Public Enum AxisEnabled

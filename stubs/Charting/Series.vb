@@ -1,4 +1,5 @@
 ' Stand-in for the WinForms Chart control, written for NorteVan from the project's calls: series, points, legends, titles.
+Option Strict On
 Namespace System.Windows.Forms.DataVisualization.Charting
 
     ' One plotted series. Color, Enabled and Points repaint the chart that holds it.

@@ -1,4 +1,5 @@
 ' Stand-in for the VISA I/O library: it reaches only instruments on this machine (127.0.0.0/8) over plain TCP.
+Option Strict On
 
 ''' <summary>
 ''' The VISA calls NorteVan makes (Form1.6, Form1.7) over loopback TCP. INSTR and SOCKET resources carry plain
