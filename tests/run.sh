@@ -7,7 +7,9 @@ dotnet build tests/NorteVan.Tests/NorteVan.Tests.vbproj -nologo -v q -clp:Errors
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe)
 export MONO_IOMAP=all
 status=0
+log=$(mktemp)
 xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" tests/NorteVan.Tests/bin/Debug/net48/NorteVan.Tests.dll \
-  -noshadow -parallel none "$@" | tee /tmp/nortevan-tests.log || status=$?
-sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' /tmp/nortevan-tests.log | tail -1 | bash
+  -noshadow -parallel none "$@" | tee "$log" || status=$?
+sed -nE 's/.*Total: ([0-9]+), Errors: ([0-9]+), Failed: ([0-9]+), Skipped: ([0-9]+).*/echo "$((\1-\2-\3-\4)) passed, $((\2+\3)) failed, \4 skipped"/p' "$log" | tail -1 | bash
+rm -f "$log"
 exit $status
