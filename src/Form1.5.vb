@@ -46,7 +46,7 @@ Partial Public Class Form1
                     ' below.
                     LoggingCh1CheckBox.Checked = (Val(tString) = 1)
                     tString = LineInput(1)
-                    LogCh2 = (Val(tString) = 1)
+                    LoggingCh2CheckBox.Checked = (Val(tString) = 1)
                     'Read logging mode
                     tString = LineInput(1)
                     If Val(tString) = 1 Then
@@ -175,9 +175,9 @@ Partial Public Class Form1
                     ' load. Anything missing keeps the value set before LoadSettings ran.
                     If Not EOF(1) Then
                         tString = LineInput(1)
-                        LogCh3 = (Val(tString) = 1)
+                        LoggingCh3CheckBox.Checked = (Val(tString) = 1)
                         tString = LineInput(1)
-                        LogCh4 = (Val(tString) = 1)
+                        LoggingCh4CheckBox.Checked = (Val(tString) = 1)
                         tString = LineInput(1)
                         Ch3DataCheckBox.Checked = (Val(tString) = 1)
                         tString = LineInput(1)
@@ -374,7 +374,7 @@ Partial Public Class Form1
                                 If Not EOF(1) Then
                                     'Read version 22 settings
                                     tString = LineInput(1)
-                                    tDouble5 = Val(tString)
+                                    tDouble5 = If(tString.Contains("NaN"), Double.NaN, Val(tString))
                                     If tDouble5 >= 0 And tDouble5 <= 1 Then
                                         AutorangeSettings.DeadTime = tDouble5
                                     End If

@@ -1962,7 +1962,7 @@ Partial Class Form1
         '
         Me.ChartLengthNumericUpDown2.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
         Me.ChartLengthNumericUpDown2.Location = New System.Drawing.Point(483, 23)
-        Me.ChartLengthNumericUpDown2.Maximum = New Decimal(New Integer() {1000, 0, 0, 0})
+        Me.ChartLengthNumericUpDown2.Maximum = New Decimal(New Integer() {349000, 0, 0, 0})
         Me.ChartLengthNumericUpDown2.Minimum = New Decimal(New Integer() {1, 0, 0, 0})
         Me.ChartLengthNumericUpDown2.Name = "ChartLengthNumericUpDown2"
         Me.ChartLengthNumericUpDown2.Size = New System.Drawing.Size(47, 20)
