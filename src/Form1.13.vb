@@ -425,9 +425,8 @@ Partial Public Class Form1
                 If NGx.IsOpen OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
                     'Read actual time
                     TimeStamp = DateTime.Now
-                    ' "hh" is the 12-hour clock and no AM/PM is written, so 13:05:07.3 appears as
-                    ' 01:05:07.3. The "f" gives tenths of a second.
-                    Value = TimeStamp.ToString("hh:mm:ss.f")
+                    ' The "f" gives tenths of a second.
+                    Value = TimeStamp.ToString("HH:mm:ss.f")
                     If ActiveChannelCount > 1 Then
                         ' Instruments whose ID contains NGA, NGE or NGC are read channel by
                         ' channel. Others answer one query with a comma-separated value per
@@ -522,7 +521,7 @@ Partial Public Class Form1
                 CollectionOngoing(Channel) = True
 
                 If NGx.IsOpen OrElse OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
-                    Value = DateTime.Now.ToString("hh:mm:ss.f")
+                    Value = DateTime.Now.ToString("HH:mm:ss.f")
                     If NGx.ChannelCount > 1 Then SCPIWrite(NGx, "INST OUT" & (Channel + 1).ToString)
                     SCPIQuery(NGx, "MEAS:VOLT?", TempString)
                     v = Val(TempString)

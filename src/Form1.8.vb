@@ -265,7 +265,6 @@ Partial Public Class Form1
                     ng_ch = "log-" & Date.Now.ToString("yyyyMMddThhmmss.fff") & ".csv"
 
                     'First iteration of code adapted from triggered logging
-                    If LiveChartCheckBox.Checked Then
                         LiveChartLength = CDbl(ChartLengthNumericUpDown.Value)
 
                         ' Containers are only used if more than one channel is active.
@@ -275,7 +274,7 @@ Partial Public Class Form1
                                 ActiveChannelCount = ActiveChannelCount + 1
                             End If
                         Next
-                        If ActiveChannelCount > 1 Then
+                        If LiveChartCheckBox.Checked And ActiveChannelCount > 1 Then
                             LiveChartContainer = New ChartContainer
                             LiveChartContainer.Show()
                             LiveChartContainer.WindowState = FormWindowState.Maximized
@@ -302,6 +301,7 @@ Partial Public Class Form1
                                 End If
                                 ChannelCollectionCount(i - 1) = 0
 
+                                If LiveChartCheckBox.Checked Then
                                 RollingChart(i - 1) = New MeasurementChart
                                 With RollingChart(i - 1)
                                     .CoreFileName = DataFolder & ng_ch
@@ -339,11 +339,10 @@ Partial Public Class Form1
                                         .PrepareTrace(CDbl(DCIntervalNumericUpDown.Value), "Voltage Ch" & i.ToString, MeasurementChart.TraceType.Voltage, i - 1)
                                     End If
                                 End With
+                                End If
                             End If
                         Next
                         ChannelList = ChannelList & ")"
-
-                    End If
 
                     CollectionOngoing(0) = False
                     CollectionCount = 0
@@ -496,6 +495,8 @@ Partial Public Class Form1
                         .ValueCount = 1
                         .Period = CDbl(DCIntervalNumericUpDown.Value)
                         .AutoRescan = AutoRescanCheckBox.Checked
+                        If CurrentDataCheckBox.Checked Then .PrepareTrace(CDbl(DCIntervalNumericUpDown.Value), "Current Ch" & (Channel + 1).ToString, MeasurementChart.TraceType.Current, .ChannelNumber)
+                        If VoltageDataCheckBox.Checked Then .PrepareTrace(CDbl(DCIntervalNumericUpDown.Value), "Voltage Ch" & (Channel + 1).ToString, MeasurementChart.TraceType.Voltage, .ChannelNumber)
                         RollingChart(Channel).Show()
                     End With
                 End If
