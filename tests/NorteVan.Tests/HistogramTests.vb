@@ -1,0 +1,163 @@
+Imports System.Reflection
+Imports System.Threading.Tasks
+Imports System.Windows.Forms.DataVisualization.Charting
+
+''' <summary>
+''' Histogram windows (jobs 40, 45-47) and operation modes (42, 43) of a MeasurementChart that
+''' Form1 opens from a raw fast-log file, and the Diagram window (48).
+''' </summary>
+Public Class HistogramTests
+    ' Ten samples at 1 kSa/s. The chart (and so "Entire Waveform") holds the first nine.
+    Private Shared ReadOnly Current As Single() = {0, 0, 0.3004, 0.5004, 0.5004, 0.5004, 1, 1, 1, 1}
+
+    ''' <summary>Writes a raw fast-log file (Single pairs U, I) with its .meta and returns its path.</summary>
+    Private Shared Function WriteRaw(ByVal Name As String, ByVal U As Single(), ByVal I As Single()) As String
+        Dim Folder = Path.Combine(App.AppData, "data")
+        Directory.CreateDirectory(Folder)
+        Dim FileName = Path.Combine(Folder, Name & ".raw")
+        Using W As New BinaryWriter(File.Create(FileName))
+            For K = 0 To I.Length - 1
+                W.Write(U(K))
+                W.Write(I(K))
+            Next
+        End Using
+        File.WriteAllText(Path.Combine(Folder, Name & ".meta"), "DeviceType" & vbTab & "TORNETRA202" & vbLf & "Samplerate" & vbTab & "1000" & vbLf)
+        Return FileName
+    End Function
+
+    ''' <summary>
+    ''' Starts Form1 and opens the file with Show Chart (fast mode, current and voltage, single
+    ''' file). The path is given as Windows writes it: Form1 cuts its folder at the last "\".
+    ''' </summary>
+    Private Shared Function OpenChart(ByVal FileName As String) As NorteVan.MeasurementChart
+        Dim Main = App.Start()
+        UI.FileAnswers.Enqueue(FileName.Replace("/", "\"))
+        Return UI.Run(Function()
+                          Main.TabControl1.SelectedTab = Main.LoggingTabPage
+                          Main.FastSpeedRadioButton.Checked = True
+                          Main.CurrentDataCheckBox.Checked = True
+                          Main.VoltageDataCheckBox.Checked = True
+                          Main.SingleFileRadioButton.Checked = True
+                          Main.SampleRateComboBox.SelectedIndex = 0
+                          Main.LoggingDiagramButton.PerformClick()
+                          Return Forms(Of NorteVan.MeasurementChart).Single
+                      End Function)
+    End Function
+
+    Private Shared Function Forms(Of T As Form)() As List(Of T)
+        Return Application.OpenForms.OfType(Of T).ToList
+    End Function
+
+    ''' <summary>Clicks something that shows a modal dialog, answers the dialog and waits for the click to end.</summary>
+    Private Shared Sub WithDialog(Of T As Form)(ByVal Click As Action, ByVal Answer As Action(Of T))
+        Dim Pending = Task.Run(Sub() UI.Run(Click))
+        Assert.True(UI.WaitFor(Function() Forms(Of T).Any))
+        UI.Run(Sub() Answer(Forms(Of T).Single))
+        Assert.True(Pending.Wait(10000))
+    End Sub
+
+    ''' <summary>Show Selected Histograms, Entire Waveform, with the given choices.</summary>
+    Private Shared Sub ShowSelected(ByVal Chart As NorteVan.MeasurementChart, ByVal Choose As Action(Of NorteVan.SelectData))
+        WithDialog(Of NorteVan.SelectData)(Sub() Chart.EntireWaveformToolStripMenuItem1.PerformClick(),
+                                           Sub(S)
+                                               Choose(S)
+                                               S.OkButton.PerformClick()
+                                           End Sub)
+    End Sub
+
+    ''' <summary>The plotted Y values of a histogram series (the Chart stand-in keeps them Friend).</summary>
+    Private Shared Function Ys(ByVal S As Series) As Double()
+        Dim Field = GetType(DataPoint).GetField("YValue", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Return S.Points.Select(Function(P) CDbl(Field.GetValue(P))).ToArray
+    End Function
+
+    ''' <summary>Closes every window the test opened, then Form1 (settings and modes saved).</summary>
+    Private Shared Sub CloseAll()
+        UI.Run(Sub()
+                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) Not TypeOf W Is NorteVan.Form1 AndAlso W.Visible).ToList
+                       F.Close()
+                   Next
+               End Sub)
+        App.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SelectedHistogramsShowPdfCdfAndCcdfOfTheData()
+        App.NewAppData()
+        Dim Chart = OpenChart(WriteRaw("hist", Enumerable.Repeat(5.0F, 10).ToArray, Current))
+        Try
+            Dim Offered As Boolean = True
+            ShowSelected(Chart, Sub(S)
+                                    Offered = S.CurrentChecked Or S.PDFChecked
+                                    S.CurrentChecked = True : S.PDFChecked = True : S.CDFChecked = True : S.CCDFChecked = True
+                                End Sub)
+            Assert.False(Offered)
+            UI.Run(Sub()
+                       Dim Main = NorteVan.My.MyProject.Forms.Form1
+                       Assert.True(Main.ShowCurrentHistogram And Main.ShowPDF And Main.ShowCDF And Main.ShowCCDF)
+                       Assert.False(Main.ShowVoltageHistogram Or Main.ShowPowerHistogram)
+                       ' Of nine samples, two lie at the minimum 0 A and three at the maximum 1 A.
+                       Dim Pdf = Ys(Forms(Of NorteVan.StatisticsChart).Single.Chart1.Series(0))
+                       Assert.Equal(1000, Pdf.Length)
+                       Assert.Equal(200 / 9, Pdf(0), 6)
+                       Assert.Equal(300 / 9, Pdf(999), 6)
+                       Assert.Equal(100, Pdf.Sum, 6)
+                       Dim Dists = Forms(Of NorteVan.DistributionChart)()
+                       Assert.Equal(2, Dists.Count)
+                       Dim Cdf = Ys(Dists.Single(Function(D) Not D.Complementary).Chart1.Series(0))
+                       Dim Ccdf = Ys(Dists.Single(Function(D) D.Complementary).Chart1.Series(0))
+                       Assert.Equal(200 / 9, Cdf(0), 6)
+                       Assert.Equal(600 / 9, Cdf(998), 6)
+                       Assert.Equal(100, Cdf(999), 6)
+                       Assert.Equal(700 / 9, Ccdf(0), 6)
+                       Assert.Equal(0, Ccdf(999), 6)
+                   End Sub)
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    ''' <summary>Saves a histogram window's data through its own menu item and returns the lines.</summary>
+    Private Shared Function SaveData(ByVal Item As ToolStripItem, ByVal FileName As String) As String()
+        UI.FileAnswers.Enqueue(FileName)
+        UI.Run(Sub() Item.PerformClick())
+        Return File.ReadAllLines(FileName)
+    End Function
+
+    <Fact>
+    Public Sub SavedHistogramDataPutsTheEndValuesIntoTheEndBins()
+        App.NewAppData()
+        Dim Chart = OpenChart(WriteRaw("hist", Enumerable.Repeat(5.0F, 10).ToArray, Current))
+        Try
+            ' Show Histogram draws the PDF of each quantity the chart shows.
+            UI.Run(Sub() Chart.EntireWaveformToolStripMenuItem.PerformClick())
+            Dim Charts = UI.Run(Function() Forms(Of NorteVan.StatisticsChart)())
+            Assert.Equal(2, Charts.Count)
+            Dim Folder = Path.Combine(App.AppData, "data")
+            Dim Amps = SaveData(Charts.Single(Function(C) C.XTitle.StartsWith("Current")).SaveHistogramDataAsToolStripMenuItem, Path.Combine(Folder, "i.csv"))
+            Assert.Equal({"1GP122 Histogram Data", "Current", "From,to,Occurence"}, Amps.Take(3))
+            Dim Bins = Amps.Skip(3).Select(Function(L) L.Split(","c)).ToList
+            Assert.Equal(1000, Bins.Count)
+            ' The limits are the smallest and largest sample: 0 lands in the first bin, the
+            ' maximum 1 in the last one; nothing is lost.
+            Assert.Equal({"0", "0.001", "2"}, Bins(0))
+            Assert.Equal("1", Bins(300)(2))
+            Assert.Equal("3", Bins(500)(2))
+            Assert.Equal({"0.999", "1", "3"}, Bins(999))
+            Assert.Equal(9, Bins.Sum(Function(B) CInt(B(2))))
+            ' A constant voltage gets a range of 1 % above it, all in the first bin; .txt is
+            ' tab-separated.
+            Dim Volts = SaveData(Charts.Single(Function(C) C.XTitle.StartsWith("Voltage")).SaveHistogramDataAsToolStripMenuItem, Path.Combine(Folder, "u.txt"))
+            Assert.Equal("From" & vbTab & "to" & vbTab & "Occurence", Volts(2))
+            Assert.Equal({"5", "5.00005", "9"}, Volts(3).Split(CChar(vbTab)))
+            Assert.Equal("5.05", Volts(1002).Split(CChar(vbTab))(1))
+        Finally
+            CloseAll()
+        End Try
+        ' Indexes outside the bins, as a value beyond the limits gives, count in the end bins.
+        Dim H As New NorteVan.Histogram(0, 1, 10)
+        H.Increment(-3)
+        H.Increment(12)
+        Assert.Equal({1L, 1L}, {H(0), H(9)})
+    End Sub
+End Class
