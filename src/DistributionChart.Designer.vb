@@ -67,6 +67,7 @@ Partial Class DistributionChart
         ChartArea7.CursorX.LineColor = System.Drawing.Color.Transparent
         ChartArea7.Name = "ChartArea1"
         Me.Chart1.ChartAreas.Add(ChartArea7)
+        Me.Chart1.ContextMenuStrip = Me.ContextMenuStrip1
         Me.Chart1.Cursor = System.Windows.Forms.Cursors.Default
         Me.Chart1.Dock = System.Windows.Forms.DockStyle.Fill
         Legend4.BackColor = System.Drawing.SystemColors.ControlLight

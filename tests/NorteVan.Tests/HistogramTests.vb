@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Reflection
 Imports System.Threading.Tasks
 Imports System.Windows.Forms.DataVisualization.Charting
@@ -159,5 +160,75 @@ Public Class HistogramTests
         H.Increment(-3)
         H.Increment(12)
         Assert.Equal({1L, 1L}, {H(0), H(9)})
+    End Sub
+
+    <Fact>
+    Public Sub HistogramWindowsSaveImagesAndDataThroughTheirMenus()
+        App.NewAppData()
+        Dim Chart = OpenChart(WriteRaw("hist", Enumerable.Repeat(5.0F, 10).ToArray, Current))
+        Dim Folder = Path.Combine(App.AppData, "data")
+        Try
+            ShowSelected(Chart, Sub(S)
+                                    S.CurrentChecked = True : S.PDFChecked = True : S.CDFChecked = True
+                                End Sub)
+            Dim Pdf = UI.Run(Function() Forms(Of NorteVan.StatisticsChart).Single)
+            Dim Cdf = UI.Run(Function() Forms(Of NorteVan.DistributionChart).Single)
+            ' The PDF window copies itself from the screen in paper colours (white plot area)
+            ' and returns to its screen colours afterwards.
+            Dim Image = Path.Combine(Folder, "pdf.png")
+            UI.Run(Sub() Pdf.BringToFront())
+            UI.Wait(200)
+            UI.FileAnswers.Enqueue(Image)
+            UI.Run(Sub() Pdf.SaveScreenshotAsToolStripMenuItem.PerformClick())
+            Using Saved As New Bitmap(Image)
+                Assert.Equal(UI.Run(Function() Pdf.Size), Saved.Size)
+                Assert.Equal(Color.White.ToArgb, Saved.GetPixel(Saved.Width \ 2, Saved.Height \ 2).ToArgb)
+            End Using
+            Assert.Equal(Color.Black, UI.Run(Function() Pdf.Chart1.ChartAreas(0).BackColor))
+            ' The CDF window's items are reached through the menu of its chart.
+            Dim Menu = UI.Run(Function() Cdf.Chart1.ContextMenuStrip.Items.Cast(Of ToolStripItem).ToList)
+            UI.Run(Sub() Cdf.BringToFront())
+            UI.Wait(200)
+            UI.FileAnswers.Enqueue(Path.Combine(Folder, "cdf.PNG"))
+            UI.Run(Sub() Menu.Single(Function(M) M.Text.StartsWith("Save Screenshot")).PerformClick())
+            Assert.True(File.Exists(Path.Combine(Folder, "cdf.PNG")))
+            Dim Data = SaveData(Menu.Single(Function(M) M.Text.StartsWith("Save Histogram Data")), Path.Combine(Folder, "cdf.txt"))
+            Assert.Equal({"1GP122 Histogram Data", "Current", "From" & vbTab & "to" & vbTab & "Occurence"}, Data.Take(3))
+            Assert.Equal(1003, Data.Length)
+            Assert.Equal("3", Data(1002).Split(CChar(vbTab))(2))
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub HistogramDisplayOptionsChangeTheWindow()
+        App.NewAppData()
+        Dim Chart = OpenChart(WriteRaw("hist", Enumerable.Repeat(5.0F, 10).ToArray, Current))
+        Try
+            UI.Run(Sub() Chart.EntireWaveformToolStripMenuItem.PerformClick())
+            Dim Pdf = UI.Run(Function() Forms(Of NorteVan.StatisticsChart).Single(Function(C) C.XTitle.StartsWith("Current")))
+            UI.Run(Sub()
+                       Dim Axis = Pdf.Chart1.ChartAreas(0).AxisY
+                       Pdf.LogarithmicVerticalAxisToolStripMenuItem.PerformClick()
+                       Assert.True(Axis.IsLogarithmic And Pdf.LogarithmicVerticalAxisToolStripMenuItem.Checked)
+                       ' 33 % at most: the axis ends at the next decade, 100 %.
+                       Assert.Equal(100, Axis.Maximum)
+                       Pdf.LogarithmicVerticalAxisToolStripMenuItem.PerformClick()
+                       Assert.False(Axis.IsLogarithmic Or Pdf.LogarithmicVerticalAxisToolStripMenuItem.Checked)
+                       ' The cursor goes to the middle of 0 ... 1 A, shown in mA.
+                       Pdf.ShowCursorToolStripMenuItem.PerformClick()
+                       Assert.Equal(500, Pdf.Chart1.ChartAreas(0).CursorX.Position, 6)
+                   End Sub)
+            WithDialog(Of NorteVan.SelectVisibleSeries)(Sub() Pdf.SelectVisibleSeriesToolStripMenuItem.PerformClick(),
+                                                        Sub(D)
+                                                            Assert.Equal({"Current"}, D.SeriesCheckedListBox.Items.Cast(Of String))
+                                                            D.SeriesCheckedListBox.SetItemChecked(0, False)
+                                                            D.OkButton.PerformClick()
+                                                        End Sub)
+            Assert.False(UI.Run(Function() Pdf.Chart1.Series(0).Enabled))
+        Finally
+            CloseAll()
+        End Try
     End Sub
 End Class
