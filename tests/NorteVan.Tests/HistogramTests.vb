@@ -231,4 +231,130 @@ Public Class HistogramTests
             CloseAll()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub DefinedOperationModesAreKeptInModesXml()
+        App.NewAppData()
+        Dim Chart = OpenChart(WriteRaw("hist", Enumerable.Repeat(5.0F, 10).ToArray, Current))
+        Try
+            UI.Run(Sub() Chart.DefineOperationModesToolStripMenuItem.PerformClick())
+            UI.Run(Sub()
+                       Dim Editor = Forms(Of NorteVan.OperationModeEditor).Single
+                       Dim Grid = Editor.ModesDataGridView
+                       ' Mono's grid adds an empty row to its table whenever a cell is entered while
+                       ' the new row is shown, so the rows come through the grid's data source (the
+                       ' table Form1 keeps) and the limits are typed into their cells.
+                       Grid.AllowUserToAddRows = False
+                       Dim Table = CType(Grid.DataSource, DataTable)
+                       Assert.Same(NorteVan.My.MyProject.Forms.Form1.ModesTable, Table)
+                       Table.Rows.Add("Sleep")
+                       Table.Rows.Add("Active")
+                       For Each Cell In {({0, 2, "0.2"}), ({1, 1, "0.2"}), ({1, 2, "1"})}
+                           Grid.CurrentCell = Grid.Rows(CInt(Cell(0))).Cells(CInt(Cell(1)))
+                           Grid.BeginEdit(True)
+                           Grid.EditingControl.Text = CStr(Cell(2))
+                       Next
+                       Editor.CloseButton.PerformClick()
+                   End Sub)
+        Finally
+            CloseAll()
+        End Try
+        Dim Saved As New DataSet
+        Saved.ReadXml(Path.Combine(App.WorkingFolder, "modes.xml"))
+        Dim Rows = Saved.Tables("OperationModes").Rows.Cast(Of DataRow).Select(Function(R) String.Join(" ", R.ItemArray)).ToList
+        Assert.Equal({"Sleep 0 0.2", "Active 0.2 1"}, Rows)
+    End Sub
+
+    <Fact>
+    Public Sub ModeAnalysisSplitsTimeChargeAndEnergyByMode()
+        App.NewAppData()
+        Dim Amps As Single() = {0.1, 0.1, 0.1, 0.1, 0.5, 0.5, 0.5, 2, 2, 2}
+        Dim Chart = OpenChart(WriteRaw("modes", Enumerable.Repeat(4.0F, 10).ToArray, Amps))
+        Try
+            UI.Run(Sub()
+                       Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
+                       Modes.Rows.Add("Sleep", "0", "0.2")
+                       Modes.Rows.Add("Active", "0.2", "1")
+                       Modes.Rows.Add("Peak", "1", "5")
+                       Modes.Rows.Add("Off", "5", "10")
+                       Chart.EntireWaveformToolStripMenuItem3.PerformClick()
+                   End Sub)
+            UI.Run(Sub()
+                       Dim Box = Forms(Of NorteVan.ModeBox).Single
+                       Dim Results = Box.ModeResults.Rows
+                       Assert.Equal(4, Results.Count)
+                       ' Nine samples of 1 ms at 4 V: 4 of 0.1 A, 3 of 0.5 A, 2 of 2 A.
+                       Dim Expected = {({0.004, 0.0004, 0.0016}), ({0.003, 0.0015, 0.006}), ({0.002, 0.004, 0.016})}
+                       For M = 0 To 2
+                           Assert.Equal(Expected(M)(0), CDbl(Results(M)("Time")), 9)
+                           Assert.Equal(Expected(M)(1), CDbl(Results(M)("UsedCapacity")), 9)
+                           Assert.Equal(Expected(M)(2), CDbl(Results(M)("UsedEnergy")), 9)
+                           Assert.Equal(Expected(M)(0) / 0.009, CDbl(Results(M)("TimeShare")), 6)
+                           Assert.Equal(Expected(M)(1) / 0.0059, CDbl(Results(M)("CapacityShare")), 6)
+                           Assert.Equal(Expected(M)(2) / 0.0236, CDbl(Results(M)("EnergyShare")), 6)
+                       Next
+                       Assert.Equal(0.5, CDbl(Results(1)("AverageCurrent")), 6)
+                       Assert.Equal(0, CDbl(Results(3)("Time")))
+                       Assert.Equal("---", Box.ModeDataGridView.Rows(3).Cells("AverageCurrent").FormattedValue)
+                   End Sub)
+        Finally
+            CloseAll()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DiagramShowsTracesRescansZoomsAndSavesScreenshots()
+        App.NewAppData()
+        Dim Main = App.Start()
+        ' Twenty samples at 1 kSa/s, current k/100 A; Diagram reads numbered parts <core>1.raw.
+        Dim Amps = Enumerable.Range(0, 20).Select(Function(K) K / 100.0F).ToArray
+        Dim Core = WriteRaw("diag1", Enumerable.Repeat(5.0F, 20).ToArray, Amps)
+        Core = Core.Remove(Core.Length - 5)
+        Dim Folder = Path.GetDirectoryName(Core)
+        Dim D As NorteVan.Diagram = Nothing
+        Try
+            D = UI.Run(Function()
+                           Dim Diagram As New NorteVan.Diagram With {.CoreFileName = Core, .FileCount = 1, .ValueCount = 20, .Period = 0.001}
+                           Diagram.ClearTraces()
+                           Diagram.XAxisMin = 0
+                           Diagram.XAxisMax = 0.019
+                           ' The caller plots every second sample.
+                           Dim X = Enumerable.Range(0, 10).Select(Function(K) K * 0.002).ToArray
+                           Diagram.AddTrace(New NorteVan.Diagram.Curve With {.XArray = X, .YArray = X.Select(Function(T) T * 10).ToArray}, "Current", NorteVan.Diagram.TraceType.Current)
+                           Diagram.AddTrace(New NorteVan.Diagram.Curve With {.XArray = X, .YArray = X.Select(Function(T) 5.0).ToArray}, "Voltage", NorteVan.Diagram.TraceType.Voltage)
+                           Diagram.CompressionFactor = 2
+                           Diagram.Show()
+                           Return Diagram
+                       End Function)
+            UI.Run(Sub()
+                       Assert.Equal({10, 10}, D.Chart1.Series.Select(Function(S) S.Points.Count))
+                       D.UpdateTrace(New NorteVan.Diagram.Curve With {.XArray = {0, 0.01}, .YArray = {0, 0.1}}, "Current")
+                       Assert.Equal({0, 0.1}, Ys(D.Chart1.Series(0)))
+                       D.SaveScreenshot(Path.Combine(Folder, "api.png"), Imaging.ImageFormat.Png)
+                       ' A zoom offers Rescan, which reads the shown 4 ... 12 ms from the file.
+                       D.Chart1.ZoomToSelection(0.004, 0.012)
+                       Assert.True(D.ZoomOutToolStripMenuItem.Enabled And D.UnzoomToolStripMenuItem.Enabled And D.RescanToolStripMenuItem.Enabled)
+                       D.RescanToolStripMenuItem.PerformClick()
+                       Assert.Equal(Enumerable.Range(4, 7).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.False(D.RescanToolStripMenuItem.Enabled)
+                       ' Zoom Out returns to the full range and reads it again, the zoomed level
+                       ' having been rescanned; Unzoom undoes a new zoom without reading.
+                       D.ZoomOutToolStripMenuItem.PerformClick()
+                       Assert.Equal(0, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMinimum)
+                       Assert.Equal(Enumerable.Range(0, 18).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.False(D.ZoomOutToolStripMenuItem.Enabled Or D.UnzoomToolStripMenuItem.Enabled)
+                       D.Chart1.ZoomToSelection(0.002, 0.006)
+                       D.UnzoomToolStripMenuItem.PerformClick()
+                       Assert.Equal(0.019, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMaximum, 9)
+                       Assert.Equal(18, D.Chart1.Series(0).Points.Count)
+                   End Sub)
+            UI.FileAnswers.Enqueue(Path.Combine(Folder, "menu.bmp"))
+            UI.Run(Sub() D.SaveScreenshotToolStripMenuItem.PerformClick())
+            Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(Folder, "menu.bmp")), 0, 2))
+            Assert.Equal(&H89, File.ReadAllBytes(Path.Combine(Folder, "api.png"))(0))
+        Finally
+            UI.Run(Sub() D?.Close())
+            App.Close()
+        End Try
+    End Sub
 End Class
