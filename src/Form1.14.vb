@@ -494,6 +494,7 @@ Partial Public Class Form1
 
     Private Sub CheckNGLNGM()
 
+        StandardSpeedRadioButton.Enabled = True
         ' TORNETRA and NGU support fast speed. The current-range buttons are reset here so that a
         ' hidden button is never left selected.
         If NGx.IDString.Contains("TORNETRA") Or NGx.IDString.Contains("NGU") Then
