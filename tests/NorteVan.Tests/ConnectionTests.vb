@@ -96,9 +96,10 @@ Public Class ConnectionTests
                            Assert.Equal("TCP/IP", Main.InterfaceTextBox.Text)
                            Assert.StartsWith("NorteVan," & Model & ",", Main.TORNETRAResponseTextBox.Text)
                            Assert.Equal(Fast, Main.FastSpeedRadioButton.Enabled)
+                           Assert.Equal(Fast, Main.StandardSpeedRadioButton.Enabled)
                            Assert.Equal(Not Fast, Main.DataCollectionRadioButton.Checked)
-                           Assert.Equal(Channels >= 3, Main.DCCh3CheckBox.Enabled)
-                           Assert.False(Main.DCCh4CheckBox.Enabled)
+                           Main.DataCollectionRadioButton.Checked = True
+                           Assert.Equal({True, Channels >= 3, False}, {Main.DCCh2CheckBox.Enabled, Main.DCCh3CheckBox.Enabled, Main.DCCh4CheckBox.Enabled})
                            Assert.Equal(Model & "  " & Serial & "  |  " & Device.Resource, Main.TORNETRAResourceComboBox.Items(0))
                            Assert.False(Main.DisconnectButton.Enabled)
                        End Sub)
@@ -354,10 +355,10 @@ Public Class ConnectionTests
             Process.Start("chmod", "+x """ & Program & """").WaitForExit()
         Next
         Dim OldPath = Environment.GetEnvironmentVariable("PATH")
-        Environment.SetEnvironmentVariable("PATH", String.Join(":", Folders) & ":" & OldPath)
         Using Device As New Instrument()
             Dim Main = StartWith(Device)
             Try
+                Environment.SetEnvironmentVariable("PATH", String.Join(":", Folders) & ":" & OldPath)
                 UI.Run(Sub()
                            Main.Button1.PerformClick()
                            Main.LXIButton.PerformClick()
