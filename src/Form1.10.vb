@@ -254,7 +254,7 @@ Partial Public Class Form1
                         ChDataNo(0) = 1
                     End If
                     If HeaderArray(1).Substring(1, 1) = "2" Then
-                        ChDataNo(0) = 2
+                        ChDataNo(1) = 1
                     End If
                     If HeaderArray.Length > 4 Then
                         If HeaderArray(4).Substring(1, 1) = "2" Then
@@ -373,7 +373,7 @@ Partial Public Class Form1
 
 
                                         '--------- Reserve Arrays for plot ---------
-                                        If DataPointIndex < PointsPerDiagram - 1 Then
+                                        If DataPointIndex < PointsPerDiagram Then
 
                                             ChDataCurve(k).XArray(DataPointIndex) = TimeOffset
                                             ChDataCurve(k).YArray(DataPointIndex) = ChIavg(k)
@@ -400,8 +400,9 @@ Partial Public Class Form1
                             End If
 
                         End If
+                        If EOF(12) Then Exit Do
                         LogLine = LineInput(12)
-                    Loop Until EOF(12)
+                    Loop
 
                     FileClose(12)
 

@@ -563,9 +563,10 @@ Partial Public Class Form1
                         ' The start date comes from the date picker and the start time from the
                         ' time picker.
                         SCPIWrite(NGx, "LOG:STIM " & DateToString(LoggingDatePicker.Value) & "," & TimeToString(LoggingTimePicker.Value))
+                        SCPIWrite(NGx, "LOG:DUR " & LoggingDurationNumericUpDown.Value.ToString)
                     End If
 
-                    If TriggeredLoggingCheckBox.Enabled Then
+                    If NGx.HasOptionInstalled("K103") Then
                         ' A failed trigger write is treated as meaning the instrument has no
                         ' trigger support. The user is warned, and the box is unchecked, only if
                         ' triggering was requested.

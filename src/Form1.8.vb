@@ -434,10 +434,13 @@ Partial Public Class Form1
 
                     ' Taken after any trigger wait, so elapsed time counts from the actual start.
                     LogStartTime = Date.Now
+                    ' A Span run with a later start time also waits until that start.
+                    If SpanModeRadioButton.Checked Then LogDuration += Math.Max(0, (LoggingDatePicker.Value.Date + LoggingTimePicker.Value.TimeOfDay - Date.Now).TotalSeconds)
                     ' The watchdog fires one second after the planned duration, e.g. 60 s gives
                     ' 61000 ms.
                     WatchdogTimer.Interval = CInt(1000 * (LogDuration + 1))
-                    WatchdogTimer.Start()
+                    ' An unlimited run has no planned end to watch.
+                    If Not UnlimitedModeRadioButton.Checked Then WatchdogTimer.Start()
                     LogTimer.Start()
                 End If
             End If
