@@ -166,6 +166,8 @@ Partial Public Class Form1
                             If EndOfLineChar = "?"c Then
                                 If Not DetermineLineSeparator(LogLine, EndOfLineChar) Then
                                     ErrorMessage("Invalid line end marker.", "Evaluation aborted.")
+                                    FileClose(11)
+                                    TransferBox.Close()
                                     Exit Sub
                                 End If
                             End If

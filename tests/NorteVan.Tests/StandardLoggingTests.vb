@@ -294,6 +294,33 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
+    ' Job 23: a file the instrument does not have is refused, and the next chart still works and
+    ' no transfer window stays open.
+    <Fact>
+    Public Sub MissingLogFileLeavesTheNextChartWorking()
+        App.NewAppData()
+        Using Device As New Instrument()
+            File.WriteAllText(Path.Combine(DeviceFolder(Device), "log-20250307T140500.csv"), Header & LogRows({1}, New Date(2025, 3, 7, 14, 5, 0), 0.2, 3))
+            Dim Main = StartStandard(Device)
+            Try
+                UI.Run(Sub()
+                           Main.LogFileComboBox.Text = "log-20990101T000000.csv"
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Assert.Equal({"Invalid line end marker." & vbNewLine & "Evaluation aborted."}, UI.TakeMessages())
+                UI.Run(Sub()
+                           Main.LogFileComboBox.Text = "log-20250307T140500.csv"
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Assert.Empty(UI.TakeMessages())
+                Assert.Empty(UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.TransferringData).ToList()))
+                Assert.Equal({"log-20250307T140500 Ch1"}, TakeCharts().Keys)
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
     ' Job 23: a local CSV maps each channel to its own columns, whether it holds channels 1-4 or
     ' channel 2 alone, and times count from the first row (here across 13:00).
     <Theory>
