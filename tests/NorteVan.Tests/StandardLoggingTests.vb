@@ -166,12 +166,12 @@ Public Class StandardLoggingTests
             Try
                 UI.Run(Sub() Main.UnlimitedModeRadioButton.Checked = True)
                 SetAndStart(Main, 0.1D)
-                UI.Wait(2500)
+                UI.Wait(1800)
                 Assert.Empty(UI.TakeMessages())
                 Assert.Equal("1", Ask(Device, "LOG?"))
                 UI.Run(Sub() Main.LoggingStopButton.PerformClick())
                 Assert.Equal("0", Ask(Device, "LOG?"))
-                Assert.True(DeviceRows(Device).Length >= 20)
+                Assert.True(DeviceRows(Device).Length >= 15)
                 Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
             Finally
                 App.Close()
