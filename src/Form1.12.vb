@@ -40,13 +40,13 @@ Partial Public Class Form1
 
                 'Log Name
                 SignalName = PathName.Remove(PathName.LastIndexOf("."c))      'remove extension
-                ' Cuts the block counter but keeps the underscore, e.g. "run-ch1_12.raw" becomes
-                ' "run-ch1_".
+                ' Cuts the block counter but keeps the underscore, e.g. "run_1_12.raw" becomes
+                ' "run_1_".
                 SignalName = SignalName.Remove(SignalName.LastIndexOf("_"c) + 1)
 
                 'read inf to overwrite sampling period
                 If File.Exists(SignalName.Remove(SignalName.Length - 3) + ".inf") Then
-                    ' The .inf name drops three more characters: "run-ch1_" gives "run-c.inf". Its
+                    ' The .inf name drops the channel part: "run_1_" gives "run.inf". Its
                     ' first line must be "RS_FLOG" and its second holds the sample rate, whose
                     ' reciprocal replaces the period from the combo box. File number 33 is fixed,
                     ' so no other FileOpen may use it at the same time.
@@ -613,7 +613,7 @@ Partial Public Class Form1
 
 
                                             'set name for current file
-                                            LatestFLogFile = FLogFileName + "-ch" + i.ToString + "_" + FLogCounter(i - 1).ToString + ".raw"
+                                            LatestFLogFile = FLogFileName + "_" + i.ToString + "_" + FLogCounter(i - 1).ToString + ".raw"
 
                                             'query data to .raw file
                                             SCPIWriteNC(NGx, "INST " + i.ToString)

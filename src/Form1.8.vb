@@ -246,9 +246,9 @@ Partial Public Class Form1
 
                     For i = 1 To 4
                         If ActiveChannels(i - 1) Then
-                            FileOpen(31, FLogFileName & "-ch" & i.ToString & ".meta", OpenMode.Output)
+                            FileOpen(31, FLogFileName & "_" & i.ToString & ".meta", OpenMode.Output)
                             PrintLine(31, "CalibrationType" + vbTab + "factory")
-                            ' ChannelIndex is zero based while the "-ch" suffix in the file name
+                            ' ChannelIndex is zero based while the "_" suffix in the file name
                             ' is one based.
                             PrintLine(31, "ChannelIndex" + vbTab + (i - 1).ToString)
                             PrintLine(31, "Date" + vbTab + FLogStartTime.ToString("yyyy-MM-dd"))

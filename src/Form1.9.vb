@@ -104,7 +104,7 @@ Partial Public Class Form1
                                 ' And, not AndAlso, so SaveFlog still runs for later channels
                                 ' after a failure. Cleaned then stays False, which skips the chart
                                 ' renaming below and keeps the temp files.
-                                Cleaned = Cleaned And SaveFlog(FLogFileName & "-Ch" & Channel.ToString & "_1.raw", FLogCoreFileName, True)
+                                Cleaned = Cleaned And SaveFlog(FLogFileName & "_" & Channel.ToString & "_1.raw", FLogCoreFileName, True)
 
                                 BoxClean.Close()
 
@@ -404,8 +404,8 @@ Partial Public Class Form1
             '' Isolate source file path name
             InfDataFileName = OpenPathName.Remove(OpenPathName.LastIndexOf("."c))
             ' The stem is cut after its last underscore so part numbers can be appended.
-            ' "C:\T\flog-Ch1_1.raw" gives the prefix "C:\T\flog-Ch1_", and the parts are
-            ' "flog-Ch1_1.raw", "flog-Ch1_2.raw" and so on. Without an underscore the whole stem
+            ' "C:\T\flog_1_1.raw" gives the prefix "C:\T\flog_1_", and the parts are
+            ' "flog_1_1.raw", "flog_1_2.raw" and so on. Without an underscore the whole stem
             ' is the prefix.
             If InfDataFileName.Contains("_") Then
                 InfDataFileName = InfDataFileName.Remove(InfDataFileName.LastIndexOf("_"c) + 1)

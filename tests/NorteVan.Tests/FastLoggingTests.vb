@@ -1,0 +1,224 @@
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Threading.Tasks
+
+''' <summary>
+''' Fast logging from the Logging tab (jobs 24-31): Set, the NGU autorange dialog, acquisition,
+''' target file, export, charts of raw files, live charts and live statistics.
+''' </summary>
+Public Class FastLoggingTests
+
+    ''' <summary>Form1 over a fresh working folder, identified with the device, Logging tab in fast mode at a rate.</summary>
+    Private Shared Function Open(ByVal Device As Instrument, Optional ByVal RateIndex As Integer = 1) As NorteVan.Form1
+        App.NewAppData()
+        Dim Main = App.Start()
+        UI.Run(Sub()
+                   Main.TORNETRAResourceComboBox.Text = Device.Resource
+                   Main.NGMIDNButton.PerformClick()
+                   Main.TabControl1.SelectedTab = Main.LoggingTabPage
+                   Main.FastSpeedRadioButton.Checked = True
+                   Raise(Main.SampleRateComboBox, "OnClick")
+                   Main.SampleRateComboBox.SelectedIndex = RateIndex
+               End Sub)
+        Return Main
+    End Function
+
+    ''' <summary>Raises a control's event as the user's action does (e.g. OnClick).</summary>
+    Private Shared Sub Raise(ByVal Target As Control, ByVal Method As String)
+        GetType(Control).GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Sends commands to the device over a connection of its own; returns the last reply.</summary>
+    Private Shared Function Query(ByVal Device As Instrument, ParamArray Commands() As String) As String
+        Dim Reply As String = ""
+        Using Client As New TcpClient("127.0.0.1", Device.Port)
+            Dim Stream = Client.GetStream
+            Dim Reader As New StreamReader(Stream)
+            For Each Line In Commands
+                Dim Bytes = Text.Encoding.ASCII.GetBytes(Line & vbLf)
+                Stream.Write(Bytes, 0, Bytes.Length)
+                If Line.Contains("?") Then Reply = Reader.ReadLine()
+            Next
+        End Using
+        Return Reply
+    End Function
+
+    ''' <summary>Set, then Start; waits until the run has stopped by itself (duration + 0.5 s).</summary>
+    Private Shared Sub Acquire(ByVal Main As NorteVan.Form1)
+        UI.Run(Sub()
+                   Main.FLogSetButton.PerformClick()
+                   Main.LoggingStartButton.PerformClick()
+               End Sub)
+        Assert.True(UI.WaitFor(Function() Not Main.LoggingProgressBar.Visible, 10000), "the run did not stop")
+    End Sub
+
+    ''' <summary>The run's temp folder under the data folder (Log&lt;date&gt;_&lt;rate&gt;).</summary>
+    Private Shared Function RunFolder() As String
+        Return Directory.GetDirectories(App.WorkingFolder, "Log*").Single
+    End Function
+
+    Private Shared Function OpenForms(Of T As Form)() As List(Of T)
+        Return UI.Run(Function() Application.OpenForms.OfType(Of T).ToList)
+    End Function
+
+    ''' <summary>Closes the program's extra windows and Form1.</summary>
+    Private Shared Sub CloseAll()
+        UI.Run(Sub()
+                   For Each F In Application.OpenForms.Cast(Of Form).ToList
+                       If TypeOf F Is NorteVan.ChartContainer OrElse TypeOf F Is NorteVan.MeasurementChart OrElse TypeOf F Is NorteVan.ValueBox Then F.Close()
+                   Next
+               End Sub)
+        App.Close()
+    End Sub
+
+    <Fact>
+    Public Sub SetConfiguresBothChannelsAndEnablesStart()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                Assert.Equal(6, UI.Run(Function() Main.SampleRateComboBox.Items.Count))
+                UI.Run(Sub()
+                           Main.LoggingCh2CheckBox.Checked = True
+                           Main.Current1ARangeRadioButton.Checked = True
+                           Main.LiveChartCheckBox.Checked = True
+                           Main.FLogSetButton.PerformClick()
+                       End Sub)
+                Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
+                Assert.True(UI.Run(Function() Main.LiveChartCheckBox.Enabled))
+                Assert.Equal("S001K", Query(Device, "INST 1", "FLOG:SRAT?"))
+                Assert.Equal("S001K", Query(Device, "INST 2", "FLOG:SRAT?"))
+                Assert.Equal("0", Query(Device, "SENS:CURR:RANG:AUTO?"))
+                Assert.Equal("1", Query(Device, "SENS:CURR:RANG?"))
+
+                ' Above 10 kSa/s (new table) the live chart is switched off and locked.
+                UI.Run(Sub()
+                           Main.SampleRateComboBox.SelectedIndex = 3
+                           Main.CurrentAutoRangeRadioButton.Checked = True
+                           Main.FLogSetButton.PerformClick()
+                       End Sub)
+                Assert.False(UI.Run(Function() Main.LiveChartCheckBox.Checked Or Main.LiveChartCheckBox.Enabled))
+                Assert.Equal("S050K", Query(Device, "INST 2", "FLOG:SRAT?"))
+                Assert.Equal("1", Query(Device, "SENS:CURR:RANG:AUTO?"))
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RunWritesInfMetaAndNumberedPartsAndStopsAfterTheDuration()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                Acquire(Main)
+                Assert.Equal("0", Query(Device, "INST 1", "FLOG?"))
+                Dim Folder = RunFolder()
+                Dim Names = Directory.GetFiles(Folder).Select(Function(F) Path.GetFileName(F)).ToList
+                Dim Core = Path.GetFileName(Folder)
+                Assert.Equal({"RS_FLOG", "1000"}, File.ReadAllLines(Path.Combine(Folder, Core & ".inf")).Take(2))
+                Assert.Contains("Samplerate" & vbTab & "1000", File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
+                Dim Parts = Names.Where(Function(N) N.EndsWith(".raw")).ToList
+                Assert.True(Parts.Count >= 2, String.Join(" ", Names))
+                For K = 1 To Parts.Count
+                    Assert.Contains(Core & "_1_" & K & ".raw", Parts)
+                Next
+                ' about 1.5 s at 1 kSa/s, 8 bytes a sample
+                Dim Samples = Parts.Sum(Function(N) New FileInfo(Path.Combine(Folder, N)).Length) \ 8
+                Assert.InRange(Samples, 1000, 1700)
+                Dim Part1 = File.ReadAllBytes(Path.Combine(Folder, Core & "_1_1.raw"))
+                Assert.Equal(5.0F, BitConverter.ToSingle(Part1, 0))
+                Assert.Equal(0.5F, BitConverter.ToSingle(Part1, 4))
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StopSavesEachChannelToTheTargetAndRemovesTheTempFolder()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                Dim Target = Path.Combine(App.WorkingFolder, "result.raw")
+                UI.FileAnswers.Enqueue(Target)
+                UI.Run(Sub()
+                           Main.FLogFileBrowseButton.PerformClick()
+                           Main.LoggingCh2CheckBox.Checked = True
+                       End Sub)
+                Acquire(Main)
+                Assert.Empty(Directory.GetDirectories(App.WorkingFolder, "Log*"))
+                For Channel = 1 To 2
+                    Dim Core = Path.Combine(App.WorkingFolder, "result-Ch" & Channel)
+                    Dim Inf = File.ReadAllLines(Core & ".inf")
+                    Assert.Equal({"RS_FLOG", "1000"}, Inf.Take(2))
+                    Assert.NotEmpty(Inf(2))
+                    Assert.Contains("ChannelIndex" & vbTab & (Channel - 1), File.ReadAllLines(Core & ".meta"))
+                    Dim Data = File.ReadAllBytes(Core & ".raw")
+                    Assert.InRange(Data.Length \ 8, 1000, 1700)
+                    Assert.Equal(0.4F + 0.1F * Channel, BitConverter.ToSingle(Data, Data.Length - 4))
+                Next
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportJoinsAllPartsIntoCsvWithRateAndStart()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                Acquire(Main)
+                Dim Folder = RunFolder()
+                Dim Samples = Directory.GetFiles(Folder, "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
+                Dim Target = Path.Combine(App.WorkingFolder, "export.csv")
+                UI.FileAnswers.Enqueue(Directory.GetFiles(Folder, "*.raw").Max)
+                UI.FileAnswers.Enqueue(Target)
+                UI.Run(Sub()
+                           Main.AllFilesRadioButton.Checked = True
+                           Main.LoggingSaveButton.PerformClick()
+                       End Sub)
+                Dim Lines = File.ReadAllLines(Target)
+                Assert.Equal("#Logging Sample Rate,1000", Lines(0))
+                Assert.NotEqual("#Logging Start,", Lines(1))
+                Assert.Equal("Timestamp,U[V],I[A]", Lines(2))
+                Assert.Equal("0.001,5,0.5", Lines(4))
+                Assert.Equal(Samples + 3, Lines.Length)
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChartOfAllPartsTakesTheRateOfTheRun()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                Acquire(Main)
+                Dim Folder = RunFolder()
+                ' A Windows path, as the dialog gives there (the handler cuts the folder at the last "\").
+                Dim Core = Folder & "\" & Path.GetFileName(Folder) & "_1_"
+                Dim Parts = Directory.GetFiles(Folder, "*.raw").Length
+                UI.FileAnswers.Enqueue(Folder & "\" & Path.GetFileName(Directory.GetFiles(Folder, "*.raw").Max))
+                UI.Run(Sub()
+                           Main.SampleRateComboBox.SelectedIndex = 0
+                           Main.AllFilesRadioButton.Checked = True
+                           Main.VoltageDataCheckBox.Checked = True
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Dim Chart = OpenForms(Of NorteVan.MeasurementChart).Single
+                UI.Run(Sub()
+                           Assert.Equal(0.001, Chart.Period, 9)
+                           Assert.Equal(Core, Chart.CoreFileName)
+                           Assert.Equal(Parts, Chart.FileCount)
+                           Assert.Equal(0.5, Chart.YAxisMax, 5)
+                           Assert.Equal(5.0, Chart.Y2AxisMin, 5)
+                       End Sub)
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+End Class
