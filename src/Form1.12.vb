@@ -120,7 +120,7 @@ Partial Public Class Form1
                                         If VoltageSample < 30 Then TypicalVoltage += VoltageSample
                                     Else    'put into carryover list
                                         VoltageCarryOver(Channel - 1).Add(VoltageSample)
-                                        CurrentCarryOver(Channel - 1).Add(VoltageSample)     'yes voltage sample is intentional  -> therefore the curvecount is is incremented
+                                        CurrentCarryOver(Channel - 1).Add(CurrentSample)
                                     End If
                                 End If
 
@@ -198,7 +198,7 @@ Partial Public Class Form1
                                         End If
                                     Else    'put into carryover list
                                         VoltageCarryOver(Channel - 1).Add(VoltageSample)
-                                        CurrentCarryOver(Channel - 1).Add(VoltageSample)     'yes voltage sample is intentional  -> therefore the curvecount is is incremented
+                                        CurrentCarryOver(Channel - 1).Add(CurrentSample)
                                     End If
                                 End If
 

@@ -584,7 +584,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub PosPeakRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PosPeakRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles PosPeakRadioButton.CheckedChanged
         If AverageRadioButton.Checked Then
             _DataCompression = CompressionMode.Average
         ElseIf NegPeakRadioButton.Checked Then
@@ -594,7 +594,7 @@ Partial Public Class Form1
         End If
     End Sub
 
-    Private Sub NegPeakRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub NegPeakRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles NegPeakRadioButton.CheckedChanged
         If AverageRadioButton.Checked Then
             _DataCompression = CompressionMode.Average
         ElseIf NegPeakRadioButton.Checked Then

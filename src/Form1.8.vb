@@ -92,6 +92,7 @@ Partial Public Class Form1
                         ' stops at 2.
                         If ActiveChannels(0) And ActiveChannels(1) Then
                             LiveChartContainer = New ChartContainer
+                            LiveChartContainer.ChartCount = 2
                             temp_vc = NGx.IDString.Split(","c)
                             ' Fields 1 and 2 of the comma-separated ID string. From field 2 only
                             ' the text after the first "/" is kept; if there is no "/", IndexOf

@@ -221,4 +221,82 @@ Public Class FastLoggingTests
         End Using
     End Sub
 
+    ''' <summary>The y values of a plot, read through a cursor snapped to each point.</summary>
+    Private Shared Function Values(ByVal Plot As NationalInstruments.UI.WaveformPlot) As Double()
+        Return Plot.GetXData.Select(Function(X) New NationalInstruments.UI.XYCursor With {.Plot = Plot, .XPosition = X}.YPosition).ToArray
+    End Function
+
+    ''' <summary>Live chart and statistics on, chart length 1000 s: 1 kSa/s gives blocks of 10 samples, which straddle the parts.</summary>
+    Private Shared Sub LiveRun(ByVal Main As NorteVan.Form1, ByVal Compression As RadioButton, ByVal Statistics As Boolean)
+        UI.Run(Sub()
+                   Compression.Checked = True
+                   Main.LiveChartCheckBox.Checked = True
+                   Main.LiveStatisticsCheckBox.Checked = Statistics
+                   Main.ChartLengthNumericUpDown.Value = 1000
+               End Sub)
+        Acquire(Main)
+    End Sub
+
+    <Fact>
+    Public Sub LiveChartOfTwoChannelsSharesOneContainerAndAveragesBlocks()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                UI.Run(Sub() Main.LoggingCh2CheckBox.Checked = True)
+                LiveRun(Main, Main.AverageRadioButton, False)
+                Dim Container = OpenForms(Of NorteVan.ChartContainer).Single
+                UI.Run(Sub()
+                           Dim Charts = Container.Controls.OfType(Of NorteVan.MeasurementChart).OrderBy(Function(C) C.Dock).ToList
+                           Assert.Equal("Bottom Fill", String.Join(" ", Charts.Select(Function(C) C.Dock)))
+                           For Each Chart In Charts
+                               Dim Channel = If(Chart.Dock = DockStyle.Fill, 1, 2)
+                               Dim Current = Values(Chart.WaveformGraph1.Plots(0))
+                               Assert.True(Current.Length > 50, "points: " & Current.Length)
+                               Assert.All(Current, Sub(I) Assert.Equal(0.4 + 0.1 * Channel, I, 4))
+                           Next
+                       End Sub)
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LiveStatisticsShowTheChannelsValues()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                LiveRun(Main, Main.NegPeakRadioButton, True)
+                Dim Box = OpenForms(Of NorteVan.ValueBox).Single
+                UI.Run(Sub()
+                           Assert.Equal("500.00 mA", Box.MaximumCurrentTextBox.Text)
+                           Assert.Equal("500.00 mA", Box.MinimumCurrentTextBox.Text)
+                           Assert.Equal("5.0000 V", Box.AverageVoltageTextBox.Text)
+                           Assert.Equal("2.5000 W", Box.MaximumPowerTextBox.Text)
+                       End Sub)
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CompressionRadiosSetTheModeOfLiveChartsAndRescans()
+        App.NewAppData()
+        Dim Main = App.Start()
+        Try
+            UI.Run(Sub()
+                       Main.TabControl1.SelectedTab = Main.LoggingTabPage
+                       Main.NegPeakRadioButton.Checked = True
+                       Assert.Equal(NorteVan.Form1.CompressionMode.NegPeak, Main.DataCompression)
+                       Main.AverageRadioButton.Checked = True
+                       Assert.Equal(NorteVan.Form1.CompressionMode.Average, Main.DataCompression)
+                       Main.PosPeakRadioButton.Checked = True
+                       Assert.Equal(NorteVan.Form1.CompressionMode.PosPeak, Main.DataCompression)
+                   End Sub)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
 End Class
