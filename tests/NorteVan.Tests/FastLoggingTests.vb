@@ -221,6 +221,95 @@ Public Class FastLoggingTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TriggeredRunWaitsForTheTriggerThenLogs()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                UI.Run(Sub() Main.TriggeredFLogCheckBox.Checked = True)
+                Dim Clock = Stopwatch.StartNew
+                Acquire(Main)
+                Assert.True(Clock.ElapsedMilliseconds > 2000, "no wait for the trigger")
+                Assert.Equal("0", Query(Device, "INST 1", "FLOG:TRIG?"))
+                Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
+                Assert.InRange(Samples, 500, 1300)
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    Private Shared ReadOnly NguPresets() As String = {"SENS:CURR:RANG:AUTO:UP:APPR STEP", "SENS:CURR:RANG:AUTO:UP:THR 5E-05",
+        "SENS:CURR:RANG:AUTO:DOWN:THR 0.002", "SENS:CURR:RANG:AUTO:DOWN:MIN 0.01", "FLOG:DTIME 0.0005", "FLOG:INT PAR"}
+
+    ''' <summary>The NGU's autorange settings as the program last sent or the presets set them.</summary>
+    Private Shared Function NguSettings(ByVal Device As Instrument) As String
+        Return String.Join(" ", {"SENS:CURR:RANG:AUTO:UP:APPR?", "SENS:CURR:RANG:AUTO:UP:THR?", "SENS:CURR:RANG:AUTO:DOWN:THR?",
+                                 "SENS:CURR:RANG:AUTO:DOWN:MIN?", "FLOG:DTIME?", "FLOG:INT?"}.Select(Function(Q) Query(Device, Q)))
+    End Function
+
+    ''' <summary>Clicks "Settings" (a modal dialog), runs the steps in the dialog, and waits until it is closed.</summary>
+    Private Shared Sub EditAutorange(ByVal Main As NorteVan.Form1, ByVal Steps As Action(Of NorteVan.RangingSettings))
+        Dim Click = Task.Run(Sub() UI.Run(Sub() Main.AutoRangeSettingsButton.PerformClick()))
+        Assert.True(UI.WaitFor(Function() Application.OpenForms.OfType(Of NorteVan.RangingSettings).Any))
+        Steps(OpenForms(Of NorteVan.RangingSettings).Single)
+        Assert.True(Click.Wait(10000))
+    End Sub
+
+    <Fact>
+    Public Sub AutorangeSettingsReadFromTheNguAreSentBySet()
+        Using Device As New Instrument("NGU401")
+            Query(Device, NguPresets)
+            Dim Main = Open(Device, 1)
+            Try
+                UI.Run(Sub() Main.CurrentAutoRangeRadioButton.Checked = True)
+                EditAutorange(Main, Sub(Dialog) UI.Run(Sub()
+                                                           Dialog.ReadButton.PerformClick()
+                                                           Assert.Equal(1, Dialog.ApproachComboBox.SelectedIndex)
+                                                           Assert.Equal(2, Dialog.SmallestComboBox.SelectedIndex)
+                                                           Assert.Equal(50D, Dialog.UpThresholdNumericUpDown.Value)
+                                                           Dialog.OkButton.PerformClick()
+                                                       End Sub))
+                Assert.False(UI.Run(Function() Main.LoggingStartButton.Enabled))
+                Query(Device, "SENS:CURR:RANG:AUTO:UP:APPR TOP", "SENS:CURR:RANG:AUTO:UP:THR 1E-4", "FLOG:INT NON", "FLOG:DTIME 0")
+                UI.Run(Sub() Main.FLogSetButton.PerformClick())
+                Assert.Equal("STEP 5E-05 0.002 1E-2 0.0005 PAR", NguSettings(Device))
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutorangeFileLoadsAndSavesAndCancelKeepsTheSettings()
+        Using Device As New Instrument("NGU401")
+            Query(Device, NguPresets)
+            Dim Main = Open(Device, 1)
+            Try
+                Dim Loaded = Path.Combine(App.AppData, "in.arg")
+                Dim Saved = Path.Combine(App.AppData, "out.arg")
+                Dim Lines = {"RS_1GP122_RNGSET", "1", "5E-05", "0.002", "2", "0.0005", "0"}
+                File.WriteAllLines(Loaded, Lines)
+                UI.FileAnswers.Enqueue(Loaded)
+                UI.FileAnswers.Enqueue(Saved)
+                UI.Run(Sub() Main.CurrentAutoRangeRadioButton.Checked = True)
+                EditAutorange(Main, Sub(Dialog) UI.Run(Sub()
+                                                           Dialog.LoadButton.PerformClick()
+                                                           Assert.Equal(1, Dialog.ApproachComboBox.SelectedIndex)
+                                                           Assert.Equal(500D, Dialog.InterpolNumericUpDown.Value)
+                                                           Dialog.SaveButton.PerformClick()
+                                                           Dialog.DeclineButton.PerformClick()
+                                                       End Sub))
+                Assert.Equal(Lines, File.ReadAllLines(Saved))
+                ' Cancelled: Set sends the program's defaults (dead time and interpolation left alone).
+                UI.Run(Sub() Main.FLogSetButton.PerformClick())
+                Assert.Equal("TOP 2E-05 0.0015 1E-3 0.0005 PAR", NguSettings(Device))
+            Finally
+                CloseAll()
+            End Try
+        End Using
+    End Sub
+
     ''' <summary>The y values of a plot, read through a cursor snapped to each point.</summary>
     Private Shared Function Values(ByVal Plot As NationalInstruments.UI.WaveformPlot) As Double()
         Return Plot.GetXData.Select(Function(X) New NationalInstruments.UI.XYCursor With {.Plot = Plot, .XPosition = X}.YPosition).ToArray
