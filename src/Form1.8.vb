@@ -92,6 +92,7 @@ Partial Public Class Form1
                         ' stops at 2.
                         If ActiveChannels(0) And ActiveChannels(1) Then
                             LiveChartContainer = New ChartContainer
+                            LiveChartContainer.ChartCount = 2
                             temp_vc = NGx.IDString.Split(","c)
                             ' Fields 1 and 2 of the comma-separated ID string. From field 2 only
                             ' the text after the first "/" is kept; if there is no "/", IndexOf
@@ -246,9 +247,9 @@ Partial Public Class Form1
 
                     For i = 1 To 4
                         If ActiveChannels(i - 1) Then
-                            FileOpen(31, FLogFileName & "-ch" & i.ToString & ".meta", OpenMode.Output)
+                            FileOpen(31, FLogFileName & "_" & i.ToString & ".meta", OpenMode.Output)
                             PrintLine(31, "CalibrationType" + vbTab + "factory")
-                            ' ChannelIndex is zero based while the "-ch" suffix in the file name
+                            ' ChannelIndex is zero based while the "_" suffix in the file name
                             ' is one based.
                             PrintLine(31, "ChannelIndex" + vbTab + (i - 1).ToString)
                             PrintLine(31, "Date" + vbTab + FLogStartTime.ToString("yyyy-MM-dd"))
