@@ -18,7 +18,7 @@ End Class
 Friend Class Channel
     Public SetV As Double, Limit As Double = 1, Load As Double = 10, Output As Boolean = True
     Public FState As Integer                 ' fast log: 0 Off, 1 Armed, 2 Recording
-    Public ArmT, StartT, LastT As Double     ' Stopwatch seconds
+    Public ArmT, StartT As Double            ' Stopwatch seconds
     Public Sent As Long, Overflow As Boolean
     Public Rate As Double = 1000, Token As String = "S001K", TrigSetting As String = "0"
 
@@ -39,6 +39,11 @@ Friend Class Channel
     Public Function Waiting(t As Double) As Long
         If FState <> 2 Then Return 0
         Return CLng(Math.Floor((t - StartT) * Rate)) - Sent
+    End Function
+
+    ''' <summary>Records in one set: a quarter second's worth, at least two, so that the sets of a run are equally long.</summary>
+    Public Function SetSize() As Long
+        Return Math.Max(2L, CLng(Math.Floor(Rate / 4)))
     End Function
 End Class
 
@@ -480,11 +485,11 @@ Friend Class Instrument
     ' ---------------------------------------------------------------- fast log
 
     Private Shared Function Ready(c As Channel, t As Double) As Boolean
-        Return c.FState = 2 AndAlso c.Waiting(t) >= 2 AndAlso t - c.LastT >= 0.25
+        Return c.FState = 2 AndAlso c.Waiting(t) >= c.SetSize()
     End Function
 
     Private Shared Sub StartFlog(c As Channel, t As Double)
-        c.FState = 2 : c.StartT = t : c.LastT = t : c.Sent = 0
+        c.FState = 2 : c.StartT = t : c.Sent = 0
     End Sub
 
     ''' <summary>The external trigger: every armed fast log starts recording now.</summary>
@@ -500,8 +505,8 @@ Friend Class Instrument
         If c.FState <> 2 Then Return Array.Empty(Of Byte)()
         Dim n = c.Waiting(t)
         If n > MaxRecords Then c.Sent += n - MaxRecords : n = MaxRecords : c.Overflow = True
-        If n < 0 Then n = 0
-        c.Sent += n : c.LastT = t
+        n = Math.Max(0, Math.Min(n, c.SetSize()))
+        c.Sent += n
         Dim data(CInt(n * 8) - 1) As Byte
         If n = 0 Then Return data
         Dim v, i As Double
