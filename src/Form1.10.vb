@@ -542,7 +542,7 @@ Partial Public Class Form1
                                     If ChMaxPower(k) * 1.05 > .YAxisMax Then
                                         .YAxisMax = ChMaxPower(k) * 1.05
                                     End If
-                                    .AddTrace(ChPmaxData(k), "Power Ch" & (k + 1).ToString, MeasurementChart.TraceType.Power, k + 1)
+                                    .AddTrace(ChPmaxData(k), "Power Ch" & (k + 1).ToString, MeasurementChart.TraceType.Power, k)
 
                                     .FileCount = 1
                                     .CoreFileName = FileData

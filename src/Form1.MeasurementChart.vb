@@ -159,7 +159,6 @@ Partial Public Class MeasurementChart
                                         Counter += 1
                                         PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
                                         CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
-                                        Counter += 1
 
                                         ' A channel left at -1 makes this index throw, and the
                                         ' Catch then makes the function return False. Fields
@@ -236,7 +235,6 @@ Partial Public Class MeasurementChart
                                         Counter += 1
                                         PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
                                         CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
-                                        Counter += 1
 
                                         If Not (TemperatureValues(Temperatures(_ChannelNumber)).ToLower.StartsWith("nan")) Then
                                             VoltageValue = CSng(Val(TemperatureValues(Temperatures(_ChannelNumber))))

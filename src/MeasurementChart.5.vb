@@ -142,7 +142,6 @@ Partial Public Class MeasurementChart
                                     LineParts = LineBuffer.Split(_ValueSeparator)
                                     IndexCounter = IndexCounter + 1
                                     tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
-                                    IndexCounter = IndexCounter + 1
 
                                     'Read currently measured voltage values and copy it to the current channel
                                     If LineParts(MultiCounter(_ChannelNumber)).ToLower.StartsWith("nan") = False Then

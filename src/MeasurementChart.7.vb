@@ -530,7 +530,50 @@ Partial Public Class MeasurementChart
                 cals = Nothing
             Else
                 If Me._ShowPower Then
+                    ' A power chart holds one or two power traces: P1 is read by the main cursors,
+                    ' P2 by the second pair, and ΔP is P1 - P2. The statistics of each come from its
+                    ' channel's columns in the file.
                     Dim cals As New PowerBox
+                    Dim result2 As New CalculationResults
+                    Dim channel As Integer = Me._ChannelNumber
+                    cals.Title = Me.Text.Substring((Me.Text.LastIndexOf("\") + 1))
+                    cals.Location = New Point(Me.Location.X + 20, Me.Location.Y + 20)
+                    cals.XCursorIsLeft = Me.OCursor.XPosition > Me.XCursor.XPosition
+                    If cals.XCursorIsLeft() Then
+                        onexc = Me.XCursor.XPosition
+                        oneic = Me.OCursor.XPosition
+                    Else
+                        onexc = Me.OCursor.XPosition
+                        oneic = Me.XCursor.XPosition
+                    End If
+                    cals.XTime = Me.XCursor.XPosition
+                    cals.OTime = Me.OCursor.XPosition
+                    cals.XPower1 = Me.XCursor.YPosition
+                    cals.OPower1 = Me.OCursor.YPosition
+                    Me._ChannelNumber = Me.PowerTraceChannel(0)
+                    If Me.CalculateIU(onexc, oneic, result) AndAlso result.Valid Then
+                        cals.Energy1 = result.Energy
+                        cals.MinimumPower1 = result.PMin
+                        cals.AveragePower1 = result.PAVg
+                        cals.MaximumPower1 = result.PMax
+                    End If
+                    If Me._Cursor2Visible Then
+                        cals.XPower2 = Me.XCursor2.YPosition
+                        cals.OPower2 = Me.OCursor2.YPosition
+                        cals.XDeltaPower = Me.XCursor.YPosition - Me.XCursor2.YPosition
+                        cals.ODeltaPower = Me.OCursor.YPosition - Me.OCursor2.YPosition
+                        Me._ChannelNumber = Me.PowerTraceChannel(1)
+                        If Me.CalculateIU(onexc, oneic, result2) AndAlso result2.Valid Then
+                            cals.Energy2 = result2.Energy
+                            cals.MinimumPower2 = result2.PMin
+                            cals.AveragePower2 = result2.PAVg
+                            cals.MaximumPower2 = result2.PMax
+                            cals.DeltaEnergy = result.Energy - result2.Energy
+                            cals.AverageDeltaPower = result.PAVg - result2.PAVg
+                        End If
+                    End If
+                    Me._ChannelNumber = channel
+                    cals.Show()
                     cals = Nothing
                 End If
             End If
