@@ -300,7 +300,7 @@ Public Class ChartTests
                        C.CalcButton.PerformClick()
                        C.EntireWaveformToolStripMenuItem2.PerformClick()
                    End Sub)
-            ' 10 s of 0.1 A, then 0.5 A: the whole 19.8 s carry about 6 As.
+            ' 10 s of 0.1 A, then 0.5 A: the whole 19.9 s carry about 6 As.
             Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)
             Assert.InRange(Val(UI.Run(Function() V.ChargeTextBox.Text)), 5.9, 6.0)
             Assert.Equal("500.00 mA", UI.Run(Function() V.MaximumCurrentTextBox.Text))
@@ -325,7 +325,7 @@ Public Class ChartTests
                    End Sub)
             ' Ch1 0.5 W, then 2.5 W; Ch2 2.4 W throughout.
             Dim B = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.PowerBox).Single)
-            Assert.Equal({"0.0000 s", "19.800 s", "500.00 mW", "2.5000 W", "2.4000 W", "2.4000 W", "-1.9000 W", "100.00 mW", "500.00 mW", "2.5000 W", "2.4000 W"},
+            Assert.Equal({"0.0000 s", "19.900 s", "500.00 mW", "2.5000 W", "2.4000 W", "2.4000 W", "-1.9000 W", "100.00 mW", "500.00 mW", "2.5000 W", "2.4000 W"},
                          Texts(B.LeftTimeTextBox, B.RightTimeTextBox, B.LeftPower1TextBox, B.RightPower1TextBox, B.LeftPower2TextBox, B.RightPower2TextBox,
                                B.LeftDeltaPowerTextBox, B.RightDeltaPowerTextBox, B.MinimumPower1TextBox, B.MaximumPower1TextBox, B.AveragePower2TextBox))
             Assert.InRange(Val(UI.Run(Function() B.Energy1TextBox.Text)), 29, 30.5)
