@@ -451,7 +451,6 @@ Partial Public Class MeasurementChart
                                 LineParts = LineBuffer.Split(_ValueSeparator)
                                 ValueCounter = ValueCounter + 1
                                 tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
-                                ValueCounter = ValueCounter + 1
 
 
                                 'Read currently measured voltage values and copy it to the current channel
@@ -649,7 +648,6 @@ Partial Public Class MeasurementChart
                                 LineParts = LineBuffer.Split(_ValueSeparator)
                                 ValueCounter = ValueCounter + 1
                                 tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
-                                ValueCounter = ValueCounter + 1
 
                                 'Read current voltage values and copy it to the active channel
                                 If LineParts(MultiCounter(_ChannelNumber)).ToLower.StartsWith("nan") = False Then

@@ -299,13 +299,18 @@ Public Class ChartTests
                        C.OToRightButton.PerformClick()
                        C.CalcButton.PerformClick()
                        C.EntireWaveformToolStripMenuItem2.PerformClick()
+                       C.EntireWaveformToolStripMenuItem.PerformClick()
                    End Sub)
-            ' 10 s of 0.1 A, then 0.5 A: the whole 19.9 s carry about 6 As.
+            ' 10 s of 0.1 A, then 0.5 A: the whole 19.9 s carry about 6 As, and the current's
+            ' distribution has half of its samples at each level.
             Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)
             Assert.InRange(Val(UI.Run(Function() V.ChargeTextBox.Text)), 5.9, 6.0)
             Assert.Equal("500.00 mA", UI.Run(Function() V.MaximumCurrentTextBox.Text))
             Dim P = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.PulseBox).Single)
             Assert.Equal({"500.00 mA", "100.00 mA"}, Texts(P.HighCurrentTextBox, P.LowCurrentTextBox))
+            Dim Pdf = UI.Run(Function() HistogramTests.Ys(Application.OpenForms.OfType(Of NorteVan.StatisticsChart).Single(Function(S) S.XTitle.StartsWith("Current")).Chart1.Series(0)))
+            Assert.InRange(Pdf(0), 45, 55)
+            Assert.InRange(Pdf(Pdf.Length - 1), 45, 55)
         Finally
             CloseAll()
         End Try

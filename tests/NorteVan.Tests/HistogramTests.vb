@@ -67,7 +67,7 @@ Public Class HistogramTests
     End Sub
 
     ''' <summary>The plotted Y values of a histogram series (the Chart stand-in keeps them Friend).</summary>
-    Private Shared Function Ys(ByVal S As Series) As Double()
+    Friend Shared Function Ys(ByVal S As Series) As Double()
         Dim Field = GetType(DataPoint).GetField("YValue", BindingFlags.NonPublic Or BindingFlags.Instance)
         Return S.Points.Select(Function(P) CDbl(Field.GetValue(P))).ToArray
     End Function
