@@ -441,6 +441,8 @@ Partial Public Class Form1
                     WatchdogTimer.Interval = CInt(1000 * (LogDuration + 1))
                     ' An unlimited run has no planned end to watch.
                     If Not UnlimitedModeRadioButton.Checked Then WatchdogTimer.Start()
+                    ' The end check polls at the designer's 200 ms, whatever interval a data collection left.
+                    LogTimer.Interval = 200
                     LogTimer.Start()
                 End If
             End If

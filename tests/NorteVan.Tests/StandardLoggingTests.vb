@@ -157,6 +157,32 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
+    ' Job 20 after a data collection: LogTimer served the collection at its 5 s interval, which
+    ' must not delay the end check of the next run past the watchdog.
+    <Fact>
+    Public Sub RunAfterADataCollectionEndsWithoutWatchdog()
+        App.NewAppData()
+        Using Device As New Instrument()
+            Dim Main = StartStandard(Device)
+            Try
+                UI.Run(Sub()
+                           Main.DataCollectionRadioButton.Checked = True
+                           Main.DCIntervalNumericUpDown.Value = 5
+                           Main.LoggingStartButton.PerformClick()
+                           Main.LoggingStopButton.PerformClick()
+                           Main.StandardSpeedRadioButton.Checked = True
+                           Main.CountModeRadioButton.Checked = True
+                           Main.LoggingCountNumericUpDown.Value = 5
+                       End Sub)
+                SetAndStart(Main, 0.2D)
+                Assert.True(RunEnds(Main, 5000))
+                Assert.Empty(UI.TakeMessages())
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
     ' Job 20: an Unlimited run has no planned end, so only Stop ends it (no watchdog stop).
     <Fact>
     Public Sub UnlimitedRunGoesOnUntilStop()
