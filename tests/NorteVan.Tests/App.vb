@@ -32,10 +32,13 @@ Public Module App
                       End Function)
     End Function
 
-    ''' <summary>Closes Form1 as the user does (settings saved) and forgets the folder.</summary>
+    ''' <summary>Closes the windows the test left open, then Form1 as the user does (settings saved).</summary>
     Public Sub Close()
         UI.Run(Sub()
                    Dim Main = NorteVan.My.MyProject.Forms.Form1
+                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) W IsNot Main AndAlso W.Visible AndAlso W.TopLevel).ToList
+                       F.Close()
+                   Next
                    Main.Close()
                    Main.Dispose()
                End Sub)

@@ -74,16 +74,6 @@ Public Class ChartTests
         Return UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.MeasurementChart).ToList)
     End Function
 
-    ''' <summary>Closes every window but Form1, then Form1.</summary>
-    Private Shared Sub CloseAll()
-        UI.Run(Sub()
-                   For Each F In Application.OpenForms.OfType(Of Form).Where(Function(X) X IsNot NorteVan.My.MyProject.Forms.Form1 AndAlso X.Visible).ToList
-                       F.Close()
-                   Next
-               End Sub)
-        App.Close()
-    End Sub
-
     ''' <summary>Answers the next modal dialog of type T once it is shown.</summary>
     Private Shared Sub WhenShown(Of T As Form)(ByVal Answer As Action(Of T))
         UI.Run(Sub()
@@ -162,7 +152,7 @@ Public Class ChartTests
             UI.Run(Sub() C.ShowAllButton.PerformClick())
             AssertView(C, 0, 1.98)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -195,7 +185,7 @@ Public Class ChartTests
                        Assert.InRange(C.WaveformGraph1.YAxes(1).Range.Maximum, 20, 30)
                    End Sub)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -223,7 +213,7 @@ Public Class ChartTests
                    End Sub)
             AssertView(C, 1.93, 1.98)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -262,7 +252,7 @@ Public Class ChartTests
             UI.Run(Sub() C.ShowXButton.PerformClick())
             Assert.False(UI.Run(Function() Cursor(C, 0).Visible Or C.CalcButton.Enabled))
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -283,7 +273,7 @@ Public Class ChartTests
                          Texts(V.AverageCurrentTextBox, V.MinimumCurrentTextBox, V.MaximumCurrentTextBox, V.AverageVoltageTextBox, V.AveragePowerTextBox, V.ChargeTextBox, V.EnergyTextBox, V.DeltaTimeTextBox))
             Assert.True(UI.Run(Function() V.RMSCurrentTextBox.Visible))
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -312,7 +302,7 @@ Public Class ChartTests
             Assert.InRange(Pdf(0), 45, 55)
             Assert.InRange(Pdf(Pdf.Length - 1), 45, 55)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -336,7 +326,7 @@ Public Class ChartTests
             Assert.InRange(Val(UI.Run(Function() B.Energy1TextBox.Text)), 29, 30.5)
             Assert.InRange(Val(UI.Run(Function() B.Energy2TextBox.Text)), 47, 48.5)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -359,7 +349,7 @@ Public Class ChartTests
             P = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.PulseBox).Last)
             Assert.Equal({"500.00 mA", "100.00 mA"}, Texts(P.HighCurrentTextBox, P.LowCurrentTextBox))
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -378,7 +368,7 @@ Public Class ChartTests
                 Assert.True(Red)
             End Using
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 End Class

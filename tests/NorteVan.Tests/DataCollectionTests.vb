@@ -30,18 +30,6 @@ Public Class DataCollectionTests
         Return Main
     End Function
 
-    ''' <summary>Closes the live charts left open and then Form1.</summary>
-    Private Shared Sub CloseAll()
-        UI.Run(Sub()
-                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) TypeOf W Is NorteVan.ChartContainer OrElse
-                                                                              (TypeOf W Is NorteVan.MeasurementChart AndAlso W.TopLevel)).ToList
-                       F.Close()
-                       F.Dispose()
-                   Next
-               End Sub)
-        App.Close()
-    End Sub
-
     ''' <summary>The data rows (after the column header) of the newest log file matching the pattern, split at tabs.</summary>
     Private Shared Function Rows(ByVal Pattern As String) As String()()
         Dim Newest = Directory.GetFiles(App.WorkingFolder, Pattern).OrderBy(Function(F) File.GetLastWriteTimeUtc(F)).Last
@@ -106,7 +94,7 @@ Public Class DataCollectionTests
                              End Sub)
                 Assert.Empty(UI.TakeMessages())
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -133,7 +121,7 @@ Public Class DataCollectionTests
                 Assert.Empty(Directory.GetFiles(App.WorkingFolder, "log-1_*.csv"))
                 Assert.Empty(UI.TakeMessages())
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -163,7 +151,7 @@ Public Class DataCollectionTests
                        End Sub)
                 Assert.Empty(UI.TakeMessages())
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -185,7 +173,7 @@ Public Class DataCollectionTests
                        End Sub)
                 Assert.Empty(UI.TakeMessages())
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -215,7 +203,7 @@ Public Class DataCollectionTests
                 Dim Row = Assert.Single(Rows("log-*.csv"))
                 Assert.Equal({"nan", "nan", "nan", "nan", "nan", "nan"}.Concat(Values(7, 0.7, 4.9)), Row.Skip(1))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -245,7 +233,7 @@ Public Class DataCollectionTests
                 Assert.InRange(Rows("log-*.csv").Length, 2, 7)
                 Assert.Empty(UI.TakeMessages())
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -282,7 +270,7 @@ Public Class DataCollectionTests
                 Assert.Contains("Cancelled by user.", Assert.Single(UI.TakeMessages()))
                 Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub

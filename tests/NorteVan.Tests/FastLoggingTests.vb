@@ -1,4 +1,3 @@
-Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading.Tasks
 
@@ -28,21 +27,6 @@ Public Class FastLoggingTests
         GetType(Control).GetMethod(Method, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Target, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Sends commands to the device over a connection of its own; returns the last reply.</summary>
-    Private Shared Function Query(ByVal Device As Instrument, ParamArray Commands() As String) As String
-        Dim Reply As String = ""
-        Using Client As New TcpClient("127.0.0.1", Device.Port)
-            Dim Stream = Client.GetStream
-            Dim Reader As New StreamReader(Stream)
-            For Each Line In Commands
-                Dim Bytes = Text.Encoding.ASCII.GetBytes(Line & vbLf)
-                Stream.Write(Bytes, 0, Bytes.Length)
-                If Line.Contains("?") Then Reply = Reader.ReadLine()
-            Next
-        End Using
-        Return Reply
-    End Function
-
     ''' <summary>Set, then Start; waits until the run has stopped by itself (duration + 0.5 s).</summary>
     Private Shared Sub Acquire(ByVal Main As NorteVan.Form1)
         UI.Run(Sub()
@@ -61,16 +45,6 @@ Public Class FastLoggingTests
         Return UI.Run(Function() Application.OpenForms.OfType(Of T).ToList)
     End Function
 
-    ''' <summary>Closes the program's extra windows and Form1.</summary>
-    Private Shared Sub CloseAll()
-        UI.Run(Sub()
-                   For Each F In Application.OpenForms.Cast(Of Form).ToList
-                       If TypeOf F Is NorteVan.ChartContainer OrElse TypeOf F Is NorteVan.MeasurementChart OrElse TypeOf F Is NorteVan.ValueBox Then F.Close()
-                   Next
-               End Sub)
-        App.Close()
-    End Sub
-
     <Fact>
     Public Sub SetConfiguresBothChannelsAndEnablesStart()
         Using Device As New Instrument()
@@ -85,10 +59,10 @@ Public Class FastLoggingTests
                        End Sub)
                 Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
                 Assert.True(UI.Run(Function() Main.LiveChartCheckBox.Enabled))
-                Assert.Equal("S001K", Query(Device, "INST 1", "FLOG:SRAT?"))
-                Assert.Equal("S001K", Query(Device, "INST 2", "FLOG:SRAT?"))
-                Assert.Equal("0", Query(Device, "SENS:CURR:RANG:AUTO?"))
-                Assert.Equal("1", Query(Device, "SENS:CURR:RANG?"))
+                Assert.Equal("S001K", Device.Query("INST 1", "FLOG:SRAT?"))
+                Assert.Equal("S001K", Device.Query("INST 2", "FLOG:SRAT?"))
+                Assert.Equal("0", Device.Query("SENS:CURR:RANG:AUTO?"))
+                Assert.Equal("1", Device.Query("SENS:CURR:RANG?"))
 
                 ' Above 10 kSa/s (new table) the live chart is switched off and locked.
                 UI.Run(Sub()
@@ -97,10 +71,10 @@ Public Class FastLoggingTests
                            Main.FLogSetButton.PerformClick()
                        End Sub)
                 Assert.False(UI.Run(Function() Main.LiveChartCheckBox.Checked Or Main.LiveChartCheckBox.Enabled))
-                Assert.Equal("S050K", Query(Device, "INST 2", "FLOG:SRAT?"))
-                Assert.Equal("1", Query(Device, "SENS:CURR:RANG:AUTO?"))
+                Assert.Equal("S050K", Device.Query("INST 2", "FLOG:SRAT?"))
+                Assert.Equal("1", Device.Query("SENS:CURR:RANG:AUTO?"))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -111,7 +85,7 @@ Public Class FastLoggingTests
             Dim Main = Open(Device, 1)
             Try
                 Acquire(Main)
-                Assert.Equal("0", Query(Device, "INST 1", "FLOG?"))
+                Assert.Equal("0", Device.Query("INST 1", "FLOG?"))
                 Dim Folder = RunFolder()
                 Dim Names = Directory.GetFiles(Folder).Select(Function(F) Path.GetFileName(F)).ToList
                 Dim Core = Path.GetFileName(Folder)
@@ -129,7 +103,7 @@ Public Class FastLoggingTests
                 Assert.Equal(5.0F, BitConverter.ToSingle(Part1, 0))
                 Assert.Equal(0.5F, BitConverter.ToSingle(Part1, 4))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -158,7 +132,7 @@ Public Class FastLoggingTests
                     Assert.Equal(0.4F + 0.1F * Channel, BitConverter.ToSingle(Data, Data.Length - 4))
                 Next
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -185,7 +159,7 @@ Public Class FastLoggingTests
                 Assert.Equal("0.001,5,0.5", Lines(4))
                 Assert.Equal(Samples + 3, Lines.Length)
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -216,7 +190,7 @@ Public Class FastLoggingTests
                            Assert.Equal(5.0, Chart.Y2AxisMin, 5)
                        End Sub)
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -230,11 +204,11 @@ Public Class FastLoggingTests
                 Dim Clock = Stopwatch.StartNew
                 Acquire(Main)
                 Assert.True(Clock.ElapsedMilliseconds > 2000, "no wait for the trigger")
-                Assert.Equal("0", Query(Device, "INST 1", "FLOG:TRIG?"))
+                Assert.Equal("0", Device.Query("INST 1", "FLOG:TRIG?"))
                 Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 Assert.InRange(Samples, 500, 1300)
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -245,7 +219,7 @@ Public Class FastLoggingTests
     ''' <summary>The NGU's autorange settings as the program last sent or the presets set them.</summary>
     Private Shared Function NguSettings(ByVal Device As Instrument) As String
         Return String.Join(" ", {"SENS:CURR:RANG:AUTO:UP:APPR?", "SENS:CURR:RANG:AUTO:UP:THR?", "SENS:CURR:RANG:AUTO:DOWN:THR?",
-                                 "SENS:CURR:RANG:AUTO:DOWN:MIN?", "FLOG:DTIME?", "FLOG:INT?"}.Select(Function(Q) Query(Device, Q)))
+                                 "SENS:CURR:RANG:AUTO:DOWN:MIN?", "FLOG:DTIME?", "FLOG:INT?"}.Select(Function(Q) Device.Query(Q)))
     End Function
 
     ''' <summary>Clicks "Settings" (a modal dialog), runs the steps in the dialog, and waits until it is closed.</summary>
@@ -259,7 +233,7 @@ Public Class FastLoggingTests
     <Fact>
     Public Sub AutorangeSettingsReadFromTheNguAreSentBySet()
         Using Device As New Instrument("NGU401")
-            Query(Device, NguPresets)
+            Device.Query(NguPresets)
             Dim Main = Open(Device, 1)
             Try
                 UI.Run(Sub() Main.CurrentAutoRangeRadioButton.Checked = True)
@@ -271,11 +245,11 @@ Public Class FastLoggingTests
                                                            Dialog.OkButton.PerformClick()
                                                        End Sub))
                 Assert.False(UI.Run(Function() Main.LoggingStartButton.Enabled))
-                Query(Device, "SENS:CURR:RANG:AUTO:UP:APPR TOP", "SENS:CURR:RANG:AUTO:UP:THR 1E-4", "FLOG:INT NON", "FLOG:DTIME 0")
+                Device.Query("SENS:CURR:RANG:AUTO:UP:APPR TOP", "SENS:CURR:RANG:AUTO:UP:THR 1E-4", "FLOG:INT NON", "FLOG:DTIME 0")
                 UI.Run(Sub() Main.FLogSetButton.PerformClick())
                 Assert.Equal("STEP 5E-05 0.002 1E-2 0.0005 PAR", NguSettings(Device))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -283,7 +257,7 @@ Public Class FastLoggingTests
     <Fact>
     Public Sub AutorangeFileLoadsAndSavesAndCancelKeepsTheSettings()
         Using Device As New Instrument("NGU401")
-            Query(Device, NguPresets)
+            Device.Query(NguPresets)
             Dim Main = Open(Device, 1)
             Try
                 Dim Loaded = Path.Combine(App.AppData, "in.arg")
@@ -305,7 +279,7 @@ Public Class FastLoggingTests
                 UI.Run(Sub() Main.FLogSetButton.PerformClick())
                 Assert.Equal("TOP 2E-05 0.0015 1E-3 0.0005 PAR", NguSettings(Device))
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -345,7 +319,7 @@ Public Class FastLoggingTests
                            Next
                        End Sub)
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub
@@ -364,7 +338,7 @@ Public Class FastLoggingTests
                            Assert.Equal("2.5000 W", Box.MaximumPowerTextBox.Text)
                        End Sub)
             Finally
-                CloseAll()
+                App.Close()
             End Try
         End Using
     End Sub

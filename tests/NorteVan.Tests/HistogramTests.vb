@@ -72,16 +72,6 @@ Public Class HistogramTests
         Return S.Points.Select(Function(P) CDbl(Field.GetValue(P))).ToArray
     End Function
 
-    ''' <summary>Closes every window the test opened, then Form1 (settings and modes saved).</summary>
-    Private Shared Sub CloseAll()
-        UI.Run(Sub()
-                   For Each F In Application.OpenForms.Cast(Of Form).Where(Function(W) Not TypeOf W Is NorteVan.Form1 AndAlso W.Visible).ToList
-                       F.Close()
-                   Next
-               End Sub)
-        App.Close()
-    End Sub
-
     <Fact>
     Public Sub SelectedHistogramsShowPdfCdfAndCcdfOfTheData()
         App.NewAppData()
@@ -114,7 +104,7 @@ Public Class HistogramTests
                        Assert.Equal(0, Ccdf(999), 6)
                    End Sub)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -153,7 +143,7 @@ Public Class HistogramTests
             Assert.Equal({"5", "5.00005", "9"}, Volts(3).Split(CChar(vbTab)))
             Assert.Equal("5.05", Volts(1002).Split(CChar(vbTab))(1))
         Finally
-            CloseAll()
+            App.Close()
         End Try
         ' Indexes outside the bins, as a value beyond the limits gives, count in the end bins.
         Dim H As New NorteVan.Histogram(0, 1, 10)
@@ -197,7 +187,7 @@ Public Class HistogramTests
             Assert.Equal(1003, Data.Length)
             Assert.Equal("3", Data(1002).Split(CChar(vbTab))(2))
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -228,7 +218,7 @@ Public Class HistogramTests
                                                         End Sub)
             Assert.False(UI.Run(Function() Pdf.Chart1.Series(0).Enabled))
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 
@@ -257,7 +247,7 @@ Public Class HistogramTests
                        Editor.CloseButton.PerformClick()
                    End Sub)
         Finally
-            CloseAll()
+            App.Close()
         End Try
         Dim Saved As New DataSet
         Saved.ReadXml(Path.Combine(App.WorkingFolder, "modes.xml"))
@@ -298,7 +288,7 @@ Public Class HistogramTests
                        Assert.Equal("---", Box.ModeDataGridView.Rows(3).Cells("AverageCurrent").FormattedValue)
                    End Sub)
         Finally
-            CloseAll()
+            App.Close()
         End Try
     End Sub
 

@@ -1,3 +1,5 @@
+Imports System.Net.Sockets
+
 ''' <summary>
 ''' The stand-in instrument (stubs/Instrument) as a child process on a free loopback port.
 ''' </summary>
@@ -22,6 +24,21 @@ Public Class Instrument
             Return "TCPIP::127.0.0.1::" & Port & "::SOCKET"
         End Get
     End Property
+
+    ''' <summary>Sends commands to the instrument over a connection of its own, beside the program's; returns the last reply.</summary>
+    Public Function Query(ByVal ParamArray Commands() As String) As String
+        Dim Reply As String = ""
+        Using Client As New TcpClient("127.0.0.1", Port)
+            Dim Stream = Client.GetStream
+            Dim Reader As New StreamReader(Stream, Text.Encoding.ASCII)
+            For Each Line In Commands
+                Dim Bytes = Text.Encoding.ASCII.GetBytes(Line & vbLf)
+                Stream.Write(Bytes, 0, Bytes.Length)
+                If Line.Contains("?") Then Reply = Reader.ReadLine()
+            Next
+        End Using
+        Return Reply
+    End Function
 
     ''' <summary>The repository's root folder.</summary>
     Public Shared ReadOnly Property Root As String

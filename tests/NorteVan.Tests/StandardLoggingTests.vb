@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports System.Net.Sockets
 Imports System.Reflection
 
 ''' <summary>
@@ -8,16 +7,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class StandardLoggingTests
     Private Const Header As String = "#Device,TORNETRA202" & vbCrLf & "#Format,LOG" & vbCrLf
-
-    ''' <summary>Asks the instrument directly, beside the program's own connection.</summary>
-    Private Shared Function Ask(ByVal Device As Instrument, ByVal Query As String) As String
-        Using Client As New TcpClient("127.0.0.1", Device.Port)
-            Dim Stream = Client.GetStream()
-            Dim Bytes = Text.Encoding.ASCII.GetBytes(Query & vbLf)
-            Stream.Write(Bytes, 0, Bytes.Length)
-            Return New StreamReader(Stream, Text.Encoding.ASCII).ReadLine()
-        End Using
-    End Function
 
     ''' <summary>The folder the stand-in keeps its log files in.</summary>
     Private Shared Function DeviceFolder(ByVal Device As Instrument) As String
@@ -119,12 +108,12 @@ Public Class StandardLoggingTests
                        End Sub)
                 Assert.Empty(UI.TakeMessages())
                 Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
-                Assert.Equal(Mode, Ask(Device, "LOG:MODE?"))
-                Assert.Equal(0.5, Double.Parse(Ask(Device, "LOG:INT?"), CultureInfo.InvariantCulture))
-                Assert.Equal("1", Ask(Device, "LOG:TRIG?"))
-                If Mode = "COUN" Then Assert.Equal("7", Ask(Device, "LOG:COUN?"))
-                If Mode <> "COUN" Then Assert.Equal("3", Ask(Device, "LOG:DUR?"))
-                If Mode = "SPAN" Then Assert.Equal("2030,4,5,6,7,8", Ask(Device, "LOG:STIM?"))
+                Assert.Equal(Mode, Device.Query("LOG:MODE?"))
+                Assert.Equal(0.5, Double.Parse(Device.Query("LOG:INT?"), CultureInfo.InvariantCulture))
+                Assert.Equal("1", Device.Query("LOG:TRIG?"))
+                If Mode = "COUN" Then Assert.Equal("7", Device.Query("LOG:COUN?"))
+                If Mode <> "COUN" Then Assert.Equal("3", Device.Query("LOG:DUR?"))
+                If Mode = "SPAN" Then Assert.Equal("2030,4,5,6,7,8", Device.Query("LOG:STIM?"))
             Finally
                 App.Close()
             End Try
@@ -143,11 +132,11 @@ Public Class StandardLoggingTests
                            Main.LoggingCountNumericUpDown.Value = 5
                        End Sub)
                 SetAndStart(Main, 0.2D)
-                Assert.Equal("1", Ask(Device, "LOG?"))
+                Assert.Equal("1", Device.Query("LOG?"))
                 Assert.False(UI.Run(Function() Main.LoggingStartButton.Enabled))
                 Assert.True(RunEnds(Main, 5000))
                 Assert.Empty(UI.TakeMessages())
-                Assert.Equal("0", Ask(Device, "LOG?"))
+                Assert.Equal("0", Device.Query("LOG?"))
                 Assert.Equal(5, DeviceRows(Device).Length)
                 Dim Listed = UI.Run(Function() Main.LogFileComboBox.Items.Cast(Of Object).Select(Function(I) I.ToString).ToList())
                 Assert.Contains(Path.GetFileName(Directory.GetFiles(DeviceFolder(Device))(0)), Listed)
@@ -194,9 +183,9 @@ Public Class StandardLoggingTests
                 SetAndStart(Main, 0.1D)
                 UI.Wait(1800)
                 Assert.Empty(UI.TakeMessages())
-                Assert.Equal("1", Ask(Device, "LOG?"))
+                Assert.Equal("1", Device.Query("LOG?"))
                 UI.Run(Sub() Main.LoggingStopButton.PerformClick())
-                Assert.Equal("0", Ask(Device, "LOG?"))
+                Assert.Equal("0", Device.Query("LOG?"))
                 Assert.True(DeviceRows(Device).Length >= 15)
                 Assert.True(UI.Run(Function() Main.LoggingStartButton.Enabled))
             Finally
