@@ -64,10 +64,6 @@ Partial Public Class Form1
     Private CurrentOffset() As Double = New Double() {0.0, 0.0}
 
 
-    Private LogCh2 As Boolean = False
-    Private LogCh3 As Boolean = False
-    Private LogCh4 As Boolean = False
-
     Private RollingChart(3) As MeasurementChart
 
     Private _PointCount(1) As Int64
