@@ -263,7 +263,7 @@ Partial Public Class Form1
                         End If
                     Next i
                 ElseIf DataCollectionRadioButton.Checked Then
-                    ng_ch = "log-" & Date.Now.ToString("yyyyMMddThhmmss.fff") & ".csv"
+                    ng_ch = "log-" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
 
                     'First iteration of code adapted from triggered logging
                         LiveChartLength = CDbl(ChartLengthNumericUpDown.Value)
@@ -473,7 +473,7 @@ Partial Public Class Form1
         Try
             If NGx.IsOpen Or OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
                 ' The file name uses the one-based channel number.
-                ng_ch = "log-" & (Channel + 1).ToString & "_" & Date.Now.ToString("yyyyMMddThhmmss.fff") & ".csv"
+                ng_ch = "log-" & (Channel + 1).ToString & "_" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
                 DCChannelButton(Channel).BackColor = Color.Cyan
                 LogRunning(Channel) = True
 

@@ -86,6 +86,8 @@ Public Class DataCollectionTests
                                  Assert.True(UI.WaitFor(Function() Main.LoggingStartButton.Enabled, 5000))
                                  Dim After = DateTime.Now
                                  Dim Data = Rows("log-*.csv")
+                                 ' The file is named with the 24-hour time too.
+                                 Assert.Single(Directory.GetFiles(App.WorkingFolder, "log-*T" & Before.ToString("HH") & "*.csv"))
                                  Assert.Equal(3, Data.Length)
                                  For Each Row In Data
                                      Assert.Equal(Values(5, 0.5, 2.5, 6, 0.6, 3.6), Row.Skip(1))
@@ -112,6 +114,7 @@ Public Class DataCollectionTests
                                  Assert.True(UI.WaitFor(Function() Main.DCCh2Button.BackColor <> Drawing.Color.Cyan, 5000))
                                  Dim After = DateTime.Now
                                  Dim Data = Rows("log-2_*.csv")
+                                 Assert.Single(Directory.GetFiles(App.WorkingFolder, "log-2_*T" & Before.ToString("HH") & "*.csv"))
                                  Assert.Equal(3, Data.Length)
                                  For Each Row In Data
                                      Assert.Equal(Values(6, 0.6, 3.6), Row.Skip(1))
