@@ -102,7 +102,7 @@ Partial Public Class Form1
                         SourceFile = .FileName
                         ' The folder of the chosen file becomes the dialog's start folder next
                         ' time.
-                        FileSourceFolder = .FileName.Substring(0, .FileName.LastIndexOf("\"c))
+                        FileSourceFolder = .FileName.Substring(0, .FileName.LastIndexOfAny({"\"c, "/"c}))
 
                         If IO.File.Exists(FileData) Then
                             FileOpen(12, FileData, OpenMode.Input)
@@ -112,6 +112,7 @@ Partial Public Class Form1
                             If LogLine <> "" Then
                                 If Not DetermineValueSeparator(LogLine, DelimiterChar) Then
                                     ErrorMessage("Invalid field delimiter.", "Evaluation aborted.")
+                                    FileClose(12)
                                     Exit Sub
                                 End If
                             End If
@@ -196,6 +197,8 @@ Partial Public Class Form1
                                             If NoOfLines = 0 Then
                                                 If Not DetermineValueSeparator(NextLineArray(i), DelimiterChar) Then
                                                     ErrorMessage("Invalid field delimiter.", "Evaluation aborted.")
+                                                    FileClose(11)
+                                                    TransferBox.Close()
                                                     Exit Sub
                                                 End If
                                                 HeaderArray = NextLineArray(i).Split(DelimiterChar)
@@ -396,9 +399,8 @@ Partial Public Class Form1
 
                                 DataPointIndex += 1
                                 ' Progress counts plotted points against PointsPerDiagram.
-                                ImportProgressBar.Value = DataPointIndex
+                                ShowImportProgress(DataPointIndex)
                                 LinesPerDataPoint = 0
-                                System.Windows.Forms.Application.DoEvents()
                             End If
 
                         End If
@@ -630,8 +632,8 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
-            ' EOF on file 12 tells a read past the end apart from other errors.
-            If EOF(12) Then
+            ' A read past the end of a file is told apart from other errors.
+            If TypeOf ex Is EndOfStreamException Then
                 MessageBox.Show("Unexpected end of Logfile.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Else
                 ProgramLogging(ex.ToString)

@@ -9,6 +9,17 @@ Partial Public Class Form1
 
 #Region "Read Data - RAW & Parameter"
     ''' <summary>
+    ''' Moves the import progress bar to Value and lets the window work, once per 1 % of the bar's
+    ''' maximum only: each change repaints the whole tab, which costs far more than a point.
+    ''' </summary>
+    Private Sub ShowImportProgress(ByVal Value As Integer)
+        If Value Mod Math.Max(1, Me.ImportProgressBar.Maximum \ 100) = 0 Then
+            Me.ImportProgressBar.Value = Value
+            Application.DoEvents()
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Reads a numbered series of raw files into one reduced trace pair and opens a chart. A path
     ''' with no underscore is passed to ImportData as a single file.
     ''' </summary>
@@ -184,14 +195,10 @@ Partial Public Class Form1
                                             VoltageFile.YArray(ArrayCount) = VoltageTemp
                                         End If
                                         ArrayCount = ArrayCount + 1
-                                        Me.ImportProgressBar.Value = ArrayCount
+                                        ShowImportProgress(ArrayCount)
                                         SingleCount = 0
                                         CurrentTemp = 0.0
                                         VoltageTemp = 0.0
-                                        ' Runs once per finished point, so the progress bar
-                                        ' repaints and the window stays responsive during long
-                                        ' imports.
-                                        Application.DoEvents()
                                     End If
                                 Loop Until fs.Position >= fs.Length - 7
                             Case CompressionMode.NegPeak
@@ -225,11 +232,10 @@ Partial Public Class Form1
                                             VoltageFile.YArray(ArrayCount) = VoltageTemp
                                         End If
                                         ArrayCount = ArrayCount + 1
-                                        Me.ImportProgressBar.Value = ArrayCount
+                                        ShowImportProgress(ArrayCount)
                                         SingleCount = 0
                                         CurrentTemp = 10000000000.0
                                         VoltageTemp = 10000000000.0
-                                        Application.DoEvents()
                                     End If
                                 Loop Until fs.Position >= fs.Length - 7
                             Case Else
@@ -259,11 +265,10 @@ Partial Public Class Form1
                                             VoltageFile.YArray(ArrayCount) = VoltageTemp
                                         End If
                                         ArrayCount = ArrayCount + 1
-                                        Me.ImportProgressBar.Value = ArrayCount
+                                        ShowImportProgress(ArrayCount)
                                         SingleCount = 0
                                         CurrentTemp = -10000000000.0
                                         VoltageTemp = -10000000000.0
-                                        Application.DoEvents()
                                     End If
                                 Loop Until fs.Position >= fs.Length - 7
                         End Select
@@ -437,11 +442,10 @@ Partial Public Class Form1
                                 VoltageFile.YArray(ArrayCount) = VoltageTemp
                             End If
                             ArrayCount = ArrayCount + 1
-                            Me.ImportProgressBar.Value = ArrayCount
+                            ShowImportProgress(ArrayCount)
                             SingleCount = 0
                             CurrentTemp = 0.0
                             VoltageTemp = 0.0
-                            Application.DoEvents()
                         End If
                     Loop Until fs.Position >= fs.Length - 7
                 Case CompressionMode.NegPeak
@@ -475,11 +479,10 @@ Partial Public Class Form1
                                 VoltageFile.YArray(ArrayCount) = VoltageTemp
                             End If
                             ArrayCount = ArrayCount + 1
-                            Me.ImportProgressBar.Value = ArrayCount
+                            ShowImportProgress(ArrayCount)
                             SingleCount = 0
                             CurrentTemp = 10000000000.0
                             VoltageTemp = 10000000000.0
-                            Application.DoEvents()
                         End If
                     Loop Until fs.Position >= fs.Length - 7
                 Case Else
@@ -516,11 +519,10 @@ Partial Public Class Form1
                                 VoltageFile.YArray(ArrayCount) = VoltageTemp
                             End If
                             ArrayCount = ArrayCount + 1
-                            Me.ImportProgressBar.Value = ArrayCount
+                            ShowImportProgress(ArrayCount)
                             SingleCount = 0
                             CurrentTemp = -10000000000.0
                             VoltageTemp = -10000000000.0
-                            Application.DoEvents()
                         End If
                     Loop Until fs.Position >= fs.Length - 7
             End Select

@@ -289,7 +289,7 @@ Partial Public Class Form1
                         LatestFLogFile = .FileName
                         ' FileSourceFolder holds the folder without its trailing separator, e.g.
                         ' "C:\Data\a.raw" gives "C:\Data".
-                        FileSourceFolder = .FileName.Substring(0, .FileName.LastIndexOf("\"c))
+                        FileSourceFolder = .FileName.Substring(0, .FileName.LastIndexOfAny({"\"c, "/"c}))
                         ' This tests only the end of the name, so anything ending in "raw" counts
                         ' as raw data.
                         If .FileName.ToLower.EndsWith("raw") Then

@@ -21,7 +21,7 @@ Partial Public Class MeasurementChart
             Dim PlotCount As Integer = WaveformGraph1.Plots.Count
             PrepareTrace(Interval, TraceName, Kind, Channel)
             ' PrepareTrace logs its own errors, so only a plot it really added gets the data. Evenly
-            ' spaced X is exact for raw files and live blocks and close for csv time stamps.
+            ' spaced X is exact for raw files and live blocks; csv time stamps keep their true span.
             If WaveformGraph1.Plots.Count > PlotCount And Count > 0 Then
                 WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1).PlotY(TraceData.YArray, TraceData.XArray(0), Interval)
             End If
@@ -74,10 +74,11 @@ Partial Public Class MeasurementChart
         Return TraceData.XArray.Length
     End Function
 
-    ' The step between the first two X values, or Fallback when there is no usable step.
+    ' The mean step over the curve's span from its first to its last X, or Fallback when there is no usable step.
     Private Function CurveInterval(ByVal TraceData As Diagram.Curve, ByVal Fallback As Double) As Double
-        If TraceData.XArray.Length >= 2 AndAlso TraceData.XArray(1) > TraceData.XArray(0) Then
-            Return TraceData.XArray(1) - TraceData.XArray(0)
+        Dim Last As Integer = TraceData.XArray.Length - 1
+        If Last >= 1 AndAlso TraceData.XArray(Last) > TraceData.XArray(0) Then
+            Return (TraceData.XArray(Last) - TraceData.XArray(0)) / Last
         End If
         Return Fallback
     End Function
