@@ -238,13 +238,13 @@ Public Class Diagram
                 ' Reads forward until a line's time reaches LeftXValue. That line stays in
                 ' LogFileHeader and is the first one handled by the next loop, because reading
                 ' happens at the end of each pass.
-                Do
+                Do Until CompressedValue >= LeftXValue
                     LogFileHeader = LineInput(12)
                     Dim LogFileCommaSplit() As String = LogFileHeader.Split(CChar(","))
                     Dim CurrentDate As Date = Convert.ToDateTime(LogFileCommaSplit(0))
                     Dim TimeSpan As System.TimeSpan = CurrentDate.Subtract(Startdate)
                     CompressedValue = TimeSpan.TotalSeconds
-                Loop Until CompressedValue >= LeftXValue
+                Loop
                 Do
                     If LogFileHeader <> "" Then
                         Dim LogFileCommaSplit() As String = LogFileHeader.Split(CChar(","))
@@ -292,9 +292,7 @@ Public Class Diagram
                                     If CurrMax(i) < PowerMin Then
                                         PowerMin = CurrMax(i)
                                     End If
-                                    ' The last slot, Instances - 1, is never written. It stays 0
-                                    ' and is removed by the trailing-zero trim further down.
-                                    If CurrArrays < Instances - 1 Then
+                                    If CurrArrays < Instances Then
                                         CurrTrace(i).XArray(CurrArrays) = CompressedValue
                                         CurrTrace(i).YArray(CurrArrays) = CurrSum(i)
                                         LogYTrace(i).XArray(CurrArrays) = CompressedValue
@@ -376,7 +374,7 @@ Public Class Diagram
                         If CurrMin(0) < RightXValueMin Then
                             RightXValueMin = CurrMin(0)
                         End If
-                        If CurrArrays < Instances - 1 Then
+                        If CurrArrays < Instances Then
                             ' Raw X values are computed from the bucket position, not read from
                             ' the file. For example, LeftXValue 60, Period 0.5, CompFactor 24 and
                             ' bucket 3 give 60 + 0.5 * 24 * 3 = 96. The csv path instead uses the
@@ -420,8 +418,8 @@ Public Class Diagram
                 If DataPresent(i) = True Then
                     'Stromkurve...
                     If _ShowCurrent = True Then
-                        ' Slots that were never filled keep X = 0, such as the last slot or the
-                        ' ones left when the data ends early. They are trimmed from the end before
+                        ' Slots that were never filled keep X = 0, such as the ones left when the
+                        ' data ends early. They are trimmed from the end before
                         ' the series is replaced.
                         Do While CurrTrace(i).XArray((CurrTrace(i).XArray.Length) - 1) = 0
                             ReDim Preserve CurrTrace(i).XArray(CurrTrace(i).XArray.Length - 2)
@@ -494,10 +492,10 @@ Public Class Diagram
     ''' <remarks>Kann im Parametertab gesetzt werden und ist nur für das letzte Diagramm wirksam.</remarks>
     Public Property Logo() As String
         Set(ByVal value As String)
-            Chart1.ChartAreas(1).BackImage = value
+            Chart1.ChartAreas(Chart1.ChartAreas.Count - 1).BackImage = value
         End Set
         Get
-            Return (Chart1.ChartAreas(1).BackImage)
+            Return (Chart1.ChartAreas(Chart1.ChartAreas.Count - 1).BackImage)
         End Get
     End Property
     ''' <summary>

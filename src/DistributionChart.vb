@@ -828,9 +828,8 @@ Public Class DistributionChart
         Graph.ReleaseHdc(hdcDest)
         gr.ReleaseHdc(hdcSrc)
 
-        ' Matching is case-sensitive against the upper-case names of the dialog filter; any other
-        ' extension writes no file.
-        Select Case Extension
+        ' Matching ignores case; any other extension writes no file.
+        Select Case UCase(Extension)
             Case "PNG"
                 bm.Save(ImageFileName, System.Drawing.Imaging.ImageFormat.Png)
             Case "BMP"

@@ -144,12 +144,12 @@ Partial Public Class MeasurementChart
                             ' in ValueName and is the first one the loop below handles, which is
                             ' why that loop reads the next line only at its end.
                             If Not (EOF(12)) Then
-                                Do
+                                Do While CurrentDateValue < LeftXValue And Not (EOF(12))
                                     ValueName = LineInput(12)
                                     TemperatureValues = ValueName.Split(_ValueSeparator)
                                     PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
                                     CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
-                                Loop While CurrentDateValue < LeftXValue And Not (EOF(12))
+                                Loop
                             End If
 
                             If Not (EOF(12)) Then
@@ -177,11 +177,12 @@ Partial Public Class MeasurementChart
                                             If CurrentValue < .IMin Then .IMin = CurrentValue
                                         End If
                                     End If
+                                    If EOF(12) Then Exit Do
                                     ValueName = LineInput(12)
                                     ' The first pass moves the bar to half of MaxProgress; the
                                     ' histogram pass takes it from half to full.
                                     ProgressWindow.ProgressValue = CInt(Counter / 2)
-                                Loop While (Counter < MeasurementCount) And Not (EOF(12))
+                                Loop While (Counter < MeasurementCount)
                                 FileClose(12)
                             End If
 
@@ -211,6 +212,7 @@ Partial Public Class MeasurementChart
                                 ' The Do loop stops on the header, so this reads the first data
                                 ' line, as the first pass did when it took the time origin.
                                 ValueName = LineInput(12) 'Skip the header line
+                                CurrentDateValue = 0
                             End If
                             For i = 0 To leftIndex - 1000
                                 If Not (EOF(12)) Then
@@ -219,12 +221,12 @@ Partial Public Class MeasurementChart
                             Next
 
                             If Not (EOF(12)) Then
-                                Do
+                                Do While CurrentDateValue < LeftXValue And Not (EOF(12))
                                     ValueName = LineInput(12)
                                     TemperatureValues = ValueName.Split(_ValueSeparator)
                                     PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
                                     CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
-                                Loop While CurrentDateValue < LeftXValue And Not (EOF(12))
+                                Loop
                             End If
 
                             Counter = 0
@@ -254,9 +256,10 @@ Partial Public Class MeasurementChart
                                             CurrentSum(CurrentClass) += CurrentValue
                                         End If
                                     End If
+                                    If EOF(12) Then Exit Do
                                     ValueName = LineInput(12)
                                     ProgressWindow.ProgressValue = CInt((MeasurementCount + Counter) / 2)
-                                Loop While (Counter < MeasurementCount) And Not (EOF(12))
+                                Loop While (Counter < MeasurementCount)
                                 FileClose(12)
                             End If
 

@@ -136,6 +136,7 @@ Partial Public Class MeasurementChart
                 Else
                     RescanButton.Enabled = _Rescannable
                     RescanToolStripMenuItem.Visible = _Rescannable
+                    RescanToolStripMenuItem.Enabled = _Rescannable
                 End If
             End If
         Catch ex As Exception
@@ -420,6 +421,7 @@ Partial Public Class MeasurementChart
 
     ' ChangeScale and Rescan turn automatic Y axes back on, so the check mark follows that flag.
     Private Sub ContextMenuStrip1_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStrip1.Opening
+        SplitAxesToolStripMenuItem.Visible = WaveformGraph1.YAxes(1).Visible
         SplitAxesToolStripMenuItem.Checked = Not _AutoYAxesEnabled
     End Sub
 

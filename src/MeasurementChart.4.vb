@@ -39,7 +39,7 @@ Partial Public Class MeasurementChart
         Dim PowerArray As Double() = {-10000000000.0, -10000000000.0, -10000000000.0, -10000000000.0}
 
         Dim LeftIndex As Integer 'zero-based location of LeftXValue in data
-        Dim RightIndex As Integer 'one-based location of RightXValue in data
+        Dim RightIndex As Integer 'zero-based location of RightXValue in data
         Dim InstantDataValue As String = "" 'Represents a raw unsplit line of data from CSV
         ' Each entry is the column where a channel's block starts in a CSV row. -1 means that slot
         ' is not read.
@@ -58,7 +58,7 @@ Partial Public Class MeasurementChart
                 ' CInt rounds to the nearest index. LeftXValue 2.5 with Period 0.001 gives 2500.
                 LeftIndex = CInt(LeftXValue / Period)
                 RightIndex = CInt(RightXValue / Period)
-                Dim BoundaryPoints As Integer = RightIndex - LeftIndex
+                Dim BoundaryPoints As Integer = RightIndex - LeftIndex + 1
 
                 If _Live Then
                     ' The block size keeps the plotted points at roughly 200000 or fewer.
@@ -266,11 +266,9 @@ Partial Public Class MeasurementChart
                                                     VoltageArray(i) = VoltageArray(i) / CompressionCount
                                                     PowerArray(i) = PowerArray(i) / CompressionCount
 
-                                                    ' Only slots 0 to PointCount - 2 are ever written,
-                                                    ' so the last slot keeps X = 0. The trim loop after
-                                                    ' the scan removes it, along with any slots left
-                                                    ' unfilled when the data ends early.
-                                                    If CurrentCount < PointCount - 1 Then
+                                                    ' Slots left unfilled when the data ends early keep
+                                                    ' X = 0, and the trim loop after the scan removes them.
+                                                    If CurrentCount < PointCount Then
                                                         ' X is the time of the block's last row.
                                                         CurrentTrace(i).XArray(CurrentCount) = InstantTime
                                                         ' Only the peak mode can leave an accumulator at
@@ -337,10 +335,11 @@ Partial Public Class MeasurementChart
                                         End If
                                     End If
 
+                                    If EOF(12) Then Exit Do
                                     'Get next line
                                     InstantDataValue = LineInput(12) 'Last line of right chart boundary
 
-                                Loop While CurrentCount < PointCount And Not EOF(12)
+                                Loop While CurrentCount < PointCount
 
 
                             End If
@@ -392,7 +391,7 @@ Partial Public Class MeasurementChart
                                             For i = 0 To 3
                                                 If ReadAhead(i) And chanArray(i) > -1 Then
 
-                                                    If CurrentCount < PointCount - 1 Then
+                                                    If CurrentCount < PointCount Then
                                                         CurrentTrace(i).XArray(CurrentCount) = InstantTime
                                                         If CurrentArray(i) > -10000000000.0 Then
                                                             If CurrentArray(i) > CurrentCurveMaximum Then
@@ -449,10 +448,11 @@ Partial Public Class MeasurementChart
                                         End If
                                     End If
 
+                                    If EOF(12) Then Exit Do
                                     'Get next line
                                     InstantDataValue = LineInput(12) 'Last line of right chart boundary
 
-                                Loop While CurrentCount < PointCount And Not EOF(12)
+                                Loop While CurrentCount < PointCount
                             End If
                         Case Else
                             ' All four slots start at the smallest value, so any reading below its
@@ -503,7 +503,7 @@ Partial Public Class MeasurementChart
                                         If CompressionIndex = CompressionCount Then
                                             For i = 0 To 3
                                                 If ReadAhead(i) And chanArray(i) > -1 Then
-                                                    If CurrentCount < PointCount - 1 Then
+                                                    If CurrentCount < PointCount Then
                                                         CurrentTrace(i).XArray(CurrentCount) = InstantTime
 
                                                         If CurrentArray(i) > -10000000000.0 Then
@@ -563,10 +563,11 @@ Partial Public Class MeasurementChart
                                         End If
                                     End If
 
+                                    If EOF(12) Then Exit Do
                                     'Get next line
                                     If Not EOF(12) Then InstantDataValue = LineInput(12) 'Last line of right chart boundary
 
-                                Loop While CurrentCount < PointCount And Not EOF(12)
+                                Loop While CurrentCount < PointCount
                             End If
                     End Select
                     FileClose(12)
@@ -643,7 +644,7 @@ Partial Public Class MeasurementChart
                                     'Add data to averages
                                     CurrentArray(0) = CurrentArray(0) / CompressionCount
                                     VoltageArray(0) = VoltageArray(0) / CompressionCount
-                                    If CurrentCount < PointCount - 1 Then
+                                    If CurrentCount < PointCount Then
                                         ' Raw samples carry no timestamps, so X is the start of
                                         ' the block computed from the sample count. LeftXValue
                                         ' 2.0, Period 0.001, block 2 and point 10 give 2.02.
@@ -726,7 +727,7 @@ Partial Public Class MeasurementChart
                                 End If
                                 If CompressionIndex = CompressionCount Then
                                     'Add data to averages
-                                    If CurrentCount < PointCount - 1 Then
+                                    If CurrentCount < PointCount Then
                                         CurrentTrace(0).XArray(CurrentCount) = LeftXValue + Period * CompressionCount * CurrentCount
                                         If CurrentArray(0) > -10000000000.0 Then
                                             If CurrentArray(0) > CurrentCurveMaximum Then
@@ -807,7 +808,7 @@ Partial Public Class MeasurementChart
                                 If CompressionIndex = CompressionCount Then
 
                                     'Add data to averages
-                                    If CurrentCount < PointCount - 1 Then
+                                    If CurrentCount < PointCount Then
                                         CurrentTrace(0).XArray(CurrentCount) = LeftXValue + Period * CompressionCount * CurrentCount
                                         If CurrentArray(0) > -10000000000.0 Then
                                             If CurrentArray(0) > CurrentCurveMaximum Then
@@ -872,8 +873,7 @@ Partial Public Class MeasurementChart
                     If ReadAhead(i) Then
                         If _ShowCurrent Then
                             ' Trailing slots whose X is still 0 are dropped. These are points
-                            ' never written because the data ran out, plus the final slot the scan
-                            ' never fills.
+                            ' never written because the data ran out.
                             Do Until CurrentTrace(i).XArray(CurrentTrace(i).XArray.Length - 1) <> 0
                                 ReDim Preserve CurrentTrace(i).XArray(0 To CurrentTrace(i).XArray.Length - 2)
                                 ReDim Preserve CurrentTrace(i).YArray(0 To CurrentTrace(i).YArray.Length - 2)

@@ -125,11 +125,11 @@ Partial Public Class MeasurementChart
                             ' Stops on the first line whose time since dt0 is at least LeftXValue.
                             ' That line stays in LineBuffer and is the first one the next loop
                             ' evaluates.
-                            Do
+                            Do While tim.TotalSeconds < LeftXValue And Not EOF(12)
                                 LineBuffer = LineInput(12)
                                 LineParts = LineBuffer.Split(_ValueSeparator)
                                 tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
-                            Loop While tim.TotalSeconds < LeftXValue And Not EOF(12)
+                            Loop
                         Else
                             'if the file is empty length in time calculating is false
                         End If
@@ -178,10 +178,11 @@ Partial Public Class MeasurementChart
                                         .Energy = .Energy + PowerHelper * Period
                                     End If
                                 End If
+                                If EOF(12) Then Exit Do
                                 LineBuffer = LineInput(12)
 
                                 ProgressWindow.ProgressValue = IndexCounter
-                            Loop While IndexCounter < StartSkipCounter And Not EOF(12)
+                            Loop While IndexCounter < StartSkipCounter
 
                             'finishing calculation of average values
                             .IAvg = .IAvg / CurrentCounter
@@ -432,12 +433,12 @@ Partial Public Class MeasurementChart
                     'reading input until the measured value is in the seleted interval
                     If EOF(12) = False Then
 
-                        Do
+                        Do While tim.TotalSeconds < LeftXValue And Not EOF(12)
                             LineBuffer = LineInput(12)
                             LineParts = LineBuffer.Split(_ValueSeparator)
                             tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
 
-                        Loop While tim.TotalSeconds < LeftXValue And Not EOF(12)
+                        Loop
                     Else
                         'if the file is empty length in time calculating is false
                     End If
@@ -474,11 +475,12 @@ Partial Public Class MeasurementChart
                                 End If
                             End If
 
+                            If EOF(12) Then Exit Do
                             LineBuffer = LineInput(12)
 
                             ProgressWindow.ProgressValue = ValueCounter
 
-                        Loop While ValueCounter < n And Not EOF(12)
+                        Loop While ValueCounter < n
 
                         ' Must be closed here because the second pass opens file number 12 again.
                         FileClose(12)
@@ -578,6 +580,7 @@ Partial Public Class MeasurementChart
                 ' first pass's limits, so a value outside them gives an index outside the bin
                 ' range.
                 ValueCounter = 0
+                tim = TimeSpan.Zero
 
                 ''Calculating Current (Dir. 2), Voltage (Dir. 1) and Power Histograms
                 If FileType.ToLower = "csv" Then        'CSV File Format
@@ -627,12 +630,12 @@ Partial Public Class MeasurementChart
                     'reading input until the measured value is in the seleted interval
                     If EOF(12) = False Then
 
-                        Do
+                        Do While tim.TotalSeconds < LeftXValue And Not EOF(12)
                             LineBuffer = LineInput(12)
                             LineParts = LineBuffer.Split(_ValueSeparator)
                             tim = Convert.ToDateTime(LineParts(0)).Subtract(dt0)
 
-                        Loop While tim.TotalSeconds < LeftXValue And Not EOF(12)
+                        Loop
                     Else
                         'if the file is empty length in time calculating is false
                     End If
@@ -676,11 +679,12 @@ Partial Public Class MeasurementChart
                                     PowerHist.Increment(Index)
                                 End If
                             End If
+                            If EOF(12) Then Exit Do
                             LineBuffer = LineInput(12)
 
                             ProgressWindow.ProgressValue = n + ValueCounter
 
-                        Loop While ValueCounter < n And Not EOF(12)
+                        Loop While ValueCounter < n
 
                         FileClose(12)
 

@@ -168,14 +168,14 @@ Partial Public Class MeasurementChart
 
                     'skips the lines so long until the border will be achieved
                     If Not EOF(12) Then
-                        Do
+                        Do While TimeSpan < LeftXValue And Not EOF(12)
                             Dummy = LineInput(12)
                             'fetches the line and splits the splits from it
                             Dim strn As String() = Dummy.Split(_ValueSeparator)
                             Dim ThisTime As Date = Convert.ToDateTime(strn(0))
                             Dim Difference As TimeSpan = ThisTime.Subtract(StartTime)
                             TimeSpan = Difference.TotalSeconds
-                        Loop While TimeSpan < LeftXValue And Not EOF(12)
+                        Loop
                         ' First_Z is the time of the first line at or after LeftXValue. That line
                         ' is still in Dummy, so its own Delta_Z is 0 and it adds no time.
                         First_Z = TimeSpan
@@ -233,13 +233,14 @@ Partial Public Class MeasurementChart
                                 End If
                             End If
 
+                            If EOF(12) Then Exit Do
                             'Update of the progress bar
                             Dummy = LineInput(12)
                             ' The bar starts at about half and reaches MaxProgress when Index2
                             ' equals LineLength, e.g. LineLength 300 gives 150 on the first line.
                             ProgressWindow.ProgressValue = CInt((LineLength + Index2) / 2)
 
-                        Loop While Index2 < LineLength And Not EOF(12)
+                        Loop While Index2 < LineLength
                         FileClose(12)
                     End If
                 Else

@@ -19,16 +19,17 @@ Public Class ChartTests
     End Function
 
     ''' <summary>
-    ''' Writes a DC log of 200 rows, 0.1 s apart: Ch1 5 V with 0.1 A for 10 s, then 0.5 A; Ch2 12 V, 0.2 A.
+    ''' Writes a DC log, 0.1 s apart: Ch1 {U, I} = Ch1(row), by default 200 rows of 5 V with 0.1 A for 10 s,
+    ''' then 0.5 A; Ch2 12 V, 0.2 A.
     ''' </summary>
-    Private Shared Function WriteCsv() As String
+    Private Shared Function WriteCsv(Optional ByVal Rows As Integer = 200, Optional ByVal Ch1 As Func(Of Integer, Double()) = Nothing) As String
         Dim FileName = Path.Combine(App.AppData, "log.csv")
         Dim Lines As New List(Of String) From {"#Device" & vbTab & "TORNETRA202", "#Logging Interval[s]" & vbTab & "0.1",
             String.Join(vbTab, {"Timestamp", "U1[V]", "I1[A]", "P1[W]", "U2[V]", "I2[A]", "P2[W]"})}
-        For N = 0 To 199
-            Dim I1 = If(N < 100, 0.1, 0.5)
+        For N = 0 To Rows - 1
+            Dim UI1 = If(Ch1 Is Nothing, {5, If(N < 100, 0.1, 0.5)}, Ch1(N))
             Lines.Add(String.Join(vbTab, {New Date(2024, 1, 1, 10, 0, 0).AddSeconds(N * 0.1).ToString("HH:mm:ss.f"),
-                                          "5.000000E+00", I1.ToString("0.000000E+00"), (5 * I1).ToString("0.000000E+00"), "1.200000E+01", "2.000000E-01", "2.400000E+00"}))
+                                          UI1(0).ToString("0.000000E+00"), UI1(1).ToString("0.000000E+00"), (UI1(0) * UI1(1)).ToString("0.000000E+00"), "1.200000E+01", "2.000000E-01", "2.400000E+00"}))
         Next
         File.WriteAllLines(FileName, Lines)
         Return FileName
@@ -50,8 +51,8 @@ Public Class ChartTests
         Return Show(Main, FileName, 1)(0)
     End Function
 
-    ''' <summary>Opens the DC log with "Show Chart" in Standard mode for Ch1 and Ch2: current and voltage charts, or one power chart.</summary>
-    Private Shared Function OpenCsv(ByVal Power As Boolean) As List(Of NorteVan.MeasurementChart)
+    ''' <summary>Opens a DC log (by default WriteCsv's) with "Show Chart" in Standard mode for Ch1 and Ch2: current and voltage charts, or one power chart.</summary>
+    Private Shared Function OpenCsv(ByVal Power As Boolean, Optional ByVal FileName As String = Nothing, Optional ByVal AutoRescan As Boolean = True) As List(Of NorteVan.MeasurementChart)
         Dim Main = App.Start()
         UI.Run(Sub()
                    Main.TabControl1.SelectedTab = Main.LoggingTabPage
@@ -61,9 +62,20 @@ Public Class ChartTests
                    Main.PowerDataCheckBox.Checked = Power
                    Main.Ch1DataCheckBox.Checked = True
                    Main.Ch2DataCheckBox.Checked = True
+                   Main.AutoRescanCheckBox.Checked = AutoRescan
                    Main.LogFileComboBox.Text = "Browse ..."
                End Sub)
-        Return Show(Main, WriteCsv(), If(Power, 1, 2))
+        Return Show(Main, If(FileName, WriteCsv()), If(Power, 1, 2))
+    End Function
+
+    ''' <summary>
+    ''' Opens the Ch1 chart (current and voltage, no automatic rescan) of a DC log of 400 rows over 39.9 s:
+    ''' a 4 s square wave of 1.0 A at 4.8 V and 0.2 A at 5 V, high first, so 24 As and 116 Ws in all.
+    ''' </summary>
+    Private Shared Function OpenSquareWave() As NorteVan.MeasurementChart
+        App.NewAppData()
+        Dim Log = WriteCsv(400, Function(N) If((N \ 20) Mod 2 = 0, {4.8, 1.0}, {5.0, 0.2}))
+        Return OpenCsv(False, Log, AutoRescan:=False).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
     End Function
 
     ''' <summary>Clicks "Show Chart" and answers the file dialog with the path in the program's backslash form.</summary>
@@ -171,7 +183,7 @@ Public Class ChartTests
                        ' Rescan on Zoom reloaded five view widths on each side, clipped to the data.
                        Dim X = C.WaveformGraph1.Plots(0).GetXData
                        Assert.Equal(0, X(0), 6)
-                       Assert.Equal(1.38, X(X.Length - 1), 6)
+                       Assert.Equal(1.4, X(X.Length - 1), 6)
                    End Sub)
             WhenShown(Of NorteVan.ChangeScale)(Sub(F)
                                                    F.IMaxNumericUpDown.Value = 2D
@@ -196,7 +208,7 @@ Public Class ChartTests
             ' A rescan loads the view and five view widths on each side: 0 to 0.4 s here.
             UI.Run(Sub() C.WaveformGraph1.ZoomToSelection(0.1, 0.15))
             UI.Run(Sub() C.RescanButton.PerformClick())
-            Assert.Equal(0.38, UI.Run(Function() C.WaveformGraph1.Plots(0).GetXData.Last), 6)
+            Assert.Equal(0.4, UI.Run(Function() C.WaveformGraph1.Plots(0).GetXData.Last), 6)
             UI.Run(Sub() C.RightEndButton.PerformClick())
             AssertView(C, 1.93, 1.98)
             Assert.True(UI.Run(Function() C.RescanButton.Enabled))
@@ -204,7 +216,7 @@ Public Class ChartTests
             UI.Run(Sub()
                        Dim X = C.WaveformGraph1.Plots(1).GetXData
                        Assert.Equal(1.68, X(0), 6)
-                       Assert.Equal(1.96, X.Last, 6)
+                       Assert.Equal(1.98, X.Last, 6)
                        Assert.False(C.RescanButton.Enabled)
                        ' Sample 195 lies in a 0.5 A pulse.
                        Cursor(C, 0).XPosition = 1.95
@@ -279,10 +291,12 @@ Public Class ChartTests
 
     <Fact>
     Public Sub CsvChartsEvaluateTheWholeInterval()
-        App.NewAppData()
-        Dim C = OpenCsv(Power:=False).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
+        Dim C = OpenSquareWave()
         Try
             UI.Run(Sub()
+                       Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
+                       Modes.Rows.Add("Low", "0", "0.5")
+                       Modes.Rows.Add("High", "0.5", "2")
                        C.ShowXButton.PerformClick()
                        C.ShowOButton.PerformClick()
                        C.XToLeftButton.PerformClick()
@@ -290,17 +304,45 @@ Public Class ChartTests
                        C.CalcButton.PerformClick()
                        C.EntireWaveformToolStripMenuItem2.PerformClick()
                        C.EntireWaveformToolStripMenuItem.PerformClick()
+                       C.EntireWaveformToolStripMenuItem3.PerformClick()
                    End Sub)
-            ' 10 s of 0.1 A, then 0.5 A: the whole 19.9 s carry about 6 As, and the current's
-            ' distribution has half of its samples at each level.
+            ' Every row counts, the first and the last too: 24 As, 116 Ws, 400 currents (half of
+            ' them at each level) and 39.9 s of modes.
             Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)
-            Assert.InRange(Val(UI.Run(Function() V.ChargeTextBox.Text)), 5.9, 6.0)
-            Assert.Equal("500.00 mA", UI.Run(Function() V.MaximumCurrentTextBox.Text))
+            Assert.Equal({"24.000 As", "116.00 Ws", "1.0000 A"}, Texts(V.ChargeTextBox, V.EnergyTextBox, V.MaximumCurrentTextBox))
             Dim P = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.PulseBox).Single)
-            Assert.Equal({"500.00 mA", "100.00 mA"}, Texts(P.HighCurrentTextBox, P.LowCurrentTextBox))
-            Dim Pdf = UI.Run(Function() HistogramTests.Ys(Application.OpenForms.OfType(Of NorteVan.StatisticsChart).Single(Function(S) S.XTitle.StartsWith("Current")).Chart1.Series(0)))
-            Assert.InRange(Pdf(0), 45, 55)
-            Assert.InRange(Pdf(Pdf.Length - 1), 45, 55)
+            Assert.Equal({"1.0000 A", "200.00 mA"}, Texts(P.HighCurrentTextBox, P.LowCurrentTextBox))
+            Dim Amps = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.StatisticsChart).Single(Function(S) S.XTitle.StartsWith("Current")))
+            Dim Pdf = UI.Run(Function() HistogramTests.Ys(Amps.Chart1.Series(0)))
+            Assert.Equal({50.0, 50.0}, {Pdf(0), Pdf(Pdf.Length - 1)})
+            Dim Bins = HistogramTests.SaveData(Amps.SaveHistogramDataAsToolStripMenuItem, Path.Combine(App.AppData, "i.csv")).Skip(3)
+            Assert.Equal(400, Bins.Sum(Function(B) CInt(B.Split(","c)(2))))
+            Dim Times = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ModeBox).Single.ModeResults.Rows.Cast(Of DataRow).Select(Function(R) CDbl(R("Time"))).ToList)
+            Assert.Equal(39.9, Times.Sum, 6)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CsvChartsRescanToTheLastRowAndKeepTheirMenuItemsUsable()
+        Dim C = OpenSquareWave()
+        Try
+            UI.Run(Sub()
+                       ' The chart of current and voltage has a second Y axis, so its menu offers Split Axes.
+                       C.ContextMenuStrip1.Show(C.WaveformGraph1, New Drawing.Point(5, 5))
+                       Assert.True(C.SplitAxesToolStripMenuItem.Available)
+                       C.ContextMenuStrip1.Close()
+                       ' Rescannable, as a DC log's chart is once its run has ended: a rescan of 30 ... 35 s
+                       ' loads five view widths on each side, up to the last row.
+                       C.Rescannable = True
+                       C.WaveformGraph1.ZoomToSelection(30, 35)
+                       C.RescanToolStripMenuItem.PerformClick()
+                       Dim X = C.WaveformGraph1.Plots(0).GetXData
+                       Assert.Equal({5, 39.9}, {Math.Round(X.First, 6), Math.Round(X.Last, 6)})
+                       C.WaveformGraph1.ZoomToSelection(31, 33)
+                       Assert.True(C.RescanToolStripMenuItem.Available And C.RescanToolStripMenuItem.Enabled)
+                   End Sub)
         Finally
             App.Close()
         End Try

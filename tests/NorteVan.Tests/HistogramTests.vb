@@ -109,7 +109,7 @@ Public Class HistogramTests
     End Sub
 
     ''' <summary>Saves a histogram window's data through its own menu item and returns the lines.</summary>
-    Private Shared Function SaveData(ByVal Item As ToolStripItem, ByVal FileName As String) As String()
+    Friend Shared Function SaveData(ByVal Item As ToolStripItem, ByVal FileName As String) As String()
         UI.FileAnswers.Enqueue(FileName)
         UI.Run(Sub() Item.PerformClick())
         Return File.ReadAllLines(FileName)
@@ -179,9 +179,9 @@ Public Class HistogramTests
             Dim Menu = UI.Run(Function() Cdf.Chart1.ContextMenuStrip.Items.Cast(Of ToolStripItem).ToList)
             UI.Run(Sub() Cdf.BringToFront())
             UI.Wait(200)
-            UI.FileAnswers.Enqueue(Path.Combine(Folder, "cdf.PNG"))
+            UI.FileAnswers.Enqueue(Path.Combine(Folder, "cdf.png"))
             UI.Run(Sub() Menu.Single(Function(M) M.Text.StartsWith("Save Screenshot")).PerformClick())
-            Assert.True(File.Exists(Path.Combine(Folder, "cdf.PNG")))
+            Assert.True(File.Exists(Path.Combine(Folder, "cdf.png")))
             Dim Data = SaveData(Menu.Single(Function(M) M.Text.StartsWith("Save Histogram Data")), Path.Combine(Folder, "cdf.txt"))
             Assert.Equal({"1GP122 Histogram Data", "Current", "From" & vbTab & "to" & vbTab & "Occurence"}, Data.Take(3))
             Assert.Equal(1003, Data.Length)
@@ -321,22 +321,24 @@ Public Class HistogramTests
                        D.UpdateTrace(New NorteVan.Diagram.Curve With {.XArray = {0, 0.01}, .YArray = {0, 0.1}}, "Current")
                        Assert.Equal({0, 0.1}, Ys(D.Chart1.Series(0)))
                        D.SaveScreenshot(Path.Combine(Folder, "api.png"), Imaging.ImageFormat.Png)
+                       D.Logo = "logo.png"
+                       Assert.Equal("logo.png", D.Logo)
                        ' A zoom offers Rescan, which reads the shown 4 ... 12 ms from the file.
                        D.Chart1.ZoomToSelection(0.004, 0.012)
                        Assert.True(D.ZoomOutToolStripMenuItem.Enabled And D.UnzoomToolStripMenuItem.Enabled And D.RescanToolStripMenuItem.Enabled)
                        D.RescanToolStripMenuItem.PerformClick()
-                       Assert.Equal(Enumerable.Range(4, 7).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.Equal(Enumerable.Range(4, 8).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
                        Assert.False(D.RescanToolStripMenuItem.Enabled)
                        ' Zoom Out returns to the full range and reads it again, the zoomed level
                        ' having been rescanned; Unzoom undoes a new zoom without reading.
                        D.ZoomOutToolStripMenuItem.PerformClick()
                        Assert.Equal(0, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMinimum)
-                       Assert.Equal(Enumerable.Range(0, 18).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.Equal(Enumerable.Range(0, 19).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
                        Assert.False(D.ZoomOutToolStripMenuItem.Enabled Or D.UnzoomToolStripMenuItem.Enabled)
                        D.Chart1.ZoomToSelection(0.002, 0.006)
                        D.UnzoomToolStripMenuItem.PerformClick()
                        Assert.Equal(0.019, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMaximum, 9)
-                       Assert.Equal(18, D.Chart1.Series(0).Points.Count)
+                       Assert.Equal(19, D.Chart1.Series(0).Points.Count)
                    End Sub)
             UI.FileAnswers.Enqueue(Path.Combine(Folder, "menu.bmp"))
             UI.Run(Sub() D.SaveScreenshotToolStripMenuItem.PerformClick())
