@@ -841,7 +841,7 @@ Partial Public Class Form1
                         SCPIWriteNC(NGx, "STATus:OPERation:INST:ISUM" & ch.ToString & ":NTRansition 0")
 
                         ' set Trigger
-                        If TriggeredFLogCheckBox.Enabled Then
+                        If NGx.HasOptionInstalled("K103") Then
                             ' A trigger failure is logged and skipped, so the remaining channels
                             ' are still configured.
                             Try

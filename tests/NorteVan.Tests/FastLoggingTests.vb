@@ -204,6 +204,7 @@ Public Class FastLoggingTests
                 Dim Clock = Stopwatch.StartNew
                 Acquire(Main)
                 Assert.True(Clock.ElapsedMilliseconds > 2000, "no wait for the trigger")
+                Assert.Equal("1", Device.Query("TRIG?"))
                 Assert.Equal("0", Device.Query("INST 1", "FLOG:TRIG?"))
                 Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 Assert.InRange(Samples, 500, 1300)
