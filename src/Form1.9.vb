@@ -377,6 +377,7 @@ Partial Public Class Form1
         Dim SrcFNm As String
         Dim MetaFileName As String
         Dim InfDataFileName As String
+        Dim InfFileName As String
         Dim RecString As String = ""
         Dim StartString As String = ""
         Dim SampleRateString As String = ""
@@ -415,10 +416,13 @@ Partial Public Class Form1
             If File.Exists(SavePathName) Then File.Delete(SavePathName)
 
             '' Read info file to read sample rate and start
-            If File.Exists(InfDataFileName.Remove(InfDataFileName.Length - 3) & ".inf") Then
+            ' A file saved at stop ("run-Ch1.raw") has its own .inf beside it ("run-Ch1.inf").
+            InfFileName = InfDataFileName.Remove(InfDataFileName.Length - 3) & ".inf"
+            If Not File.Exists(InfFileName) Then InfFileName = OpenPathName.Remove(OpenPathName.LastIndexOf("."c)) & ".inf"
+            If File.Exists(InfFileName) Then
                 ' Expected .inf layout: "RS_FLOG", sample rate, start, and an optional record
                 ' count. Any other first line leaves the combo-box sample period in place.
-                FileOpen(33, InfDataFileName.Remove(InfDataFileName.Length - 3) & ".inf", OpenMode.Input)
+                FileOpen(33, InfFileName, OpenMode.Input)
                 StringBuffer = LineInput(33)
                 If StringBuffer.StartsWith("RS_FLOG") Then
                     SampleRateString = LineInput(33)

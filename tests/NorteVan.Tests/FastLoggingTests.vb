@@ -41,6 +41,17 @@ Public Class FastLoggingTests
         Return Directory.GetDirectories(App.WorkingFolder, "Log*").Single
     End Function
 
+    ''' <summary>"Export ..." of a raw file (the parts of its run or the one file, as Choice says) to a target; returns the target's lines.</summary>
+    Private Shared Function Export(ByVal Main As NorteVan.Form1, ByVal Source As String, ByVal Target As String, ByVal Choice As RadioButton) As String()
+        UI.FileAnswers.Enqueue(Source)
+        UI.FileAnswers.Enqueue(Target)
+        UI.Run(Sub()
+                   Choice.Checked = True
+                   Main.LoggingSaveButton.PerformClick()
+               End Sub)
+        Return File.ReadAllLines(Target)
+    End Function
+
     Private Shared Function OpenForms(Of T As Form)() As List(Of T)
         Return UI.Run(Function() Application.OpenForms.OfType(Of T).ToList)
     End Function
@@ -131,6 +142,10 @@ Public Class FastLoggingTests
                     Assert.InRange(Data.Length \ 8, 1000, 1700)
                     Assert.Equal(0.4F + 0.1F * Channel, BitConverter.ToSingle(Data, Data.Length - 4))
                 Next
+                ' Exported to CSV, a saved file keeps the rate and start of its own .inf.
+                Dim Lines = Export(Main, Path.Combine(App.WorkingFolder, "result-Ch1.raw"), Path.Combine(App.WorkingFolder, "result.csv"), Main.SingleFileRadioButton)
+                Assert.Equal("#Logging Sample Rate,1000", Lines(0))
+                Assert.NotEqual("#Logging Start,", Lines(1))
             Finally
                 App.Close()
             End Try
@@ -145,14 +160,7 @@ Public Class FastLoggingTests
                 Acquire(Main)
                 Dim Folder = RunFolder()
                 Dim Samples = Directory.GetFiles(Folder, "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
-                Dim Target = Path.Combine(App.WorkingFolder, "export.csv")
-                UI.FileAnswers.Enqueue(Directory.GetFiles(Folder, "*.raw").Max)
-                UI.FileAnswers.Enqueue(Target)
-                UI.Run(Sub()
-                           Main.AllFilesRadioButton.Checked = True
-                           Main.LoggingSaveButton.PerformClick()
-                       End Sub)
-                Dim Lines = File.ReadAllLines(Target)
+                Dim Lines = Export(Main, Directory.GetFiles(Folder, "*.raw").Max, Path.Combine(App.WorkingFolder, "export.csv"), Main.AllFilesRadioButton)
                 Assert.Equal("#Logging Sample Rate,1000", Lines(0))
                 Assert.NotEqual("#Logging Start,", Lines(1))
                 Assert.Equal("Timestamp,U[V],I[A]", Lines(2))
