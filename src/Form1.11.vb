@@ -351,6 +351,7 @@ Partial Public Class Form1
         Dim VoltageTemp As Double = -10000000000.0
         Dim Period As Double
         Dim CoreName As String
+        Dim MetaFileName As String
         Dim LineR As String
         Dim metaLines() As String
 
@@ -362,8 +363,11 @@ Partial Public Class Form1
         Dim bi As BinaryReader
         Try
             CoreName = PathName.Remove(PathName.LastIndexOf("."c))
-            If File.Exists(CoreName + ".meta") Then
-                FileOpen(33, CoreName + ".meta", OpenMode.Input)
+            ' A part "run_1_3.raw" of a run has the run's "run_1.meta".
+            MetaFileName = CoreName + ".meta"
+            If Not File.Exists(MetaFileName) AndAlso CoreName.Contains("_") Then MetaFileName = CoreName.Remove(CoreName.LastIndexOf("_"c)) + ".meta"
+            If File.Exists(MetaFileName) Then
+                FileOpen(33, MetaFileName, OpenMode.Input)
                 Do
                     LineR = LineInput(33)
                 Loop Until EOF(33) OrElse LineR.ToLower.StartsWith("samplerate")

@@ -173,7 +173,7 @@ Public Class FastLoggingTests
     End Sub
 
     <Fact>
-    Public Sub ChartOfAllPartsTakesTheRateOfTheRun()
+    Public Sub ChartOfAllPartsOrOnePartTakesTheRateOfTheRun()
         Using Device As New Instrument()
             Dim Main = Open(Device, 1)
             Try
@@ -197,6 +197,14 @@ Public Class FastLoggingTests
                            Assert.Equal(0.5, Chart.YAxisMax, 5)
                            Assert.Equal(5.0, Chart.Y2AxisMin, 5)
                        End Sub)
+                ' A single part takes the rate from the run's .meta.
+                UI.FileAnswers.Enqueue(Core & "1.raw")
+                UI.Run(Sub()
+                           Main.SingleFileRadioButton.Checked = True
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Dim Part = OpenForms(Of NorteVan.MeasurementChart).Single(Function(C) C IsNot Chart)
+                Assert.Equal(0.001, UI.Run(Function() Part.Period), 9)
             Finally
                 App.Close()
             End Try
