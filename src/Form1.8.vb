@@ -119,7 +119,6 @@ Partial Public Class Form1
                                     .FileType = "raw"
                                     .AutoRescan = AutoRescanCheckBox.Checked
                                     .CoreFileName = FLogFileName & "_" & i.ToString & "_"
-                                    .Show()
                                 End With
                                 If ActiveChannels(0) And ActiveChannels(1) Then
                                     LiveChartContainer.AddElement(RollingChart(i - 1))
@@ -127,6 +126,7 @@ Partial Public Class Form1
                                     ' position is relative to the container.
                                     RollingChart(i - 1).IsContained = True
                                 End If
+                                RollingChart(i - 1).Show()
 
                                 VoltageCarryOver(i - 1) = New List(Of Double)
                                 CurrentCarryOver(i - 1) = New List(Of Double)

@@ -328,6 +328,8 @@ Public Class FastLoggingTests
                 UI.Run(Sub()
                            Dim Charts = Container.Controls.OfType(Of NorteVan.MeasurementChart).OrderBy(Function(C) C.Dock).ToList
                            Assert.Equal("Bottom Fill", String.Join(" ", Charts.Select(Function(C) C.Dock)))
+                           Assert.All(Charts, Sub(C) Assert.True(C.Visible))
+                           Assert.Equal(Container.ClientRectangle, Drawing.Rectangle.Union(Charts(0).Bounds, Charts(1).Bounds))
                            For Each Chart In Charts
                                Dim Channel = If(Chart.Dock = DockStyle.Fill, 1, 2)
                                Dim Current = Values(Chart.WaveformGraph1.Plots(0))
