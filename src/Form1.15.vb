@@ -451,7 +451,7 @@ Partial Public Class Form1
         FLogSetButton.BackColor = Color.Yellow
     End Sub
 
-    Private Sub Current10ARangeRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Current10ARangeRadioButton.CheckedChanged
+    Private Sub Current10ARangeRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Current10ARangeRadioButton.CheckedChanged, Current3ARangeRadioButton.CheckedChanged, Current2ARangeRadioButton.CheckedChanged
         LoggingStartButton.Enabled = False
         FLogSetButton.BackColor = Color.Yellow
     End Sub
@@ -466,7 +466,7 @@ Partial Public Class Form1
         FLogSetButton.BackColor = Color.Yellow
     End Sub
 
-    Private Sub Current10mARangeRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Current10mARangeRadioButton.CheckedChanged
+    Private Sub Current10mARangeRadioButton_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Current10mARangeRadioButton.CheckedChanged, Current1mARangeRadioButton.CheckedChanged, Current10uARangeRadioButton.CheckedChanged
         LoggingStartButton.Enabled = False
         FLogSetButton.BackColor = Color.Yellow
     End Sub

@@ -84,6 +84,16 @@ Public Class FastLoggingTests
                 Assert.False(UI.Run(Function() Main.LiveChartCheckBox.Checked Or Main.LiveChartCheckBox.Enabled))
                 Assert.Equal("S050K", Device.Query("INST 2", "FLOG:SRAT?"))
                 Assert.Equal("1", Device.Query("SENS:CURR:RANG:AUTO?"))
+
+                ' A range change after Set asks for Set again, also between radios that had no handler (3 A to 1 mA, 2 A to 0.01 mA).
+                For Each Radios In {({Main.Current3ARangeRadioButton, Main.Current1mARangeRadioButton}), ({Main.Current2ARangeRadioButton, Main.Current10uARangeRadioButton})}
+                    UI.Run(Sub()
+                               Radios(0).Checked = True
+                               Main.FLogSetButton.PerformClick()
+                               Radios(1).Checked = True
+                           End Sub)
+                    Assert.False(UI.Run(Function() Main.LoggingStartButton.Enabled))
+                Next
             Finally
                 App.Close()
             End Try
