@@ -217,7 +217,7 @@ Partial Public Class Form1
             Get
                 ' Mean of squares minus square of mean removes the DC part: samples of 1 V and 3 V
                 ' give sqrt(5 - 4) = 1 V.
-                Return Math.Sqrt(_USquareSum / _ValueCount - (_USum * _USum) / (ValueCount * ValueCount))
+                Return Math.Sqrt(Math.Max(0, _USquareSum / _ValueCount - (_USum * _USum) / (ValueCount * ValueCount)))
             End Get
         End Property
 
@@ -247,7 +247,7 @@ Partial Public Class Form1
 
         ReadOnly Property IAcRms() As Double
             Get
-                Return Math.Sqrt(_ISquareSum / _ValueCount - (_ISum * _ISum) / (ValueCount * ValueCount))
+                Return Math.Sqrt(Math.Max(0, _ISquareSum / _ValueCount - (_ISum * _ISum) / (ValueCount * ValueCount)))
             End Get
         End Property
 

@@ -358,13 +358,19 @@ Public Class FastLoggingTests
         Using Device As New Instrument()
             Dim Main = Open(Device, 1)
             Try
+                ' Channel 2's steady 0.6 A (not exact in binary) rounds its AC-RMS below zero.
+                UI.Run(Sub()
+                           Main.LoggingCh1CheckBox.Checked = False
+                           Main.LoggingCh2CheckBox.Checked = True
+                       End Sub)
                 LiveRun(Main, Main.NegPeakRadioButton, True)
                 Dim Box = OpenForms(Of NorteVan.ValueBox).Single
                 UI.Run(Sub()
-                           Assert.Equal("500.00 mA", Box.MaximumCurrentTextBox.Text)
-                           Assert.Equal("500.00 mA", Box.MinimumCurrentTextBox.Text)
-                           Assert.Equal("5.0000 V", Box.AverageVoltageTextBox.Text)
-                           Assert.Equal("2.5000 W", Box.MaximumPowerTextBox.Text)
+                           Assert.Equal("600.00 mA", Box.MaximumCurrentTextBox.Text)
+                           Assert.Equal("600.00 mA", Box.MinimumCurrentTextBox.Text)
+                           Assert.Equal("6.0000 V", Box.AverageVoltageTextBox.Text)
+                           Assert.Equal("3.6000 W", Box.MaximumPowerTextBox.Text)
+                           Assert.Equal("0.0000 A", Box.AcRMSCurrentTextBox.Text)
                        End Sub)
             Finally
                 App.Close()
