@@ -41,6 +41,17 @@ Public Class FastLoggingTests
         Return Directory.GetDirectories(App.WorkingFolder, "Log*").Single
     End Function
 
+    ''' <summary>"Export ..." of a raw file (the parts of its run or the one file, as Choice says) to a target; returns the target's lines.</summary>
+    Private Shared Function Export(ByVal Main As NorteVan.Form1, ByVal Source As String, ByVal Target As String, ByVal Choice As RadioButton) As String()
+        UI.FileAnswers.Enqueue(Source)
+        UI.FileAnswers.Enqueue(Target)
+        UI.Run(Sub()
+                   Choice.Checked = True
+                   Main.LoggingSaveButton.PerformClick()
+               End Sub)
+        Return File.ReadAllLines(Target)
+    End Function
+
     Private Shared Function OpenForms(Of T As Form)() As List(Of T)
         Return UI.Run(Function() Application.OpenForms.OfType(Of T).ToList)
     End Function
@@ -73,6 +84,16 @@ Public Class FastLoggingTests
                 Assert.False(UI.Run(Function() Main.LiveChartCheckBox.Checked Or Main.LiveChartCheckBox.Enabled))
                 Assert.Equal("S050K", Device.Query("INST 2", "FLOG:SRAT?"))
                 Assert.Equal("1", Device.Query("SENS:CURR:RANG:AUTO?"))
+
+                ' A range change after Set asks for Set again, also between radios that had no handler (3 A to 1 mA, 2 A to 0.01 mA).
+                For Each Radios In {({Main.Current3ARangeRadioButton, Main.Current1mARangeRadioButton}), ({Main.Current2ARangeRadioButton, Main.Current10uARangeRadioButton})}
+                    UI.Run(Sub()
+                               Radios(0).Checked = True
+                               Main.FLogSetButton.PerformClick()
+                               Radios(1).Checked = True
+                           End Sub)
+                    Assert.False(UI.Run(Function() Main.LoggingStartButton.Enabled))
+                Next
             Finally
                 App.Close()
             End Try
@@ -131,6 +152,10 @@ Public Class FastLoggingTests
                     Assert.InRange(Data.Length \ 8, 1000, 1700)
                     Assert.Equal(0.4F + 0.1F * Channel, BitConverter.ToSingle(Data, Data.Length - 4))
                 Next
+                ' Exported to CSV, a saved file keeps the rate and start of its own .inf.
+                Dim Lines = Export(Main, Path.Combine(App.WorkingFolder, "result-Ch1.raw"), Path.Combine(App.WorkingFolder, "result.csv"), Main.SingleFileRadioButton)
+                Assert.Equal("#Logging Sample Rate,1000", Lines(0))
+                Assert.NotEqual("#Logging Start,", Lines(1))
             Finally
                 App.Close()
             End Try
@@ -145,14 +170,7 @@ Public Class FastLoggingTests
                 Acquire(Main)
                 Dim Folder = RunFolder()
                 Dim Samples = Directory.GetFiles(Folder, "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
-                Dim Target = Path.Combine(App.WorkingFolder, "export.csv")
-                UI.FileAnswers.Enqueue(Directory.GetFiles(Folder, "*.raw").Max)
-                UI.FileAnswers.Enqueue(Target)
-                UI.Run(Sub()
-                           Main.AllFilesRadioButton.Checked = True
-                           Main.LoggingSaveButton.PerformClick()
-                       End Sub)
-                Dim Lines = File.ReadAllLines(Target)
+                Dim Lines = Export(Main, Directory.GetFiles(Folder, "*.raw").Max, Path.Combine(App.WorkingFolder, "export.csv"), Main.AllFilesRadioButton)
                 Assert.Equal("#Logging Sample Rate,1000", Lines(0))
                 Assert.NotEqual("#Logging Start,", Lines(1))
                 Assert.Equal("Timestamp,U[V],I[A]", Lines(2))
@@ -165,7 +183,7 @@ Public Class FastLoggingTests
     End Sub
 
     <Fact>
-    Public Sub ChartOfAllPartsTakesTheRateOfTheRun()
+    Public Sub ChartOfAllPartsOrOnePartTakesTheRateOfTheRun()
         Using Device As New Instrument()
             Dim Main = Open(Device, 1)
             Try
@@ -189,6 +207,14 @@ Public Class FastLoggingTests
                            Assert.Equal(0.5, Chart.YAxisMax, 5)
                            Assert.Equal(5.0, Chart.Y2AxisMin, 5)
                        End Sub)
+                ' A single part takes the rate from the run's .meta.
+                UI.FileAnswers.Enqueue(Core & "1.raw")
+                UI.Run(Sub()
+                           Main.SingleFileRadioButton.Checked = True
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Dim Part = OpenForms(Of NorteVan.MeasurementChart).Single(Function(C) C IsNot Chart)
+                Assert.Equal(0.001, UI.Run(Function() Part.Period), 9)
             Finally
                 App.Close()
             End Try
@@ -204,6 +230,7 @@ Public Class FastLoggingTests
                 Dim Clock = Stopwatch.StartNew
                 Acquire(Main)
                 Assert.True(Clock.ElapsedMilliseconds > 2000, "no wait for the trigger")
+                Assert.Equal("1", Device.Query("TRIG?"))
                 Assert.Equal("0", Device.Query("INST 1", "FLOG:TRIG?"))
                 Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 Assert.InRange(Samples, 500, 1300)
@@ -311,6 +338,8 @@ Public Class FastLoggingTests
                 UI.Run(Sub()
                            Dim Charts = Container.Controls.OfType(Of NorteVan.MeasurementChart).OrderBy(Function(C) C.Dock).ToList
                            Assert.Equal("Bottom Fill", String.Join(" ", Charts.Select(Function(C) C.Dock)))
+                           Assert.All(Charts, Sub(C) Assert.True(C.Visible))
+                           Assert.Equal(Container.ClientRectangle, Drawing.Rectangle.Union(Charts(0).Bounds, Charts(1).Bounds))
                            For Each Chart In Charts
                                Dim Channel = If(Chart.Dock = DockStyle.Fill, 1, 2)
                                Dim Current = Values(Chart.WaveformGraph1.Plots(0))
@@ -329,13 +358,19 @@ Public Class FastLoggingTests
         Using Device As New Instrument()
             Dim Main = Open(Device, 1)
             Try
+                ' Channel 2's steady 0.6 A (not exact in binary) rounds its AC-RMS below zero.
+                UI.Run(Sub()
+                           Main.LoggingCh1CheckBox.Checked = False
+                           Main.LoggingCh2CheckBox.Checked = True
+                       End Sub)
                 LiveRun(Main, Main.NegPeakRadioButton, True)
                 Dim Box = OpenForms(Of NorteVan.ValueBox).Single
                 UI.Run(Sub()
-                           Assert.Equal("500.00 mA", Box.MaximumCurrentTextBox.Text)
-                           Assert.Equal("500.00 mA", Box.MinimumCurrentTextBox.Text)
-                           Assert.Equal("5.0000 V", Box.AverageVoltageTextBox.Text)
-                           Assert.Equal("2.5000 W", Box.MaximumPowerTextBox.Text)
+                           Assert.Equal("600.00 mA", Box.MaximumCurrentTextBox.Text)
+                           Assert.Equal("600.00 mA", Box.MinimumCurrentTextBox.Text)
+                           Assert.Equal("6.0000 V", Box.AverageVoltageTextBox.Text)
+                           Assert.Equal("3.6000 W", Box.MaximumPowerTextBox.Text)
+                           Assert.Equal("0.0000 A", Box.AcRMSCurrentTextBox.Text)
                        End Sub)
             Finally
                 App.Close()
