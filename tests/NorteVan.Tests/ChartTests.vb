@@ -19,16 +19,16 @@ Public Class ChartTests
     End Function
 
     ''' <summary>
-    ''' Writes a DC log, 0.1 s apart: Ch1 {U, I} = Ch1(row), by default 200 rows of 5 V with 0.1 A for 10 s,
-    ''' then 0.5 A; Ch2 12 V, 0.2 A.
+    ''' Writes a DC log, by default 0.1 s apart (else at Seconds(row)): Ch1 {U, I} = Ch1(row), by default 200 rows of
+    ''' 5 V with 0.1 A for 10 s, then 0.5 A; Ch2 12 V, 0.2 A.
     ''' </summary>
-    Private Shared Function WriteCsv(Optional ByVal Rows As Integer = 200, Optional ByVal Ch1 As Func(Of Integer, Double()) = Nothing) As String
+    Private Shared Function WriteCsv(Optional ByVal Rows As Integer = 200, Optional ByVal Ch1 As Func(Of Integer, Double()) = Nothing, Optional ByVal Seconds As Func(Of Integer, Double) = Nothing) As String
         Dim FileName = Path.Combine(App.AppData, "log.csv")
         Dim Lines As New List(Of String) From {"#Device" & vbTab & "TORNETRA202", "#Logging Interval[s]" & vbTab & "0.1",
             String.Join(vbTab, {"Timestamp", "U1[V]", "I1[A]", "P1[W]", "U2[V]", "I2[A]", "P2[W]"})}
         For N = 0 To Rows - 1
             Dim UI1 = If(Ch1 Is Nothing, {5, If(N < 100, 0.1, 0.5)}, Ch1(N))
-            Lines.Add(String.Join(vbTab, {New Date(2024, 1, 1, 10, 0, 0).AddSeconds(N * 0.1).ToString("HH:mm:ss.f"),
+            Lines.Add(String.Join(vbTab, {New Date(2024, 1, 1, 10, 0, 0).AddSeconds(If(Seconds Is Nothing, N * 0.1, Seconds(N))).ToString("HH:mm:ss.f"),
                                           UI1(0).ToString("0.000000E+00"), UI1(1).ToString("0.000000E+00"), (UI1(0) * UI1(1)).ToString("0.000000E+00"), "1.200000E+01", "2.000000E-01", "2.400000E+00"}))
         Next
         File.WriteAllLines(FileName, Lines)
@@ -48,11 +48,16 @@ Public Class ChartTests
                    Main.AverageRadioButton.Checked = Average
                    Main.SampleRateComboBox.SelectedIndex = 6
                End Sub)
-        Return Show(Main, FileName, 1)(0)
+        Return Show(Main, FileName.Replace("/", "\"), 1)(0)
     End Function
 
     ''' <summary>Opens a DC log (by default WriteCsv's) with "Show Chart" in Standard mode for Ch1 and Ch2: current and voltage charts, or one power chart.</summary>
     Private Shared Function OpenCsv(ByVal Power As Boolean, Optional ByVal FileName As String = Nothing, Optional ByVal AutoRescan As Boolean = True) As List(Of NorteVan.MeasurementChart)
+        Return Show(PrepareCsv(Power, AutoRescan), If(FileName, WriteCsv()), If(Power, 1, 2))
+    End Function
+
+    ''' <summary>Starts Form1 and prepares "Show Chart" in Standard mode for Ch1 and Ch2 of a file picked in the dialog.</summary>
+    Private Shared Function PrepareCsv(ByVal Power As Boolean, Optional ByVal AutoRescan As Boolean = True) As NorteVan.Form1
         Dim Main = App.Start()
         UI.Run(Sub()
                    Main.TabControl1.SelectedTab = Main.LoggingTabPage
@@ -65,7 +70,7 @@ Public Class ChartTests
                    Main.AutoRescanCheckBox.Checked = AutoRescan
                    Main.LogFileComboBox.Text = "Browse ..."
                End Sub)
-        Return Show(Main, If(FileName, WriteCsv()), If(Power, 1, 2))
+        Return Main
     End Function
 
     ''' <summary>
@@ -78,9 +83,9 @@ Public Class ChartTests
         Return OpenCsv(False, Log, AutoRescan:=False).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
     End Function
 
-    ''' <summary>Clicks "Show Chart" and answers the file dialog with the path in the program's backslash form.</summary>
+    ''' <summary>Clicks "Show Chart", answers the file dialog with the path and waits for Count charts.</summary>
     Private Shared Function Show(ByVal Main As NorteVan.Form1, ByVal FileName As String, ByVal Count As Integer) As List(Of NorteVan.MeasurementChart)
-        UI.FileAnswers.Enqueue(FileName.Replace("/", "\"))
+        UI.FileAnswers.Enqueue(FileName)
         UI.Run(Sub() Main.LoggingDiagramButton.PerformClick())
         Assert.True(UI.WaitFor(Function() Application.OpenForms.OfType(Of NorteVan.MeasurementChart).Count = Count))
         Return UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.MeasurementChart).ToList)
@@ -343,6 +348,30 @@ Public Class ChartTests
                        C.WaveformGraph1.ZoomToSelection(31, 33)
                        Assert.True(C.RescanToolStripMenuItem.Available And C.RescanToolStripMenuItem.Enabled)
                    End Sub)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    ' Job 23: a log picked in the dialog (a "/" path here) after an invalid one
+    <Fact>
+    Public Sub ChartsAPickedLogOverItsTrueTimeSpanAfterAnInvalidOne()
+        App.NewAppData()
+        UI.TakeMessages()
+        Dim Main = PrepareCsv(False)
+        Try
+            Dim Bad = Path.Combine(App.AppData, "bad.csv")
+            File.WriteAllLines(Bad, {"Timestamp U1[V] I1[A] P1[W]", "10:00:00.0 5 0.1 0.5"})
+            Assert.Empty(Show(Main, Bad, 0))
+            Assert.Equal({"Invalid field delimiter." & vbCrLf & "Evaluation aborted."}, UI.TakeMessages())
+            ' Rows at 0, 0.3, 0.5 ... 1.5 s: the first gap is longer than the others.
+            Dim Log = WriteCsv(8, Seconds:=Function(N) If(N = 0, 0, 0.1 + 0.2 * N))
+            Dim C = Show(Main, Log, 2)(0)
+            Dim X = UI.Run(Function() C.WaveformGraph1.Plots(0).GetXData)
+            Assert.Equal(0, X.First, 6)
+            Assert.Equal(1.5, X.Last, 6)
+            Assert.Empty(UI.TakeMessages())
+            Assert.True(UI.Run(Function() Main.LoggingDiagramButton.Enabled))
         Finally
             App.Close()
         End Try

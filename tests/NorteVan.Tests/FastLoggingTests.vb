@@ -189,7 +189,7 @@ Public Class FastLoggingTests
             Try
                 Acquire(Main)
                 Dim Folder = RunFolder()
-                ' A Windows path, as the dialog gives there (the handler cuts the folder at the last "\").
+                ' A Windows path, as the dialog gives there (the chart titles are cut at the last "\").
                 Dim Core = Folder & "\" & Path.GetFileName(Folder) & "_1_"
                 Dim Parts = Directory.GetFiles(Folder, "*.raw").Length
                 UI.FileAnswers.Enqueue(Folder & "\" & Path.GetFileName(Directory.GetFiles(Folder, "*.raw").Max))
