@@ -323,7 +323,7 @@ Public Class HistogramTests
                        D.SaveScreenshot(Path.Combine(Folder, "api.png"), Imaging.ImageFormat.Png)
                        D.Logo = "logo.png"
                        Assert.Equal("logo.png", D.Logo)
-                       ' A zoom offers Rescan, which reads the shown 4 ... 12 ms from the file.
+                       ' A zoom offers Rescan, which reads 4 ... 11 ms of the shown 4 ... 12 ms from the file.
                        D.Chart1.ZoomToSelection(0.004, 0.012)
                        Assert.True(D.ZoomOutToolStripMenuItem.Enabled And D.UnzoomToolStripMenuItem.Enabled And D.RescanToolStripMenuItem.Enabled)
                        D.RescanToolStripMenuItem.PerformClick()
