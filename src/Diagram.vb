@@ -195,15 +195,15 @@ Public Class Diagram
                 If LogFileHeader <> "" Then
                     Dim Commasplit() As String = LogFileHeader.Split(CChar(","))
                     If Commasplit.Length > 1 Then
-                        ' The second character of the second header field decides where channel
-                        ' 0's columns begin. A "2" in the fifth field enables channel 1 at column
+                        ' The second character of the second header field decides whether channel
+                        ' 0 or 1 begins at column 1. A "2" in the fifth field enables channel 1 at column
                         ' 4. Each data line then holds voltage, current and power in three
                         ' consecutive columns from that index.
                         If Commasplit(1).Substring(1, 1) = "1" Then
                             ChanNo(0) = 1
                         End If
                         If Commasplit(1).Substring(1, 1) = "2" Then
-                            ChanNo(0) = 2
+                            ChanNo(1) = 1
                         End If
                         If Commasplit.Length > 4 AndAlso Commasplit(4).Substring(1, 1) = "2" Then
                             ChanNo(1) = 4
@@ -468,9 +468,8 @@ Public Class Diagram
             ' the next X zoom turns it back on.
             Chart1.ChartAreas(0).AxisX.ScrollBar.Enabled = False
         Catch ex As System.Exception
-            ' FileClose with no argument closes every file opened with FileOpen, including number
-            ' 12 if the read stopped partway.
-            FileClose()
+            ' Closes file 12 if the read stopped partway.
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
         End Try
         ' Closes the raw stream after both a normal run and a caught exception. The Exit Sub paths

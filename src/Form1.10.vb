@@ -252,7 +252,8 @@ Partial Public Class Form1
                 Next
 
                 ' Channel columns are looked for at the fixed positions 1, 4, 7 and 10, and the
-                ' second character of the header field must be the channel digit. A header field
+                ' second character of the header field must be the channel digit; a log whose
+                ' first channel is 2, 3 or 4 has it at 1. A header field
                 ' shorter than two characters throws here.
                 If HeaderArray.Length > 1 Then
                     If HeaderArray(1).Substring(1, 1) = "1" Then
@@ -260,6 +261,12 @@ Partial Public Class Form1
                     End If
                     If HeaderArray(1).Substring(1, 1) = "2" Then
                         ChDataNo(1) = 1
+                    End If
+                    If HeaderArray(1).Substring(1, 1) = "3" Then
+                        ChDataNo(2) = 1
+                    End If
+                    If HeaderArray(1).Substring(1, 1) = "4" Then
+                        ChDataNo(3) = 1
                     End If
                     If HeaderArray.Length > 4 Then
                         If HeaderArray(4).Substring(1, 1) = "2" Then

@@ -484,7 +484,7 @@ Partial Public Class Form1
                         .CoreFileName = DataFolder & ng_ch
                         .FileType = "csv"
                         .XAxisTitle = "Time / s"
-                        .ChannelNumber = 0
+                        .ChannelNumber = Channel
                         .XAxisMin = 0
                         .XAxisMax = 10
                         .LegendVisible = False

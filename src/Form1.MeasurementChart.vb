@@ -113,7 +113,9 @@ Partial Public Class MeasurementChart
                                     ' the current is in the next column. A field shorter than two
                                     ' characters throws here.
                                     If TemperatureValues(1).Substring(1, 1) = "1" Then Temperatures(0) = 1
-                                    If TemperatureValues(1).Substring(1, 1) = "2" Then Temperatures(0) = 2
+                                    If TemperatureValues(1).Substring(1, 1) = "2" Then Temperatures(1) = 1
+                                    If TemperatureValues(1).Substring(1, 1) = "3" Then Temperatures(2) = 1
+                                    If TemperatureValues(1).Substring(1, 1) = "4" Then Temperatures(3) = 1
                                     If TemperatureValues.Length > 4 Then
                                         If TemperatureValues(4).Substring(1, 1) = "2" Then Temperatures(1) = 4
                                     End If
@@ -478,10 +480,9 @@ Partial Public Class MeasurementChart
             IsNormal = True
 
         Catch ex As Exception
-            ' FileClose with no arguments closes every file opened with FileOpen, so the text log
-            ' is closed if the error came while it was open. IsNormal stays False, so the call
-            ' returns False.
-            FileClose()
+            ' The text log is closed if the error came while it was open. IsNormal stays False, so
+            ' the call returns False.
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
             _Rescanning = False
         End Try

@@ -138,7 +138,9 @@ Partial Public Class MeasurementChart
                             ' first column per slot. Substring(1, 1) takes the label's second
                             ' character and throws if the field is shorter than two characters.
                             If arrSplitString(1).Substring(1, 1) = "1" Then chanArray(0) = 1
-                            If arrSplitString(1).Substring(1, 1) = "2" Then chanArray(0) = 2
+                            If arrSplitString(1).Substring(1, 1) = "2" Then chanArray(1) = 1
+                            If arrSplitString(1).Substring(1, 1) = "3" Then chanArray(2) = 1
+                            If arrSplitString(1).Substring(1, 1) = "4" Then chanArray(3) = 1
                             If arrSplitString.Length > 4 Then
                                 If arrSplitString(4).Substring(1, 1) = "2" Then chanArray(1) = 4
                             End If
@@ -943,9 +945,8 @@ Partial Public Class MeasurementChart
             End If
 
         Catch ex As Exception
-            ' FileClose() with no argument closes every FileOpen file, including number 12 if an
-            ' exception left it open mid-scan.
-            FileClose()
+            ' Closes file 12 if an exception left it open mid-scan; a running log stays open.
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
             _Rescanning = False
         End Try

@@ -82,8 +82,8 @@ Partial Public Class MeasurementChart
                             LineParts = LineBuffer.Split(_ValueSeparator)
                             ' Column 0 holds the timestamp, and each channel has a block of
                             ' voltage, current and power columns. MultiCounter holds the voltage
-                            ' column of channels 0 to 3: channel 0 at column 1 or 2, the others at
-                            ' 4, 7 and 10. The second character of a block's first header field
+                            ' column of channels 0 to 3: the channel of column 1's header at 1, the
+                            ' others at 4, 7 and 10. The second character of a block's first header field
                             ' must match the channel's module digit. A channel not found keeps -1,
                             ' so reading its column throws and the call returns False through the
                             ' catch block. A header field shorter than two characters also throws.
@@ -91,7 +91,9 @@ Partial Public Class MeasurementChart
                                 'depending on the ADC modul number set the index of the current voltage 
                                 'inside a line of the input CSV file
                                 If LineParts(1).Substring(1, 1) = "1" Then MultiCounter(0) = 1
-                                If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(0) = 2
+                                If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(1) = 1
+                                If LineParts(1).Substring(1, 1) = "3" Then MultiCounter(2) = 1
+                                If LineParts(1).Substring(1, 1) = "4" Then MultiCounter(3) = 1
                                 If LineParts.Length > 4 AndAlso LineParts(4).Substring(1, 1) = "2" Then MultiCounter(1) = 4
                                 If LineParts.Length > 7 AndAlso LineParts(7).Substring(1, 1) = "3" Then MultiCounter(2) = 7
                                 If LineParts.Length > 10 AndAlso LineParts(10).Substring(1, 1) = "4" Then MultiCounter(3) = 10
@@ -308,9 +310,8 @@ Partial Public Class MeasurementChart
             retval = True
 
         Catch ex As Exception
-            ' FileClose without arguments closes every file opened with FileOpen, so file 12 is
-            ' not left open after an error.
-            FileClose()
+            ' File 12 is not left open after an error; a running log stays open.
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
             ' Clearing _Rescanning after an error keeps later calls from skipping the calculation.
             _Rescanning = False
@@ -404,7 +405,9 @@ Partial Public Class MeasurementChart
                             'depending on the ADC modul number set the index of the current voltage 
                             'inside a line of the input CSV file
                             If LineParts(1).Substring(1, 1) = "1" Then MultiCounter(0) = 1
-                            If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(0) = 2
+                            If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(1) = 1
+                            If LineParts(1).Substring(1, 1) = "3" Then MultiCounter(2) = 1
+                            If LineParts(1).Substring(1, 1) = "4" Then MultiCounter(3) = 1
                             If LineParts.Length > 4 AndAlso LineParts(4).Substring(1, 1) = "2" Then MultiCounter(1) = 4
                             If LineParts.Length > 7 AndAlso LineParts(7).Substring(1, 1) = "3" Then MultiCounter(2) = 7
                             If LineParts.Length > 10 AndAlso LineParts(10).Substring(1, 1) = "4" Then MultiCounter(3) = 10
@@ -601,7 +604,9 @@ Partial Public Class MeasurementChart
                             'depending on the ADC modul number set the index of the current voltage 
                             'inside a line of the input CSV file
                             If LineParts(1).Substring(1, 1) = "1" Then MultiCounter(0) = 1
-                            If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(0) = 2
+                            If LineParts(1).Substring(1, 1) = "2" Then MultiCounter(1) = 1
+                            If LineParts(1).Substring(1, 1) = "3" Then MultiCounter(2) = 1
+                            If LineParts(1).Substring(1, 1) = "4" Then MultiCounter(3) = 1
                             If LineParts.Length > 4 AndAlso LineParts(4).Substring(1, 1) = "2" Then MultiCounter(1) = 4
                             If LineParts.Length > 7 AndAlso LineParts(7).Substring(1, 1) = "3" Then MultiCounter(2) = 7
                             If LineParts.Length > 10 AndAlso LineParts(10).Substring(1, 1) = "4" Then MultiCounter(3) = 10
@@ -790,7 +795,7 @@ Partial Public Class MeasurementChart
             retval = True
 
         Catch ex As Exception
-            FileClose()
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
             _Rescanning = False
         End Try

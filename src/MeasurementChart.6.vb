@@ -137,7 +137,9 @@ Partial Public Class MeasurementChart
                             ' the mode ranges. A header cell shorter than two characters makes
                             ' Substring throw, and the function then returns False.
                             If (strn(1).Substring(1, 1) = "1") Then CurrentIndex(0) = 1
-                            If (strn(1).Substring(1, 1) = "2") Then CurrentIndex(0) = 2
+                            If (strn(1).Substring(1, 1) = "2") Then CurrentIndex(1) = 1
+                            If (strn(1).Substring(1, 1) = "3") Then CurrentIndex(2) = 1
+                            If (strn(1).Substring(1, 1) = "4") Then CurrentIndex(3) = 1
                             If strn.Length > 4 Then
                                 If (strn(4).Substring(1, 1) = "2") Then CurrentIndex(1) = 4
                             End If
@@ -384,9 +386,7 @@ Partial Public Class MeasurementChart
             ' is left as it was, and the result is still True.
             CalculateMode = True
         Catch ex As Exception
-            ' FileClose without arguments closes every file opened with FileOpen, including file
-            ' 12.
-            FileClose() 'close all files
+            FileClose(12)
             Form1.ProgramLogging(ex.ToString)
             _Rescanning = False
         End Try

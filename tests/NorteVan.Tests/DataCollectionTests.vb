@@ -181,6 +181,93 @@ Public Class DataCollectionTests
         End Using
     End Sub
 
+    ''' <summary>Runs Calculate (whole range), Pulse, a histogram and Modes (Low up to 0.65 A, High above) on the
+    ''' chart and rescans it.</summary>
+    Private Shared Sub Analyse(ByVal C As NorteVan.MeasurementChart)
+        UI.Run(Sub()
+                   Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
+                   If Modes.Rows.Count = 0 Then
+                       Modes.Rows.Add("Low", "0", "0.65")
+                       Modes.Rows.Add("High", "0.65", "2")
+                   End If
+                   C.ShowXButton.PerformClick()
+                   C.ShowOButton.PerformClick()
+                   C.XToLeftButton.PerformClick()
+                   C.OToRightButton.PerformClick()
+                   C.CalcButton.PerformClick()
+                   C.EntireWaveformToolStripMenuItem2.PerformClick()
+                   C.EntireWaveformToolStripMenuItem.PerformClick()
+                   C.EntireWaveformToolStripMenuItem3.PerformClick()
+                   C.Rescannable = True
+                   C.WaveformGraph1.ZoomToSelection(0, 0.15)
+                   C.RescanToolStripMenuItem.PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>Analyses the chart; gives the average and high voltages, the histogram windows open, whether the High mode
+    ''' has time, and the rescanned voltage points and axis maximum.</summary>
+    Private Shared Function Results(ByVal C As NorteVan.MeasurementChart) As Object()
+        Analyse(C)
+        Return UI.Run(Function()
+                          Dim High = Application.OpenForms.OfType(Of NorteVan.ModeBox).Last.ModeResults.Rows.Cast(Of DataRow).Single(Function(R) R("ModeName").ToString = "High")
+                          Return New Object() {Application.OpenForms.OfType(Of NorteVan.ValueBox).Last.AverageVoltageTextBox.Text,
+                              Application.OpenForms.OfType(Of NorteVan.PulseBox).Last.HighVoltageTextBox.Text,
+                              Application.OpenForms.OfType(Of NorteVan.StatisticsChart).Count, CDbl(High("Time")) > 0,
+                              C.WaveformGraph1.Plots(1).GetXData.Length, C.Y2AxisMax}
+                      End Function)
+    End Function
+
+    ' Jobs 33 and 23, 37-43 on channel 3: the channel's live chart after Stop and its log's chart analyse its own columns
+    <Fact>
+    Public Sub ChartsOfAChannelsOwnLogAnalyseThatChannel()
+        Using Device As New Instrument("NGP804")
+            Dim Main = StartCollecting(Device, False)
+            Try
+                UI.Run(Sub()
+                           Main.LiveChartCheckBox.Checked = True
+                           Main.DCCh3Button.PerformClick()
+                       End Sub)
+                Assert.True(UI.WaitFor(Function() Main.DCCh3Button.BackColor <> Drawing.Color.Cyan, 5000))
+                Assert.Equal({"7.0000 V", "7.0000 V", 2, True, 3, 7.0}, Results(LiveCharts.Single))
+                UI.FileAnswers.Enqueue(Directory.GetFiles(App.WorkingFolder, "log-3_*.csv").Single)
+                UI.Run(Sub()
+                           Main.Ch1DataCheckBox.Checked = False
+                           Main.Ch2DataCheckBox.Checked = False
+                           Main.Ch3DataCheckBox.Checked = True
+                           Main.LogFileComboBox.Text = "Browse ..."
+                           Main.LoggingDiagramButton.PerformClick()
+                       End Sub)
+                Assert.True(UI.WaitFor(Function() LiveCharts.Count = 2))
+                Assert.Equal({"7.0000 V", "7.0000 V", 4, True, 3, 7.0}, Results(LiveCharts.Last))
+                Assert.Empty(UI.TakeMessages())
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
+    ' An analysis clicked in a live chart during a run leaves the running log complete
+    <Fact>
+    Public Sub AnalysesDuringARunKeepTheLogComplete()
+        Using Device As New Instrument("TORNETRA202")
+            Dim Main = StartCollecting(Device, True)
+            Try
+                UI.Run(Sub()
+                           Main.DCCountNumericUpDown.Value = 10
+                           Main.DCCh1CheckBox.Checked = True
+                           Main.LiveChartCheckBox.Checked = True
+                           Main.LoggingStartButton.PerformClick()
+                       End Sub)
+                UI.Wait(300)
+                Analyse(LiveCharts.Single)
+                Assert.True(UI.WaitFor(Function() Main.LoggingStartButton.Enabled, 5000))
+                Assert.Equal(10, Rows("log-*.csv").Length)
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
     <Fact>
     Public Sub WithoutLiveChartTheChannelsAreTheOnesNowSelected()
         Using Device As New Instrument("NGE103B")
