@@ -108,8 +108,8 @@ Public Class ChangeScale
         End Set
     End Property
     ''' <summary>
-    ''' Power shares the current spin boxes and only relabels them here, so they stay hidden unless
-    ''' Imin or Imax is also set. Whichever setter runs last decides the label text.
+    ''' Power shares the current spin boxes, relabels them and shows them. Whichever setter runs
+    ''' last decides the label text.
     ''' </summary>
     Property PMin() As Double
         Get
@@ -118,6 +118,11 @@ Public Class ChangeScale
         Set(ByVal value As Double)
             IMinNumericUpDown.Value = value
             PrimaryMinLabel.Text = "Min.Power"
+            IMinNumericUpDown.Visible = True
+            IMaxNumericUpDown.Visible = True
+            PrimaryMinLabel.Visible = True
+            PrimaryMaxLabel.Visible = True
+            _ShowPower = True
         End Set
     End Property
     Property PMax() As Double
@@ -127,6 +132,11 @@ Public Class ChangeScale
         Set(ByVal value As Double)
             IMaxNumericUpDown.Value = value
             PrimaryMaxLabel.Text = "Max.Power"
+            IMinNumericUpDown.Visible = True
+            IMaxNumericUpDown.Visible = True
+            PrimaryMinLabel.Visible = True
+            PrimaryMaxLabel.Visible = True
+            _ShowPower = True
         End Set
     End Property
 

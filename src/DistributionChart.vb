@@ -642,9 +642,8 @@ Public Class DistributionChart
 
         ' Compares against the major grid interval in unprefixed units. SetXAxis, which runs after
         ' every added plot and on every resize, replaces that grid interval with its own step, so
-        ' the value matched here is whatever the last layout chose, compared exactly as floating
-        ' point.
-        If CurveToPlot.Interval <> Me.XMajorInterval Then
+        ' the value matched here is whatever the last layout chose, compared within rounding.
+        If Math.Abs(CurveToPlot.Interval - Me.XMajorInterval) > 0.000000001 * CurveToPlot.Interval Then
             Throw New Exception("Interval of histogram plot does not match interval of histogram graph.")
         End If
 
@@ -921,10 +920,10 @@ Public Class DistributionChart
 
                 If .ShowDialog = Windows.Forms.DialogResult.OK Then
                     TargetFile = .FileName
-                    ' Only a name ending in lower-case "csv" gets commas; anything else is
+                    ' Only a name ending in "csv", in any case, gets commas; anything else is
                     ' tab-separated.
                     FileExtension = TargetFile.Substring(TargetFile.Length - 3)
-                    If FileExtension = "csv" Then
+                    If LCase(FileExtension) = "csv" Then
                         Separator = ","
                     Else
                         Separator = vbTab

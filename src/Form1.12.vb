@@ -340,7 +340,7 @@ Partial Public Class Form1
                         If CurrentDataCheckBox.Checked Then
                             .YAxisMin = CurrentMin
                             .YAxisMax = CurrentMax
-                            .AddTrace(TempCurve, "Current Ch" + Channel.ToString, MeasurementChart.TraceType.Current, Channel)
+                            .AddTrace(TempCurve, "Current Ch" + Channel.ToString, MeasurementChart.TraceType.Current, Channel - 1)
 
                         End If
 
@@ -348,7 +348,7 @@ Partial Public Class Form1
                             .Y2AxisMin = VoltageMin
                             .Y2AxisIsVisible = True
                             .Y2AxisMax = VoltageMax
-                            .AddTrace(TempVCurve, "Voltage Ch" + Channel.ToString, MeasurementChart.TraceType.Voltage, Channel)
+                            .AddTrace(TempVCurve, "Voltage Ch" + Channel.ToString, MeasurementChart.TraceType.Voltage, Channel - 1)
                         End If
 
                         'finish window title

@@ -68,12 +68,9 @@ Partial Public Class Form1
                     Result = VISAQuery(NGx, "FLOG:INT?")
                     ' The reply text is stored as received, without parsing or validation.
                     AllSettings.InterpolationType = Result
+                    ReturnValue = True  'we succeeded
                 End If
             End If
-            ' This is reached whenever nothing throws, so True is also returned when the
-            ' instrument is not an NGU or could not be opened, and AllSettings is then left
-            ' untouched.
-            ReturnValue = True  'we succeeded
         Catch ex As Exception
             ' The exception is logged and swallowed; the caller only sees False.
             ProgramLogging(ex.ToString())

@@ -215,7 +215,7 @@ Partial Public Class MeasurementChart
                                     BottomPoint(1) = _Y2AxisMin
                                 Else
                                     TopPoint(0) = _YAxisMin / Scalar(1)
-                                    BottomPoint(0) = _YAxisMax
+                                    BottomPoint(0) = _YAxisMin
                                     TopPoint(1) = _Y2AxisMax
                                     BottomPoint(1) = _Y2AxisMin
                                 End If

@@ -296,9 +296,9 @@ Partial Public Class MeasurementChart
                         ' AC RMS is sqrt(RMS² - mean²), the spread around the mean. For currents 1
                         ' and 3 the mean is 2, the RMS is √5 ≈ 2.236 and the AC RMS is 1. For a
                         ' nearly constant signal, rounding can make the argument slightly
-                        ' negative, and Math.Sqrt then returns NaN.
-                        .IAcRms = Math.Sqrt(.IRms * .IRms - .IAvg * .IAvg)
-                        .VAcRms = Math.Sqrt(.VRms * .VRms - .VAvg * .VAvg)
+                        ' negative, so it is clamped at 0.
+                        .IAcRms = Math.Sqrt(Math.Max(0, .IRms * .IRms - .IAvg * .IAvg))
+                        .VAcRms = Math.Sqrt(Math.Max(0, .VRms * .VRms - .VAvg * .VAvg))
                         .Valid = True
                     End If
 

@@ -189,7 +189,7 @@ Public Class StatisticsChart
     Public Property XMajorInterval() As Double
         Get
             ' Intervals are stored on the axis in display units and converted back here.
-            ' AddHistogramPlot compares the result exactly against the histogram interval.
+            ' AddHistogramPlot compares the result within rounding against the histogram interval.
             Return Chart1.ChartAreas.Item(0).AxisX.MajorGrid.Interval / EngineeringFactor(_XEngineeringIndex)
         End Get
         Set(ByVal Value As Double)
@@ -593,8 +593,8 @@ Public Class StatisticsChart
     Private _HistogramName As String() = New String() {}
 
     ''' <summary>
-    ''' The histogram interval must equal XMajorInterval exactly, or this throws before anything is
-    ''' stored. Each call appends to the parallel arrays _HistogramData and _HistogramName that
+    ''' The histogram interval must equal XMajorInterval within rounding, or this throws before
+    ''' anything is stored. Each call appends to the parallel arrays _HistogramData and _HistogramName that
     ''' SaveData writes.
     ''' </summary>
     Public Sub AddHistogramPlot(ByVal CurveToPlot As Histogram, ByVal LegendText As String)
@@ -603,7 +603,7 @@ Public Class StatisticsChart
         Dim Xval(2 * CurveToPlot.BinCount) As Double
         Dim Yval(2 * CurveToPlot.BinCount) As Double
         Dim I As Integer
-        If CurveToPlot.Interval <> Me.XMajorInterval Then Throw New Exception("Interval of histogram plot does not match " & _
+        If Math.Abs(CurveToPlot.Interval - Me.XMajorInterval) > 0.000000001 * CurveToPlot.Interval Then Throw New Exception("Interval of histogram plot does not match " & _
                                                                        "interval of histogram graph.")
         ReDim Preserve _HistogramData(_HistogramData.Length)
         _HistogramData(_HistogramData.Length - 1) = CurveToPlot
@@ -886,8 +886,8 @@ Public Class StatisticsChart
 
     ''' <summary>
     ''' Output is a title line, then for each histogram a name line, a header, and one line per bin
-    ''' with lower bound, upper bound and count in base units. The separator test is case-sensitive,
-    ''' so ".CSV" gets tabs. File number 19 must not be open elsewhere when this runs.
+    ''' with lower bound, upper bound and count in base units. The separator test ignores case, so
+    ''' ".CSV" gets commas too. File number 19 must not be open elsewhere when this runs.
     ''' </summary>
     Private Sub SaveData()
         Dim ValueSeparator As Char
@@ -902,7 +902,7 @@ Public Class StatisticsChart
                 If (.ShowDialog() = DialogResult.OK) Then
                     Path = .FileName
                     Extension = Path.Substring(Path.Length - 3)
-                    If Extension = "csv" Then
+                    If LCase(Extension) = "csv" Then
                         ValueSeparator = ","
                     Else
                         ValueSeparator = vbTab

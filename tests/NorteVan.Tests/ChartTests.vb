@@ -207,6 +207,39 @@ Public Class ChartTests
     End Sub
 
     <Fact>
+    Public Sub ChangesTheScaleOfAPowerChart()
+        App.NewAppData()
+        Dim C = OpenCsv(Power:=True).Single
+        Try
+            Dim Shown As Boolean
+            WhenShown(Of NorteVan.ChangeScale)(Sub(F)
+                                                   Shown = F.IMaxNumericUpDown.Visible And F.PrimaryMaxLabel.Text = "Max.Power"
+                                                   F.IMaxNumericUpDown.Value = 5D
+                                                   F.Button1.PerformClick()
+                                               End Sub)
+            UI.Run(Sub() C.ChangeScaleButton.PerformClick())
+            Assert.True(Shown)
+            Assert.InRange(UI.Run(Function() C.WaveformGraph1.YAxes(0).Range.Maximum), 5, 7.5)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    ' Job 35: current -1 ... 0.1 A and voltage -18 ... 6 V, both axes mostly negative
+    <Fact>
+    Public Sub NegativeAxesSpanTheirData()
+        App.NewAppData()
+        Dim Log = WriteCsv(4, Function(N) If(N Mod 2 = 0, {-18.0, -1.0}, {6.0, 0.1}))
+        Dim C = OpenCsv(False, Log).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
+        Try
+            Dim Amps = UI.Run(Function() C.WaveformGraph1.YAxes(0).Range)
+            Assert.Equal({-1.25, 0.5}, {Math.Round(Amps.Minimum, 6), Math.Round(Amps.Maximum, 6)})
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub RescansTheVisibleRangeFromTheFile()
         Dim C = OpenRaw(PulseFile(), AutoRescan:=False)
         Try
@@ -295,6 +328,24 @@ Public Class ChartTests
     End Sub
 
     <Fact>
+    Public Sub SteadyCurrentHasNoAcRms()
+        App.NewAppData()
+        ' A steady 0.7 A (not exact as Single) rounds RMS² - mean² below zero.
+        Dim C = OpenRaw(WriteRaw("steady", 100, 200, Function(N) 0.7F))
+        Try
+            UI.Run(Sub()
+                       C.ShowXButton.PerformClick()
+                       C.ShowOButton.PerformClick()
+                       C.CalcButton.PerformClick()
+                   End Sub)
+            Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)
+            Assert.Equal({"0.0000 A", "0.0000 V"}, Texts(V.AcRMSCurrentTextBox, V.AcRMSVoltageTextBox))
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CsvChartsEvaluateTheWholeInterval()
         Dim C = OpenSquareWave()
         Try
@@ -324,6 +375,24 @@ Public Class ChartTests
             Assert.Equal(400, Bins.Sum(Function(B) CInt(B.Split(","c)(2))))
             Dim Times = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ModeBox).Single.ModeResults.Rows.Cast(Of DataRow).Select(Function(R) CDbl(R("Time"))).ToList)
             Assert.Equal(39.9, Times.Sum, 6)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    ' Job 40: a µW power histogram, whose µ-prefixed grid interval reads back not quite its bin width
+    <Fact>
+    Public Sub HistogramsOpenForMicrowatts()
+        App.NewAppData()
+        Dim Log = WriteCsv(4, Function(N) {1, If(N Mod 2 = 0, 0.000348, 0.000642)})
+        Dim C = OpenCsv(False, Log).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
+        Try
+            WhenShown(Of NorteVan.SelectData)(Sub(S)
+                                                  S.PowerChecked = True : S.PDFChecked = True : S.CDFChecked = True
+                                                  S.OkButton.PerformClick()
+                                              End Sub)
+            UI.Run(Sub() C.EntireWaveformToolStripMenuItem1.PerformClick())
+            Assert.Equal({1, 1}, UI.Run(Function() {Application.OpenForms.OfType(Of NorteVan.StatisticsChart).Count, Application.OpenForms.OfType(Of NorteVan.DistributionChart).Count}))
         Finally
             App.Close()
         End Try

@@ -282,6 +282,27 @@ Public Class FastLoggingTests
     End Sub
 
     <Fact>
+    Public Sub AutorangeReadFromAnNguThatCannotBeOpenedFails()
+        Using Device As New Instrument("NGU401")
+            Dim Main = Open(Device, 1)
+            Try
+                UI.TakeMessages()
+                UI.Run(Sub()
+                           Main.CurrentAutoRangeRadioButton.Checked = True
+                           Main.TORNETRAResourceComboBox.Text = "TCPIP::127.0.0.1::1::SOCKET"
+                       End Sub)
+                EditAutorange(Main, Sub(Dialog) UI.Run(Sub()
+                                                           Dialog.ReadButton.PerformClick()
+                                                           Dialog.DeclineButton.PerformClick()
+                                                       End Sub))
+                Assert.Equal({"Connection error", "Reading Autorange Settings from NGU failed."}, UI.TakeMessages())
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AutorangeFileLoadsAndSavesAndCancelKeepsTheSettings()
         Using Device As New Instrument("NGU401")
             Device.Query(NguPresets)
@@ -342,6 +363,7 @@ Public Class FastLoggingTests
                            Assert.Equal(Container.ClientRectangle, Drawing.Rectangle.Union(Charts(0).Bounds, Charts(1).Bounds))
                            For Each Chart In Charts
                                Dim Channel = If(Chart.Dock = DockStyle.Fill, 1, 2)
+                               Assert.Equal("Current Ch" & Channel & " / A", Chart.WaveformGraph1.YAxes(0).Caption)
                                Dim Current = Values(Chart.WaveformGraph1.Plots(0))
                                Assert.True(Current.Length > 50, "points: " & Current.Length)
                                Assert.All(Current, Sub(I) Assert.Equal(0.4 + 0.1 * Channel, I, 4))

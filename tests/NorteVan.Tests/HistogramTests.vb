@@ -125,7 +125,7 @@ Public Class HistogramTests
             Dim Charts = UI.Run(Function() Forms(Of NorteVan.StatisticsChart)())
             Assert.Equal(2, Charts.Count)
             Dim Folder = Path.Combine(App.AppData, "data")
-            Dim Amps = SaveData(Charts.Single(Function(C) C.XTitle.StartsWith("Current")).SaveHistogramDataAsToolStripMenuItem, Path.Combine(Folder, "i.csv"))
+            Dim Amps = SaveData(Charts.Single(Function(C) C.XTitle.StartsWith("Current")).SaveHistogramDataAsToolStripMenuItem, Path.Combine(Folder, "I.CSV"))
             Assert.Equal({"1GP122 Histogram Data", "Current", "From,to,Occurence"}, Amps.Take(3))
             Dim Bins = Amps.Skip(3).Select(Function(L) L.Split(","c)).ToList
             Assert.Equal(1000, Bins.Count)
@@ -186,6 +186,7 @@ Public Class HistogramTests
             Assert.Equal({"1GP122 Histogram Data", "Current", "From" & vbTab & "to" & vbTab & "Occurence"}, Data.Take(3))
             Assert.Equal(1003, Data.Length)
             Assert.Equal("3", Data(1002).Split(CChar(vbTab))(2))
+            Assert.Equal("From,to,Occurence", SaveData(Menu.Single(Function(M) M.Text.StartsWith("Save Histogram Data")), Path.Combine(Folder, "CDF.CSV"))(2))
         Finally
             App.Close()
         End Try
