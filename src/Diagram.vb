@@ -150,8 +150,8 @@ Public Class Diagram
             ' samples would give 0, so the next line clamps the factor to 1.
             Dim CompFactor As Integer = CInt(StartStop / 10000 - 0.5)
             If CompFactor < 1 Then CompFactor = 1
-            ' Number of plotted points. For example, 35000 / 3 = 11666.67 rounds to 11667 slots.
-            Dim Instances As Integer = StartStop / CompFactor
+            ' Number of plotted points, both ends counted. For example, 35001 / 3 = 11667 slots.
+            Dim Instances As Integer = (StartStop + 1) / CompFactor
             ' Centers the progress window over this form.
             ProgressWindow.Location = New Point(Me.Location.X + (Me.Width - ProgressWindow.Width) / 2, Me.Location.Y + (Me.Height - ProgressWindow.Height) / 2)
             ProgressWindow.MaxProgress = Instances
@@ -315,8 +315,9 @@ Public Class Diagram
                         End If
 
                     End If
+                    If EOF(12) Then Exit Do
                     LogFileHeader = LineInput(12)
-                Loop Until CurrArrays >= Instances Or EOF(12)
+                Loop Until CurrArrays >= Instances
                 FileClose(12)
             Else
                 ' The raw-file path fills only channel 0, and only its voltage and current arrays.

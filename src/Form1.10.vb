@@ -504,9 +504,9 @@ Partial Public Class Form1
 
                                     .CompressionFactor = CompressionFactor
                                     .ValueCount = NoOfLines
-                                    ' Period is the spacing of the first two plotted points, so a
-                                    ' curve needs at least two points here.
-                                    .Period = ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)
+                                    ' Period is the row interval: the first two plotted points'
+                                    ' spacing over the rows per point, so a curve needs two here.
+                                    .Period = (ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)) / CompressionFactor
                                     .Rescannable = False
                                     .AutoRescan = False
                                     .Show()
@@ -554,7 +554,7 @@ Partial Public Class Form1
                                     .FileType = "csv"
                                     .CompressionFactor = CompressionFactor
                                     .ValueCount = NoOfLines
-                                    .Period = ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)
+                                    .Period = (ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)) / CompressionFactor
                                     .Rescannable = False
                                     .AutoRescan = False
                                     .Show()
@@ -610,7 +610,7 @@ Partial Public Class Form1
                                         .FileType = "csv"
                                         .CompressionFactor = CompressionFactor
                                         .ValueCount = NoOfLines
-                                        .Period = ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)
+                                        .Period = (ChDataCurve(k).XArray(1) - ChDataCurve(k).XArray(0)) / CompressionFactor
                                         .Rescannable = False
                                         .AutoRescan = False
                                         .Show()

@@ -185,7 +185,7 @@ Partial Public Class Form1
                                         ' Points past HighX - 1 are counted but not stored. This
                                         ' keeps the writes inside the arrays when the series holds
                                         ' more samples than the first file predicted.
-                                        If ArrayCount < (HighX - 1) Then
+                                        If ArrayCount < HighX Then
                                             ' X is the time at the start of the bucket. For
                                             ' example, a Period of 0.001 s and a GapSize of 10 put
                                             ' point 5 at 0.05 s.
@@ -225,7 +225,7 @@ Partial Public Class Form1
                                         If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
                                         If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
                                         If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
-                                        If ArrayCount < (HighX - 1) Then
+                                        If ArrayCount < HighX Then
                                             CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                             CurrentFile.YArray(ArrayCount) = CurrentTemp
                                             VoltageFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
@@ -258,7 +258,7 @@ Partial Public Class Form1
                                         If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
                                         If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
                                         If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
-                                        If ArrayCount < (HighX - 1) Then
+                                        If ArrayCount < HighX Then
                                             CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                             CurrentFile.YArray(ArrayCount) = CurrentTemp
                                             VoltageFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
@@ -277,8 +277,7 @@ Partial Public Class Form1
                     fs.Close()
                 Next
                 ' Slots that were never written keep an X of 0, so trailing zeros are trimmed to
-                ' make the last element the last real time. This includes the final slot, which
-                ' the ArrayCount < HighX - 1 guard never fills. The first point also has X = 0,
+                ' make the last element the last real time. The first point also has X = 0,
                 ' which is why only the tail is tested.
                 Do While CurrentFile.XArray(CurrentFile.XArray.Length - 1) = 0
                     ReDim Preserve CurrentFile.XArray(0 To (CurrentFile.XArray.Length - 2))
@@ -439,7 +438,7 @@ Partial Public Class Form1
                             If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
                             If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
                             If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
-                            If ArrayCount < (HighX - 1) Then
+                            If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
                                 VoltageFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
@@ -476,7 +475,7 @@ Partial Public Class Form1
                             If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
                             If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
                             If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
-                            If ArrayCount < (HighX - 1) Then
+                            If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
                                 VoltageFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
@@ -516,7 +515,7 @@ Partial Public Class Form1
                             If CurrentTemp < SingleMin AndAlso CurrentTemp > -10 Then SingleMin = CurrentTemp
                             If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
                             If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
-                            If ArrayCount < (HighX - 1) Then
+                            If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
                                 VoltageFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
@@ -531,8 +530,7 @@ Partial Public Class Form1
                     Loop Until fs.Position >= fs.Length - 7
             End Select
             ' Slots that were never written keep an X of 0, so trailing zeros are trimmed to make
-            ' the last element the last real time. This includes the final slot, which the
-            ' ArrayCount < HighX - 1 guard never fills.
+            ' the last element the last real time.
             Do While CurrentFile.XArray(CurrentFile.XArray.Length - 1) = 0
                 ReDim Preserve CurrentFile.XArray(0 To (CurrentFile.XArray.Length - 2))
                 ReDim Preserve CurrentFile.YArray(0 To (CurrentFile.YArray.Length - 2))

@@ -153,14 +153,13 @@ Partial Public Class Form1
                                 If TypicalVoltage < VoltageMin Then VoltageMin = TypicalVoltage
 
                                 'check if array is big enough
-                                If MaxReadings < RemainingCount - 1 Then
-                                    ' The last slot, RemainingCount - 1, is never written, so it
-                                    ' and any slot after the last block keep X = 0. X is the time
-                                    ' at the end of the block: with a period of 0.001 s and 5000
-                                    ' samples counted so far, X = 5 s.
-                                    TempCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                If MaxReadings < RemainingCount Then
+                                    ' Any slot after the last block keeps X = 0. X is the time
+                                    ' of the block's last sample: with a period of 0.001 s and
+                                    ' 5000 samples counted so far, X = 4.999 s.
+                                    TempCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempCurve.YArray(MaxReadings) = TypicalCurrent
-                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempVCurve.YArray(MaxReadings) = TypicalVoltage
                                 End If
 
@@ -227,10 +226,10 @@ Partial Public Class Form1
                                 If TypicalVoltage < VoltageMin Then VoltageMin = TypicalVoltage
 
                                 'check if array is big enough
-                                If MaxReadings < RemainingCount - 1 Then
-                                    TempCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                If MaxReadings < RemainingCount Then
+                                    TempCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempCurve.YArray(MaxReadings) = TypicalCurrent
-                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempVCurve.YArray(MaxReadings) = TypicalVoltage
                                 End If
 
@@ -295,10 +294,10 @@ Partial Public Class Form1
                                 If TypicalVoltage < VoltageMin Then VoltageMin = TypicalVoltage
 
                                 'check if array is big enough
-                                If MaxReadings < RemainingCount - 1 Then
-                                    TempCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                If MaxReadings < RemainingCount Then
+                                    TempCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempCurve.YArray(MaxReadings) = TypicalCurrent
-                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * _PointCount(Channel - 1)
+                                    TempVCurve.XArray(MaxReadings) = ChartPeriod * (_PointCount(Channel - 1) - 1)
                                     TempVCurve.YArray(MaxReadings) = TypicalVoltage
                                 End If
 
@@ -336,6 +335,10 @@ Partial Public Class Form1
                     ' everything since the chart started.
                     If .IsNew Then
 
+                        ' Block size and period come first: AddTrace spaces a trace of one block by them.
+                        .CompressionFactor = LiveChartCompressionFactor
+                        .Period = ChartPeriod
+
                         'make sure axes are fitting
                         If CurrentDataCheckBox.Checked Then
                             .YAxisMin = CurrentMin
@@ -359,9 +362,7 @@ Partial Public Class Form1
 
                         'statistics: set initial number of files processed
                         .FileCount = 1
-                        .CompressionFactor = LiveChartCompressionFactor
                         .ValueCount = PointCount
-                        .Period = ChartPeriod
 
                         'add title for statistics
                         If LiveStatisticsCheckBox.Checked Then LiveValueBox(Channel - 1).Title = SCPI_Line(1) + " " + SCPI_Line(2).Substring(SCPI_Line(2).IndexOf("/") + 1) + "  Ch" + Channel.ToString + "  " + FLogStartTime.ToString

@@ -433,9 +433,6 @@ Partial Public Class Form1
                     StartString = LineInput(33)
                     If Not EOF(33) Then
                         RecString = LineInput(33)
-                        ' This count seeds the CSV timestamps. When the .inf has a fourth line,
-                        ' CSV times start at nPixels times SamplePeriod rather than at 0.
-                        nPixels = CLng(Val(RecString))
                     End If
                 End If
                 FileClose(33)

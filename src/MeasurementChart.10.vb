@@ -17,7 +17,7 @@ Partial Public Class MeasurementChart
     Public Sub AddTrace(ByVal TraceData As Diagram.Curve, ByVal TraceName As String, ByVal Kind As TraceType, Optional ByVal Channel As Integer = 0)
         Try
             Dim Count As Integer = CurveLength(TraceData)
-            Dim Interval As Double = CurveInterval(TraceData, If(_Period > 0, _Period, 1.0))
+            Dim Interval As Double = CurveInterval(TraceData, If(_Period > 0, _Period * _CompressionFactor, 1.0))
             Dim PlotCount As Integer = WaveformGraph1.Plots.Count
             PrepareTrace(Interval, TraceName, Kind, Channel)
             ' PrepareTrace logs its own errors, so only a plot it really added gets the data. Evenly

@@ -132,7 +132,7 @@ Public Class ChartTests
         Return UI.Run(Function() Boxes.Select(Function(B) B.Text).ToArray)
     End Function
 
-    ''' <summary>A pulse train: 0.1 A, every other 0.1 s 0.5 A, at 5 V; 200 samples at 100 Hz, shown from 0 to 1.98 s.</summary>
+    ''' <summary>A pulse train: 0.1 A, every other 0.1 s 0.5 A, at 5 V; 200 samples at 100 Hz, shown from 0 to 1.99 s.</summary>
     Private Shared Function PulseFile() As String
         App.NewAppData()
         Return WriteRaw("pulse", 100, 200, Function(N) If((N \ 10) Mod 2 = 1, 0.5F, 0.1F))
@@ -142,18 +142,18 @@ Public Class ChartTests
     Public Sub NavigatesZoomsAndPans()
         Dim C = OpenRaw(PulseFile(), AutoRescan:=False)
         Try
-            Assert.Equal(1.98, View(C).Maximum, 6)
+            Assert.Equal(1.99, View(C).Maximum, 6)
             Hold(C.EnlargeButton)
-            Assert.Equal(0.98 * 1.98, View(C).Maximum - View(C).Minimum, 6)
-            Assert.Equal(0.99, (View(C).Maximum + View(C).Minimum) / 2, 6)
+            Assert.Equal(0.98 * 1.99, View(C).Maximum - View(C).Minimum, 6)
+            Assert.Equal(0.995, (View(C).Maximum + View(C).Minimum) / 2, 6)
             Dim Before = View(C).Minimum
             Hold(C.RightButton)
-            Assert.Equal(Before + 0.005 * 0.98 * 1.98, View(C).Minimum, 6)
+            Assert.Equal(Before + 0.005 * 0.98 * 1.99, View(C).Minimum, 6)
             UI.Run(Sub() C.LeftEndButton.PerformClick())
             Assert.Equal(0, View(C).Minimum, 6)
             UI.Run(Sub() C.RightEndButton.PerformClick())
-            Assert.Equal(1.98, View(C).Maximum, 6)
-            Assert.Equal(0.98 * 1.98, View(C).Maximum - View(C).Minimum, 6)
+            Assert.Equal(1.99, View(C).Maximum, 6)
+            Assert.Equal(0.98 * 1.99, View(C).Maximum - View(C).Minimum, 6)
 
             Dim Start = View(C).Minimum
             UI.Run(Sub() C.WaveformGraph1.ZoomToSelection(0.5, 1.0))
@@ -163,11 +163,11 @@ Public Class ChartTests
             AssertView(C, 0.5, 1.0)
             UI.Run(Sub() C.WaveformGraph1.ZoomToSelection(0.6, 0.8))
             UI.Run(Sub() C.UnzoomToolStripMenuItem.PerformClick())
-            AssertView(C, Start, 1.98)
+            AssertView(C, Start, 1.99)
             Assert.False(UI.Run(Function() C.ZoomOutToolStripMenuItem.Enabled))
 
             UI.Run(Sub() C.ShowAllButton.PerformClick())
-            AssertView(C, 0, 1.98)
+            AssertView(C, 0, 1.99)
         Finally
             App.Close()
         End Try
@@ -215,20 +215,20 @@ Public Class ChartTests
             UI.Run(Sub() C.RescanButton.PerformClick())
             Assert.Equal(0.4, UI.Run(Function() C.WaveformGraph1.Plots(0).GetXData.Last), 6)
             UI.Run(Sub() C.RightEndButton.PerformClick())
-            AssertView(C, 1.93, 1.98)
+            AssertView(C, 1.94, 1.99)
             Assert.True(UI.Run(Function() C.RescanButton.Enabled))
             UI.Run(Sub() C.RescanButton.PerformClick())
             UI.Run(Sub()
                        Dim X = C.WaveformGraph1.Plots(1).GetXData
-                       Assert.Equal(1.68, X(0), 6)
-                       Assert.Equal(1.98, X.Last, 6)
+                       Assert.Equal(1.69, X(0), 6)
+                       Assert.Equal(1.99, X.Last, 6)
                        Assert.False(C.RescanButton.Enabled)
                        ' Sample 195 lies in a 0.5 A pulse.
                        Cursor(C, 0).XPosition = 1.95
                        Assert.Equal(1.95, Cursor(C, 0).XPosition, 6)
                        Assert.Equal(0.5, Cursor(C, 0).YPosition, 6)
                    End Sub)
-            AssertView(C, 1.93, 1.98)
+            AssertView(C, 1.94, 1.99)
         Finally
             App.Close()
         End Try
@@ -255,7 +255,7 @@ Public Class ChartTests
             UI.Run(Sub() C.XToLeftButton.PerformClick())
             UI.Run(Sub() C.OToRightButton.PerformClick())
             Assert.Equal(0, Cursor(C, 0).XPosition, 6)
-            Assert.Equal(1.98, Cursor(C, 5).XPosition, 6)
+            Assert.Equal(1.99, Cursor(C, 5).XPosition, 6)
             UI.Run(Sub() C.CenterXButton.PerformClick())
             Assert.Equal(0.99, Cursor(C, 0).XPosition, 6)
 
@@ -264,7 +264,7 @@ Public Class ChartTests
             UI.Run(Sub() C.ShowHorizontalCursorsToolStripMenuItem.PerformClick())
             Assert.True(Cursor(C, 2).Visible And Cursor(C, 3).Visible)
             Assert.Equal(0.66, Cursor(C, 2).XPosition, 6)
-            Assert.Equal(1.32, Cursor(C, 3).XPosition, 6)
+            Assert.Equal(1.33, Cursor(C, 3).XPosition, 6)
             ' Hiding X also disables what needs both cursors.
             UI.Run(Sub() C.ShowXButton.PerformClick())
             Assert.False(UI.Run(Function() Cursor(C, 0).Visible Or C.CalcButton.Enabled))
@@ -348,6 +348,30 @@ Public Class ChartTests
                        C.WaveformGraph1.ZoomToSelection(31, 33)
                        Assert.True(C.RescanToolStripMenuItem.Available And C.RescanToolStripMenuItem.Enabled)
                    End Sub)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
+    ' Jobs 23, 37-43 on a log of 15000 rows or more, charted one point to every two rows
+    <Fact>
+    Public Sub CsvChartsOfLongLogsCountTheirRowsByTheRowInterval()
+        App.NewAppData()
+        Dim Log = WriteCsv(20000, Function(N) {5, If(N < 1500, 1.0, 2.0)})
+        Dim C = OpenCsv(False, Log, AutoRescan:=False).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
+        Try
+            UI.Run(Sub()
+                       C.ShowAllButton.PerformClick()
+                       Assert.Equal(1999.9, C.WaveformGraph1.Plots(0).GetXData.Last, 6)
+                       C.ShowXButton.PerformClick()
+                       C.ShowOButton.PerformClick()
+                       Cursor(C, 1).XPosition = 100
+                       Cursor(C, 0).XPosition = 200
+                       C.CalcButton.PerformClick()
+                   End Sub)
+            ' 500 rows of 1 A, then 501 of 2 A.
+            Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)
+            Assert.Equal({"1.5005 A", "150.20 As"}, Texts(V.AverageCurrentTextBox, V.ChargeTextBox))
         Finally
             App.Close()
         End Try

@@ -156,6 +156,8 @@ Public Class FastLoggingTests
                 Dim Lines = Export(Main, Path.Combine(App.WorkingFolder, "result-Ch1.raw"), Path.Combine(App.WorkingFolder, "result.csv"), Main.SingleFileRadioButton)
                 Assert.Equal("#Logging Sample Rate,1000", Lines(0))
                 Assert.NotEqual("#Logging Start,", Lines(1))
+                ' Its times start at 0, not at the count of values its .inf ends with.
+                Assert.Equal("0,5,0.5", Lines(3))
             Finally
                 App.Close()
             End Try
@@ -192,6 +194,7 @@ Public Class FastLoggingTests
                 ' A Windows path, as the dialog gives there (the chart titles are cut at the last "\").
                 Dim Core = Folder & "\" & Path.GetFileName(Folder) & "_1_"
                 Dim Parts = Directory.GetFiles(Folder, "*.raw").Length
+                Dim Samples = Directory.GetFiles(Folder, "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 UI.FileAnswers.Enqueue(Folder & "\" & Path.GetFileName(Directory.GetFiles(Folder, "*.raw").Max))
                 UI.Run(Sub()
                            Main.SampleRateComboBox.SelectedIndex = 0
@@ -206,6 +209,8 @@ Public Class FastLoggingTests
                            Assert.Equal(Parts, Chart.FileCount)
                            Assert.Equal(0.5, Chart.YAxisMax, 5)
                            Assert.Equal(5.0, Chart.Y2AxisMin, 5)
+                           ' Every sample is charted, the last one too.
+                           Assert.Equal((Samples - 1) * 0.001, Chart.WaveformGraph1.Plots(0).GetXData.Last, 6)
                        End Sub)
                 ' A single part takes the rate from the run's .meta.
                 UI.FileAnswers.Enqueue(Core & "1.raw")
@@ -316,13 +321,13 @@ Public Class FastLoggingTests
         Return Plot.GetXData.Select(Function(X) New NationalInstruments.UI.XYCursor With {.Plot = Plot, .XPosition = X}.YPosition).ToArray
     End Function
 
-    ''' <summary>Live chart and statistics on, chart length 1000 s: 1 kSa/s gives blocks of 10 samples, which straddle the parts.</summary>
-    Private Shared Sub LiveRun(ByVal Main As NorteVan.Form1, ByVal Compression As RadioButton, ByVal Statistics As Boolean)
+    ''' <summary>Live chart and statistics on, by default chart length 1000 s: 1 kSa/s gives blocks of 10 samples, which straddle the parts.</summary>
+    Private Shared Sub LiveRun(ByVal Main As NorteVan.Form1, ByVal Compression As RadioButton, ByVal Statistics As Boolean, Optional ByVal Length As Integer = 1000)
         UI.Run(Sub()
                    Compression.Checked = True
                    Main.LiveChartCheckBox.Checked = True
                    Main.LiveStatisticsCheckBox.Checked = Statistics
-                   Main.ChartLengthNumericUpDown.Value = 1000
+                   Main.ChartLengthNumericUpDown.Value = Length
                End Sub)
         Acquire(Main)
     End Sub
@@ -343,10 +348,34 @@ Public Class FastLoggingTests
                            For Each Chart In Charts
                                Dim Channel = If(Chart.Dock = DockStyle.Fill, 1, 2)
                                Dim Current = Values(Chart.WaveformGraph1.Plots(0))
-                               Assert.True(Current.Length > 50, "points: " & Current.Length)
+                               ' Every block is charted, the last of each part too, at the time of its last sample.
+                               Dim Samples = Directory.GetFiles(RunFolder(), Path.GetFileName(RunFolder()) & "_" & Channel & "_*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
+                               Assert.Equal(Samples \ 10, Current.Length)
+                               Assert.Equal((Samples - 1) * 0.001, Chart.WaveformGraph1.Plots(0).GetXData.Last, 6)
                                Assert.All(Current, Sub(I) Assert.Equal(0.4 + 0.1 * Channel, I, 4))
                            Next
                        End Sub)
+            Finally
+                App.Close()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LiveChartOfBlocksAsLongAsAPartKeepsLogging()
+        Using Device As New Instrument()
+            Dim Main = Open(Device, 1)
+            Try
+                ' Chart length 20000 s: blocks of 200 samples, one to a part of 250.
+                LiveRun(Main, Main.AverageRadioButton, False, 20000)
+                Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
+                Assert.InRange(Samples, 1000, 1700)
+                ' The blocks lie 0.2 s apart, within the run, so the whole waveform's histogram is drawn.
+                Dim Chart = OpenForms(Of NorteVan.MeasurementChart).Single
+                Dim X = UI.Run(Function() Chart.WaveformGraph1.Plots(0).GetXData)
+                Assert.Equal(0.2, X(1) - X(0), 6)
+                UI.Run(Sub() Chart.EntireWaveformToolStripMenuItem.PerformClick())
+                Assert.Single(OpenForms(Of NorteVan.StatisticsChart))
             Finally
                 App.Close()
             End Try

@@ -8,7 +8,7 @@ Imports System.Windows.Forms.DataVisualization.Charting
 ''' Form1 opens from a raw fast-log file, and the Diagram window (48).
 ''' </summary>
 Public Class HistogramTests
-    ' Ten samples at 1 kSa/s. The chart (and so "Entire Waveform") holds the first nine.
+    ' Ten samples at 1 kSa/s. The chart (and so "Entire Waveform") holds all ten.
     Private Shared ReadOnly Current As Single() = {0, 0, 0.3004, 0.5004, 0.5004, 0.5004, 1, 1, 1, 1}
 
     ''' <summary>Writes a raw fast-log file (Single pairs U, I) with its .meta and returns its path.</summary>
@@ -87,20 +87,20 @@ Public Class HistogramTests
                        Dim Main = NorteVan.My.MyProject.Forms.Form1
                        Assert.True(Main.ShowCurrentHistogram And Main.ShowPDF And Main.ShowCDF And Main.ShowCCDF)
                        Assert.False(Main.ShowVoltageHistogram Or Main.ShowPowerHistogram)
-                       ' Of nine samples, two lie at the minimum 0 A and three at the maximum 1 A.
+                       ' Of ten samples, two lie at the minimum 0 A and four at the maximum 1 A.
                        Dim Pdf = Ys(Forms(Of NorteVan.StatisticsChart).Single.Chart1.Series(0))
                        Assert.Equal(1000, Pdf.Length)
-                       Assert.Equal(200 / 9, Pdf(0), 6)
-                       Assert.Equal(300 / 9, Pdf(999), 6)
+                       Assert.Equal(20, Pdf(0), 6)
+                       Assert.Equal(40, Pdf(999), 6)
                        Assert.Equal(100, Pdf.Sum, 6)
                        Dim Dists = Forms(Of NorteVan.DistributionChart)()
                        Assert.Equal(2, Dists.Count)
                        Dim Cdf = Ys(Dists.Single(Function(D) Not D.Complementary).Chart1.Series(0))
                        Dim Ccdf = Ys(Dists.Single(Function(D) D.Complementary).Chart1.Series(0))
-                       Assert.Equal(200 / 9, Cdf(0), 6)
-                       Assert.Equal(600 / 9, Cdf(998), 6)
+                       Assert.Equal(20, Cdf(0), 6)
+                       Assert.Equal(60, Cdf(998), 6)
                        Assert.Equal(100, Cdf(999), 6)
-                       Assert.Equal(700 / 9, Ccdf(0), 6)
+                       Assert.Equal(80, Ccdf(0), 6)
                        Assert.Equal(0, Ccdf(999), 6)
                    End Sub)
         Finally
@@ -134,13 +134,13 @@ Public Class HistogramTests
             Assert.Equal({"0", "0.001", "2"}, Bins(0))
             Assert.Equal("1", Bins(300)(2))
             Assert.Equal("3", Bins(500)(2))
-            Assert.Equal({"0.999", "1", "3"}, Bins(999))
-            Assert.Equal(9, Bins.Sum(Function(B) CInt(B(2))))
+            Assert.Equal({"0.999", "1", "4"}, Bins(999))
+            Assert.Equal(10, Bins.Sum(Function(B) CInt(B(2))))
             ' A constant voltage gets a range of 1 % above it, all in the first bin; .txt is
             ' tab-separated.
             Dim Volts = SaveData(Charts.Single(Function(C) C.XTitle.StartsWith("Voltage")).SaveHistogramDataAsToolStripMenuItem, Path.Combine(Folder, "u.txt"))
             Assert.Equal("From" & vbTab & "to" & vbTab & "Occurence", Volts(2))
-            Assert.Equal({"5", "5.00005", "9"}, Volts(3).Split(CChar(vbTab)))
+            Assert.Equal({"5", "5.00005", "10"}, Volts(3).Split(CChar(vbTab)))
             Assert.Equal("5.05", Volts(1002).Split(CChar(vbTab))(1))
         Finally
             App.Close()
@@ -185,7 +185,7 @@ Public Class HistogramTests
             Dim Data = SaveData(Menu.Single(Function(M) M.Text.StartsWith("Save Histogram Data")), Path.Combine(Folder, "cdf.txt"))
             Assert.Equal({"1GP122 Histogram Data", "Current", "From" & vbTab & "to" & vbTab & "Occurence"}, Data.Take(3))
             Assert.Equal(1003, Data.Length)
-            Assert.Equal("3", Data(1002).Split(CChar(vbTab))(2))
+            Assert.Equal("4", Data(1002).Split(CChar(vbTab))(2))
         Finally
             App.Close()
         End Try
@@ -202,7 +202,7 @@ Public Class HistogramTests
                        Dim Axis = Pdf.Chart1.ChartAreas(0).AxisY
                        Pdf.LogarithmicVerticalAxisToolStripMenuItem.PerformClick()
                        Assert.True(Axis.IsLogarithmic And Pdf.LogarithmicVerticalAxisToolStripMenuItem.Checked)
-                       ' 33 % at most: the axis ends at the next decade, 100 %.
+                       ' 40 % at most: the axis ends at the next decade, 100 %.
                        Assert.Equal(100, Axis.Maximum)
                        Pdf.LogarithmicVerticalAxisToolStripMenuItem.PerformClick()
                        Assert.False(Axis.IsLogarithmic Or Pdf.LogarithmicVerticalAxisToolStripMenuItem.Checked)
@@ -273,15 +273,15 @@ Public Class HistogramTests
                        Dim Box = Forms(Of NorteVan.ModeBox).Single
                        Dim Results = Box.ModeResults.Rows
                        Assert.Equal(4, Results.Count)
-                       ' Nine samples of 1 ms at 4 V: 4 of 0.1 A, 3 of 0.5 A, 2 of 2 A.
-                       Dim Expected = {({0.004, 0.0004, 0.0016}), ({0.003, 0.0015, 0.006}), ({0.002, 0.004, 0.016})}
+                       ' Ten samples of 1 ms at 4 V: 4 of 0.1 A, 3 of 0.5 A, 3 of 2 A.
+                       Dim Expected = {({0.004, 0.0004, 0.0016}), ({0.003, 0.0015, 0.006}), ({0.003, 0.006, 0.024})}
                        For M = 0 To 2
                            Assert.Equal(Expected(M)(0), CDbl(Results(M)("Time")), 9)
                            Assert.Equal(Expected(M)(1), CDbl(Results(M)("UsedCapacity")), 9)
                            Assert.Equal(Expected(M)(2), CDbl(Results(M)("UsedEnergy")), 9)
-                           Assert.Equal(Expected(M)(0) / 0.009, CDbl(Results(M)("TimeShare")), 6)
-                           Assert.Equal(Expected(M)(1) / 0.0059, CDbl(Results(M)("CapacityShare")), 6)
-                           Assert.Equal(Expected(M)(2) / 0.0236, CDbl(Results(M)("EnergyShare")), 6)
+                           Assert.Equal(Expected(M)(0) / 0.01, CDbl(Results(M)("TimeShare")), 6)
+                           Assert.Equal(Expected(M)(1) / 0.0079, CDbl(Results(M)("CapacityShare")), 6)
+                           Assert.Equal(Expected(M)(2) / 0.0316, CDbl(Results(M)("EnergyShare")), 6)
                        Next
                        Assert.Equal(0.5, CDbl(Results(1)("AverageCurrent")), 6)
                        Assert.Equal(0, CDbl(Results(3)("Time")))
@@ -323,27 +323,57 @@ Public Class HistogramTests
                        D.SaveScreenshot(Path.Combine(Folder, "api.png"), Imaging.ImageFormat.Png)
                        D.Logo = "logo.png"
                        Assert.Equal("logo.png", D.Logo)
-                       ' A zoom offers Rescan, which reads 4 ... 11 ms of the shown 4 ... 12 ms from the file.
+                       ' A zoom offers Rescan, which reads the shown 4 ... 12 ms from the file.
                        D.Chart1.ZoomToSelection(0.004, 0.012)
                        Assert.True(D.ZoomOutToolStripMenuItem.Enabled And D.UnzoomToolStripMenuItem.Enabled And D.RescanToolStripMenuItem.Enabled)
                        D.RescanToolStripMenuItem.PerformClick()
-                       Assert.Equal(Enumerable.Range(4, 8).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.Equal(Enumerable.Range(4, 9).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
                        Assert.False(D.RescanToolStripMenuItem.Enabled)
                        ' Zoom Out returns to the full range and reads it again, the zoomed level
                        ' having been rescanned; Unzoom undoes a new zoom without reading.
                        D.ZoomOutToolStripMenuItem.PerformClick()
                        Assert.Equal(0, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMinimum)
-                       Assert.Equal(Enumerable.Range(0, 19).Select(Function(K) CDbl(Amps(K))), Ys(D.Chart1.Series(0)))
+                       Assert.Equal(Amps.Select(Function(A) CDbl(A)), Ys(D.Chart1.Series(0)))
                        Assert.False(D.ZoomOutToolStripMenuItem.Enabled Or D.UnzoomToolStripMenuItem.Enabled)
                        D.Chart1.ZoomToSelection(0.002, 0.006)
                        D.UnzoomToolStripMenuItem.PerformClick()
                        Assert.Equal(0.019, D.Chart1.ChartAreas(0).AxisX.ScaleView.ViewMaximum, 9)
-                       Assert.Equal(19, D.Chart1.Series(0).Points.Count)
+                       Assert.Equal(20, D.Chart1.Series(0).Points.Count)
                    End Sub)
             UI.FileAnswers.Enqueue(Path.Combine(Folder, "menu.bmp"))
             UI.Run(Sub() D.SaveScreenshotToolStripMenuItem.PerformClick())
             Assert.Equal("BM", System.Text.Encoding.ASCII.GetString(File.ReadAllBytes(Path.Combine(Folder, "menu.bmp")), 0, 2))
             Assert.Equal(&H89, File.ReadAllBytes(Path.Combine(Folder, "api.png"))(0))
+        Finally
+            UI.Run(Sub() D?.Close())
+            App.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DiagramZoomOutRereadsEveryRowOfACsvLog()
+        App.NewAppData()
+        App.Start()
+        ' 400 rows 0.1 s apart, Ch1 current N A.
+        Dim Log = Path.Combine(App.AppData, "diag.csv")
+        File.WriteAllLines(Log, {"Timestamp,U1[V],I1[A],P1[W]"}.Concat(Enumerable.Range(0, 400).Select(Function(N) New Date(2024, 1, 1, 10, 0, 0).AddSeconds(N * 0.1).ToString("HH:mm:ss.f") & ",5," & N & "," & 5 * N)))
+        Dim D As NorteVan.Diagram = Nothing
+        Try
+            D = UI.Run(Function()
+                           Dim Diagram As New NorteVan.Diagram With {.CoreFileName = Log, .Period = 0.1, .CompressionFactor = 2}
+                           Diagram.ClearTraces()
+                           Diagram.XAxisMin = 0
+                           Diagram.XAxisMax = 39.9
+                           Diagram.AddTrace(New NorteVan.Diagram.Curve With {.XArray = {0, 39.9}, .YArray = {0, 399}}, "Current", NorteVan.Diagram.TraceType.Current)
+                           Diagram.Show()
+                           Return Diagram
+                       End Function)
+            UI.Run(Sub()
+                       D.Chart1.ZoomToSelection(10, 20)
+                       D.RescanToolStripMenuItem.PerformClick()
+                       D.ZoomOutToolStripMenuItem.PerformClick()
+                       Assert.Equal(Enumerable.Range(0, 400).Select(Function(N) CDbl(N)), Ys(D.Chart1.Series(0)))
+                   End Sub)
         Finally
             UI.Run(Sub() D?.Close())
             App.Close()
