@@ -345,23 +345,31 @@ Public Class ChartTests
         End Try
     End Sub
 
+    ''' <summary>Runs Calculate between the cursors at both ends, Pulse, a histogram and Modes (Low up to 0.65 A, High
+    ''' above) on the whole chart.</summary>
+    Friend Shared Sub Analyse(ByVal C As NorteVan.MeasurementChart)
+        UI.Run(Sub()
+                   Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
+                   If Modes.Rows.Count = 0 Then
+                       Modes.Rows.Add("Low", "0", "0.65")
+                       Modes.Rows.Add("High", "0.65", "2")
+                   End If
+                   C.ShowXButton.PerformClick()
+                   C.ShowOButton.PerformClick()
+                   C.XToLeftButton.PerformClick()
+                   C.OToRightButton.PerformClick()
+                   C.CalcButton.PerformClick()
+                   C.EntireWaveformToolStripMenuItem2.PerformClick()
+                   C.EntireWaveformToolStripMenuItem.PerformClick()
+                   C.EntireWaveformToolStripMenuItem3.PerformClick()
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub CsvChartsEvaluateTheWholeInterval()
         Dim C = OpenSquareWave()
         Try
-            UI.Run(Sub()
-                       Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
-                       Modes.Rows.Add("Low", "0", "0.5")
-                       Modes.Rows.Add("High", "0.5", "2")
-                       C.ShowXButton.PerformClick()
-                       C.ShowOButton.PerformClick()
-                       C.XToLeftButton.PerformClick()
-                       C.OToRightButton.PerformClick()
-                       C.CalcButton.PerformClick()
-                       C.EntireWaveformToolStripMenuItem2.PerformClick()
-                       C.EntireWaveformToolStripMenuItem.PerformClick()
-                       C.EntireWaveformToolStripMenuItem3.PerformClick()
-                   End Sub)
+            Analyse(C)
             ' Every row counts, the first and the last too: 24 As, 116 Ws, 400 currents (half of
             ' them at each level) and 39.9 s of modes.
             Dim V = UI.Run(Function() Application.OpenForms.OfType(Of NorteVan.ValueBox).Single)

@@ -159,45 +159,10 @@ Public Class DataCollectionTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub ChannelLiveChartShowsItsValuesAndStops()
-        Using Device As New Instrument("TORNETRA202")
-            Dim Main = StartCollecting(Device, False)
-            Try
-                UI.Run(Sub()
-                           Main.LiveChartCheckBox.Checked = True
-                           Main.DCCh1Button.PerformClick()
-                       End Sub)
-                Assert.True(UI.WaitFor(Function() Main.DCCh1Button.BackColor <> Drawing.Color.Cyan, 5000))
-                UI.Run(Sub()
-                           Dim Chart = Assert.Single(LiveCharts())
-                           Assert.Equal({3, 3}, Chart.WaveformGraph1.Plots.Cast(Of NationalInstruments.UI.XYPlot).Select(Function(P) P.GetXData.Length))
-                           Assert.Equal(6.0, Math.Round(Chart.Y2AxisMax, 3))
-                       End Sub)
-                Assert.Empty(UI.TakeMessages())
-            Finally
-                App.Close()
-            End Try
-        End Using
-    End Sub
-
-    ''' <summary>Runs Calculate (whole range), Pulse, a histogram and Modes (Low up to 0.65 A, High above) on the
-    ''' chart and rescans it.</summary>
+    ''' <summary>Analyses the whole chart as ChartTests.Analyse does and rescans it.</summary>
     Private Shared Sub Analyse(ByVal C As NorteVan.MeasurementChart)
+        ChartTests.Analyse(C)
         UI.Run(Sub()
-                   Dim Modes = NorteVan.My.MyProject.Forms.Form1.ModesTable
-                   If Modes.Rows.Count = 0 Then
-                       Modes.Rows.Add("Low", "0", "0.65")
-                       Modes.Rows.Add("High", "0.65", "2")
-                   End If
-                   C.ShowXButton.PerformClick()
-                   C.ShowOButton.PerformClick()
-                   C.XToLeftButton.PerformClick()
-                   C.OToRightButton.PerformClick()
-                   C.CalcButton.PerformClick()
-                   C.EntireWaveformToolStripMenuItem2.PerformClick()
-                   C.EntireWaveformToolStripMenuItem.PerformClick()
-                   C.EntireWaveformToolStripMenuItem3.PerformClick()
                    C.Rescannable = True
                    C.WaveformGraph1.ZoomToSelection(0, 0.15)
                    C.RescanToolStripMenuItem.PerformClick()
@@ -217,7 +182,8 @@ Public Class DataCollectionTests
                       End Function)
     End Function
 
-    ' Jobs 33 and 23, 37-43 on channel 3: the channel's live chart after Stop and its log's chart analyse its own columns
+    ' Jobs 33, 34 and 23, 37-43 on channel 3: the channel's live chart shows its values, and after Stop it and its
+    ' log's chart analyse the channel's own columns
     <Fact>
     Public Sub ChartsOfAChannelsOwnLogAnalyseThatChannel()
         Using Device As New Instrument("NGP804")
@@ -228,6 +194,11 @@ Public Class DataCollectionTests
                            Main.DCCh3Button.PerformClick()
                        End Sub)
                 Assert.True(UI.WaitFor(Function() Main.DCCh3Button.BackColor <> Drawing.Color.Cyan, 5000))
+                UI.Run(Sub()
+                           Dim Chart = Assert.Single(LiveCharts())
+                           Assert.Equal({3, 3}, Chart.WaveformGraph1.Plots.Cast(Of NationalInstruments.UI.XYPlot).Select(Function(P) P.GetXData.Length))
+                           Assert.Equal(8.4, Math.Round(Chart.Y2AxisMax, 3))
+                       End Sub)
                 Assert.Equal({"7.0000 V", "7.0000 V", 2, True, 3, 7.0}, Results(LiveCharts.Single))
                 UI.FileAnswers.Enqueue(Directory.GetFiles(App.WorkingFolder, "log-3_*.csv").Single)
                 UI.Run(Sub()
