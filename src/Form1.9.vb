@@ -378,7 +378,6 @@ Partial Public Class Form1
         Dim MetaFileName As String
         Dim InfDataFileName As String
         Dim InfFileName As String
-        Dim RecString As String = ""
         Dim StartString As String = ""
         Dim SampleRateString As String = ""
         Dim SamplePeriod As Double
@@ -431,9 +430,6 @@ Partial Public Class Form1
                     '' Derive sample period from info file entry
                     SamplePeriod = 1 / FLogSampleRate
                     StartString = LineInput(33)
-                    If Not EOF(33) Then
-                        RecString = LineInput(33)
-                    End If
                 End If
                 FileClose(33)
             End If
