@@ -79,9 +79,14 @@ Partial Public Class Form1
                 End If
 
                 ' Strips the last two underscore sections, so "run_01_" gives "run.inf". If this
-                ' file exists, its rate overrides the one read above.
+                ' file exists, its rate overrides the one read above. A name with only one
+                ' underscore section has no such file.
                 Dim FileNameConfig As String = CoreName.Remove(CoreName.LastIndexOf("_"c))
-                FileNameConfig = FileNameConfig.Remove(FileNameConfig.LastIndexOf("_"c)) + ".inf"
+                If FileNameConfig.Contains("_"c) Then
+                    FileNameConfig = FileNameConfig.Remove(FileNameConfig.LastIndexOf("_"c)) + ".inf"
+                Else
+                    FileNameConfig = String.Empty
+                End If
                 If File.Exists(FileNameConfig) Then
                     Try
                         FileOpen(1, FileNameConfig, OpenMode.Input)
@@ -395,6 +400,9 @@ Partial Public Class Form1
             TotalCount = Convert.ToInt32(fs.Length / 8)
             If TotalCount < 2 Then
                 MessageBox.Show("The file " + ControlChars.NewLine + PathName + ControlChars.NewLine + "does not contain data.")
+                bi = Nothing
+                fs.Close()
+                Exit Sub
             End If
             ' Aims at about 50,000 points for a single file. For example, 1,000,000 samples give
             ' 20 then 19.5, which rounds to a GapSize of 20 and 50,000 points.
