@@ -237,6 +237,7 @@ Partial Public Class Form1
                                 ' An SCPIException only marks its own row, so the script goes on.
                                 ' Any other exception ends the whole script.
                                 Try
+                                    Response = ""
                                     SCPIQuery(NGx, ScriptLine, Response)
                                 Catch ex As SCPIException
                                     Status = "SCPI Err"
