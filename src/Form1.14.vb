@@ -85,7 +85,6 @@ Partial Public Class Form1
                 CommandComboBox.Text = "*IDN?"
                 SCPIQuery(NGx, "*IDN?", ResponseString)
                 TORNETRAResponseTextBox.Text = ResponseString
-                VISAClose(NGx)
             Else
                 ' Error if you could not open the ID
                 MessageBox.Show("Could not open connection to the NGx." _
@@ -98,6 +97,8 @@ Partial Public Class Form1
                             , MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             MessageBox.Show(ex.ToString(), "*IDN?", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            VISAClose(NGx)
         End Try
 
         ' Runs after the Try because every exception is caught above, so the controls are always
@@ -601,7 +602,6 @@ Partial Public Class Form1
                     Else
                         SCPIWrite(NGx, CommandComboBox.Text)
                     End If
-                    VISAClose(NGx)
                     ' Added to the history only after the send succeeded. A failed send throws
                     ' past this line.
                     UpdateSCPICommands(CommandComboBox.Text)
@@ -620,6 +620,8 @@ Partial Public Class Form1
                             , MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             MessageBox.Show(ex.ToString(), "Snd Command", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            VISAClose(NGx)
         End Try
 
         UpdateNGMVISAStatusLabel()
@@ -642,7 +644,6 @@ Partial Public Class Form1
                     ' write ID string
                     SCPIQuery(NGx, CommandComboBox.Text, ResponseString)
                     TORNETRAResponseTextBox.Text = ResponseString
-                    VISAClose(NGx)
                     UpdateSCPICommands(CommandComboBox.Text)
                 Else
                     ' Error if you could not open the ID
@@ -659,6 +660,8 @@ Partial Public Class Form1
                             , MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch ex As Exception
             MessageBox.Show(ex.ToString(), "Snd Query", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            VISAClose(NGx)
         End Try
 
         UpdateNGMVISAStatusLabel()

@@ -18,9 +18,6 @@ Partial Public Class Form1
                 CommandComboBox.Text = "SYST:ERR?"
                 SCPIQuery(NGx, "SYST:ERR?", Response)
                 TORNETRAResponseTextBox.Text = Response
-                ' The session is closed after the query in every case, including one that was
-                ' already open before the click.
-                VISAClose(NGx)
             Else
                 MessageBox.Show("Could not open connection to the NGx." & vbNewLine & "Check connection and resource string!", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             End If
@@ -30,6 +27,10 @@ Partial Public Class Form1
             MessageBox.Show(exc1.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Catch exc As Exception
             MessageBox.Show(exc.ToString, "SYST:ERR?", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            ' The session is closed after the query in every case, including one that was
+            ' already open before the click.
+            VISAClose(NGx)
         End Try
 
         ' These run after either Catch, so the form is re-enabled after any error.

@@ -288,6 +288,8 @@ Public Class ConnectionTests
             Try
                 Send(Main, "FOO", Main.TORNETRASndCommandButton)
                 Assert.StartsWith("NorteVan.Form1+SCPIException: -113,""Undefined header""", UI.TakeMessages().Single())
+                ' The failed send closes its session too.
+                Assert.True(UI.WaitFor(Function() Connections(Device) = 0, 2000))
                 UI.Run(Sub() Main.TORNETRAErrButton.PerformClick())
                 Assert.Empty(UI.TakeMessages())
                 Assert.Equal("0,""No error""", UI.Run(Function() Main.TORNETRAResponseTextBox.Text))
