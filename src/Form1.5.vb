@@ -425,8 +425,8 @@ Partial Public Class Form1
                             End If
                         Loop
                     End If
-                    FileClose(33)
                 End If
+                FileClose(33)
             End If
         Catch x
             FileClose(33)

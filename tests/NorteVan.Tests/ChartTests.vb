@@ -173,6 +173,27 @@ Public Class ChartTests
         End Try
     End Sub
 
+    ''' <summary>A part of a series named with one underscore charts alone, at its .meta's rate, and with the whole
+    ''' series, in a working folder whose blacklist is empty.</summary>
+    <Fact>
+    Public Sub ChartsAPartAndItsSeriesBesideAnEmptyBlacklist()
+        App.NewAppData()
+        Directory.CreateDirectory(App.WorkingFolder)
+        File.WriteAllText(Path.Combine(App.WorkingFolder, "prohibit.txt"), "")
+        Dim Part = WriteRaw("run_1", 100, 50, Function(N) 0.1F)
+        WriteRaw("run_2", 100, 50, Function(N) 0.2F)
+        Dim C = OpenRaw(Part)
+        Try
+            Assert.Equal(0.01, UI.Run(Function() C.Period), 9)
+            Dim Main = App.Start()
+            UI.Run(Sub() Main.AllFilesRadioButton.Checked = True)
+            Dim Series = Show(Main, Part.Replace("/", "\"), 2).Single(Function(X) X IsNot C)
+            Assert.Equal(2, UI.Run(Function() Series.FileCount))
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub ChangesScaleAndRescansTheNewRange()
         Dim C = OpenRaw(PulseFile())
