@@ -181,6 +181,7 @@ Partial Public Class Form1
                         End If
 
                     Else
+                        VISA.viClose(Instr.InstrumentHandle)
                         Return False 'no response
 
                     End If
@@ -625,9 +626,11 @@ Partial Public Class Form1
 
 
                 Instr.Status = VISA.viReadToFile(Instr.InstrumentHandle, Destination, NumBytesRead, ActualNumBytesRead) 'Saves the actual size of the file
+                Dim FileStatus As Integer = Instr.Status
                 ' Consumes the single byte that follows the data block, so it is not left for the
                 ' next read.
                 VISARead(Instr, 1, Response)
+                Instr.Status = FileStatus
 
                 If Not (Instr.Status = VISA.VI_SUCCESS_TERM_CHAR Or Instr.Status = VISA.VI_SUCCESS Or Instr.Status = VISA.VI_SUCCESS_MAX_CNT) Then
                     Return False
@@ -654,6 +657,10 @@ Partial Public Class Form1
                             MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
 
+        Finally
+            If Instr.IsOpen AndAlso TORNETRAResourceComboBox.Text.StartsWith("ASRL") Then
+                VISA.viSetAttribute(Instr.InstrumentHandle, VISA.VI_ATTR_ASRL_END_IN, VISA.VI_ASRL_END_TERMCHAR)
+            End If
         End Try
     End Function
 
@@ -727,12 +734,12 @@ Partial Public Class Form1
 
             If Instr.IsOpen Then
 
-                ' SYST:ERR? returns one queued entry per call, so it is asked repeatedly until the
-                ' "0" (no error) entry comes back.
+                ' SYST:ERR? returns one queued entry per call, so it is asked repeatedly until an
+                ' entry with code 0 (no error) comes back or a read fails.
                 Do
                     VISAWrite(Instr, "SYST:ERR?" + ControlChars.Lf)
                     VISARead(Instr, Response)
-                Loop Until Response.StartsWith("0")
+                Loop Until Instr.Status <> VISA.VI_SUCCESS OrElse Val(Response) = 0
             Else
                 ' Abort if there is no open connection
                 MessageBox.Show("No connection open", "Connection Error", _
@@ -899,6 +906,7 @@ Partial Public Class Form1
                     Instr.Status = VISA.viFindNext(Findnext, connectionID)
                 End If
             Next
+            VISA.viClose(Findnext)
         End If
     End Sub
 
