@@ -86,7 +86,7 @@ Partial Public Class Form1
                 PrintLine(13, Date.Now.ToString & ": " & Text)
             End If
         Catch ex As Exception
-            ProgramLogging(ex.ToString)
+            Debug.WriteLine(ex.ToString)
         End Try
 
         ' Closing sits outside the Try so that it runs whether or not the write succeeded.
@@ -643,6 +643,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ProgramLogging(ex.ToString)
+        Finally
+            TriggerWin.Dispose()
         End Try
 
         Return RetVal
@@ -683,6 +685,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ProgramLogging(ex.ToString)
+        Finally
+            TriggerWin.Dispose()
         End Try
 
         Return RetVal
@@ -719,6 +723,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             ProgramLogging(ex.ToString)
+        Finally
+            TriggerWin.Dispose()
         End Try
 
         Return RetVal
