@@ -145,7 +145,7 @@ Partial Class RangingSettings
         'OkButton
         '
         Me.OkButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.OkButton.Location = New System.Drawing.Point(177, 98)
+        Me.OkButton.Location = New System.Drawing.Point(177, 169)
         Me.OkButton.Name = "OkButton"
         Me.OkButton.Size = New System.Drawing.Size(75, 23)
         Me.OkButton.TabIndex = 10
@@ -156,7 +156,7 @@ Partial Class RangingSettings
         '
         Me.DeclineButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DeclineButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.DeclineButton.Location = New System.Drawing.Point(95, 98)
+        Me.DeclineButton.Location = New System.Drawing.Point(95, 169)
         Me.DeclineButton.Name = "DeclineButton"
         Me.DeclineButton.Size = New System.Drawing.Size(75, 23)
         Me.DeclineButton.TabIndex = 9
@@ -166,7 +166,7 @@ Partial Class RangingSettings
         'ReadButton
         '
         Me.ReadButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ReadButton.Location = New System.Drawing.Point(14, 70)
+        Me.ReadButton.Location = New System.Drawing.Point(14, 140)
         Me.ReadButton.Margin = New System.Windows.Forms.Padding(2)
         Me.ReadButton.Name = "ReadButton"
         Me.ReadButton.Size = New System.Drawing.Size(75, 23)
@@ -177,7 +177,7 @@ Partial Class RangingSettings
         'LoadButton
         '
         Me.LoadButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.LoadButton.Location = New System.Drawing.Point(94, 70)
+        Me.LoadButton.Location = New System.Drawing.Point(94, 140)
         Me.LoadButton.Margin = New System.Windows.Forms.Padding(2)
         Me.LoadButton.Name = "LoadButton"
         Me.LoadButton.Size = New System.Drawing.Size(75, 23)
@@ -188,7 +188,7 @@ Partial Class RangingSettings
         'SaveButton
         '
         Me.SaveButton.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.SaveButton.Location = New System.Drawing.Point(177, 70)
+        Me.SaveButton.Location = New System.Drawing.Point(177, 140)
         Me.SaveButton.Margin = New System.Windows.Forms.Padding(2)
         Me.SaveButton.Name = "SaveButton"
         Me.SaveButton.Size = New System.Drawing.Size(75, 23)
