@@ -350,9 +350,10 @@ Partial Public Class Form1
                                 End If
                                 tString = LineInput(1)
                                 tDouble2 = Val(tString)
-                                ' Thresholds outside 0.000002..0.03 are ignored. The values set by
+                                ' An upshift threshold outside 0.000002..0.13 or a downshift threshold
+                                ' outside 0.000002..0.03 is ignored. The values set by
                                 ' DefaultAutorangeSettings before loading then stay in force.
-                                If tDouble2 >= 0.000002 And tDouble2 <= 0.03 Then
+                                If tDouble2 >= 0.000002 And tDouble2 <= 0.13 Then
                                     AutorangeSettings.UpshiftThreshold = tDouble2
                                 End If
                                 tString = LineInput(1)

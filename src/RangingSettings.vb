@@ -369,7 +369,7 @@ Public Class RangingSettings
                         Value = Val(Temp)
                         ' Out-of-range thresholds are skipped, leaving whatever a new
                         ' NGUAutorangeSettings holds.
-                        If Value >= 0.000002 And Value <= 0.03 Then
+                        If Value >= 0.000002 And Value <= 0.13 Then
                             TmpSettings.UpshiftThreshold = Value
                         End If
                         Temp = LineInput(1)

@@ -34,6 +34,9 @@ Public Class StartTests
         Dim Saved = Settings()
         Assert.Equal("RS_1GP122_SETUP", Saved(0))
         Assert.Contains(Resource, Saved)
+        ' An autorange upshift threshold of 100 ms (the default 20 µs is followed by the downshift 1.5 ms).
+        Saved(Enumerable.Range(0, Saved.Length - 1).Single(Function(N) Saved(N) = "2E-05" AndAlso Saved(N + 1) = "0.0015")) = "0.1"
+        File.WriteAllLines(Path.Combine(App.WorkingFolder, "settings.sup"), Saved)
 
         File.WriteAllLines(Path.Combine(App.WorkingFolder, "prohibit.txt"), {"TORNETRA_PROHIBIT", "*RST"})
         Session(Sub(Main)
