@@ -86,6 +86,23 @@ Public Class ValueBox
 
         Return ResultString
     End Function
+    ''' <summary>
+    ''' Reads back text written by Engineeringstring: the number in the current culture, a space,
+    ''' an optional SI prefix and the unit symbol. Other text falls back to the VB Val.
+    ''' </summary>
+    Private Function Val(ByVal Text As String) As Double
+        Dim Unit() As String = {"a", "f", "p", "n", "µ", "m", "", "k", "M", "G", "T"}
+        Dim Parts() As String = Text.Split(" "c)
+        Dim Number As Double
+        If Not Double.TryParse(Parts(0), Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, Number) Then
+            Return Microsoft.VisualBasic.Conversion.Val(Text)
+        End If
+        If Parts.Length > 1 AndAlso Parts(1).Length > 0 Then
+            Dim Index As Integer = Array.IndexOf(Unit, Parts(1).Substring(0, 1))
+            If Index >= 0 Then Number *= Math.Pow(10, 3 * (Index - 6))
+        End If
+        Return Number
+    End Function
     Property ShowCursors() As Boolean
         Get
             Return _ShowCursors
@@ -96,6 +113,12 @@ Public Class ValueBox
 
             If _ShowCursors = True Then
                 Me.Size = New Size(Me.Width, 350)
+                Me.LeftTimeLabel.Visible = True
+                Me.LeftTimeTextBox.Visible = True
+                Me.DeltaTimeLabel.Visible = True
+                Me.DeltaTimeTextBox.Visible = True
+                Me.RightTimeLabel.Visible = True
+                Me.RightTimeTextBox.Visible = True
             Else
                 ' The anchors must be set before the height change. A control anchored only to
                 ' Bottom keeps its distance to the bottom edge, so these controls move up with it
