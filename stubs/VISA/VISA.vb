@@ -2,7 +2,7 @@
 Option Strict On
 
 ''' <summary>
-''' The VISA calls NorteVan makes (Form1.6, Form1.7) over loopback TCP. INSTR and SOCKET resources carry plain
+''' The VISA calls NorteVan makes (Form1.Visa, Form1.Helpers) over loopback TCP. INSTR and SOCKET resources carry plain
 ''' SCPI; a per-session parser marks message ends (END) itself, so definite-length blocks may contain LF.
 ''' Discovery finds nothing; other interfaces are not found, without any network traffic.
 ''' </summary>

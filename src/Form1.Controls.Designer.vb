@@ -1,6 +1,74 @@
 Partial Class Form1
     Inherits System.Windows.Forms.Form
 
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents TORNETRAResponseTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents TORNETRAErrButton As System.Windows.Forms.Button
+    Friend WithEvents NGMIDNButton As System.Windows.Forms.Button
+    Friend WithEvents TORNETRASndQueryButton As System.Windows.Forms.Button
+    Friend WithEvents TORNETRASndCommandButton As System.Windows.Forms.Button
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents StatusStrip1 As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripTORNETRAStatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripComboBox1 As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents ProtocolComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents TabControl1 As System.Windows.Forms.TabControl
+    Friend WithEvents RCTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents ConnectionGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents LoggingTabPage As System.Windows.Forms.TabPage
+    Friend WithEvents LoggingConfigureGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents LoggingDataGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents LoggingControlGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents StandardLoggingGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents LoggingTimePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents LoggingDatePicker As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents LoggingDurationNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents LoggingCountNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents SpanModeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents DurationModeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents CountModeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents UnlimitedModeRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents LoggingStopButton As System.Windows.Forms.Button
+    Friend WithEvents LoggingStartButton As System.Windows.Forms.Button
+    Friend WithEvents LoggingSetButton As System.Windows.Forms.Button
+    Friend WithEvents TriggeredLoggingCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents LoggingIntervalNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents LoggingSaveButton As System.Windows.Forms.Button
+    Friend WithEvents LoggingDiagramButton As System.Windows.Forms.Button
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents LogFileComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents LoggingCh2CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents LoggingCh1CheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents TORNETRATimeSetButton As System.Windows.Forms.Button
+    Friend WithEvents SaveFileDialog1 As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents TORNETRAResourceComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents ToolStripCMWStatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents FindTORNETRAButton As System.Windows.Forms.Button
+    Friend WithEvents LoggingSpeedGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents FastSpeedRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents StandardSpeedRadioButton As System.Windows.Forms.RadioButton
+    Friend WithEvents FastLoggingGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents SampleRateComboBox As System.Windows.Forms.ComboBox
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents FLogDurationNumericUpDown As System.Windows.Forms.NumericUpDown
+    Friend WithEvents TriggeredFLogCheckBox As System.Windows.Forms.CheckBox
+    Friend WithEvents EnvironmentGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents Label47 As System.Windows.Forms.Label
+    Friend WithEvents WorkingFolderTextBox As System.Windows.Forms.TextBox
+    Friend WithEvents OpenFileDialog1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents FLogTimer As System.Windows.Forms.Timer
+    Friend WithEvents RangeGroupBox As System.Windows.Forms.GroupBox
+    Friend WithEvents CurrentAutoRangeRadioButton As System.Windows.Forms.RadioButton
     Friend WithEvents Current10mARangeRadioButton As System.Windows.Forms.RadioButton
     Friend WithEvents Current100mARangeRadioButton As System.Windows.Forms.RadioButton
     Friend WithEvents Current1ARangeRadioButton As System.Windows.Forms.RadioButton
