@@ -246,7 +246,7 @@ Public Class ChartTests
         End Try
     End Sub
 
-    ' Job 35: current -1 ... 0.1 A and voltage -18 ... 6 V, both axes mostly negative
+    ' Current -1 ... 0.1 A and voltage -18 ... 6 V, both axes mostly negative
     <Fact>
     Public Sub NegativeAxesSpanTheirData()
         App.NewAppData()
@@ -409,7 +409,7 @@ Public Class ChartTests
         End Try
     End Sub
 
-    ' Job 40: a µW power histogram, whose µ-prefixed grid interval reads back not quite its bin width
+    ' A µW power histogram, whose µ-prefixed grid interval reads back not quite its bin width
     <Fact>
     Public Sub HistogramsOpenForMicrowatts()
         App.NewAppData()
@@ -451,7 +451,7 @@ Public Class ChartTests
         End Try
     End Sub
 
-    ' Jobs 23, 37-43 on a log of 15000 rows or more, charted one point to every two rows
+    ' A log of 15000 rows or more, charted one point to every two rows
     <Fact>
     Public Sub CsvChartsOfLongLogsCountTheirRowsByTheRowInterval()
         App.NewAppData()
@@ -475,7 +475,7 @@ Public Class ChartTests
         End Try
     End Sub
 
-    ' Job 23: a log picked in the dialog (a "/" path here) after an invalid one
+    ' A log picked in the dialog (a "/" path here) after an invalid one
     <Fact>
     Public Sub ChartsAPickedLogOverItsTrueTimeSpanAfterAnInvalidOne()
         App.NewAppData()

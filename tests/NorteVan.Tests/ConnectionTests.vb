@@ -1,5 +1,5 @@
 ''' <summary>
-''' Finding, connecting and remote-controlling an instrument from the main window (jobs 5-18),
+''' Finding, connecting and remote-controlling an instrument from the main window,
 ''' against the stand-in instrument on a loopback port.
 ''' </summary>
 Public Class ConnectionTests

@@ -1,7 +1,7 @@
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Data collection from the PC on the Logging tab (jobs 32-34): the selected channels into one common file, each
+''' Data collection from the PC on the Logging tab: the selected channels into one common file, each
 ''' channel into its own file, and the live charts while collecting. The stand-in instrument's outputs measure
 ''' 5 V / 0.5 A on channel 1, 6 V / 0.6 A on channel 2 and 7 V / 0.7 A on channel 3.
 ''' </summary>
@@ -70,7 +70,6 @@ Public Class DataCollectionTests
         Assert.InRange(Stamp, Before.TimeOfDay - TimeSpan.FromSeconds(0.1), After.TimeOfDay)
     End Sub
 
-    ' Job 32
     <Fact>
     Public Sub CommonFileHoldsTheMeasuredValuesOfTheSelectedChannels()
         Using Device As New Instrument("TORNETRA202")
@@ -101,7 +100,6 @@ Public Class DataCollectionTests
         End Using
     End Sub
 
-    ' Job 33
     <Fact>
     Public Sub ChannelButtonCollectsIntoTheChannelsOwnFile()
         Using Device As New Instrument("TORNETRA202")
@@ -129,7 +127,7 @@ Public Class DataCollectionTests
         End Using
     End Sub
 
-    ' Job 34, on an instrument read channel by channel (INST OUTn), with a gap in the channel list
+    ' On an instrument read channel by channel (INST OUTn), with a gap in the channel list
     <Fact>
     Public Sub LiveChartShowsEachCollectedChannel()
         Using Device As New Instrument("NGE103B")
@@ -182,7 +180,7 @@ Public Class DataCollectionTests
                       End Function)
     End Function
 
-    ' Jobs 33, 34 and 23, 37-43 on channel 3: the channel's live chart shows its values, and after Stop it and its
+    ' On channel 3: the channel's live chart shows its values, and after Stop it and its
     ' log's chart analyse the channel's own columns
     <Fact>
     Public Sub ChartsOfAChannelsOwnLogAnalyseThatChannel()

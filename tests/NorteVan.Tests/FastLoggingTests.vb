@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Threading.Tasks
 
 ''' <summary>
-''' Fast logging from the Logging tab (jobs 24-31): Set, the NGU autorange dialog, acquisition,
+''' Fast logging from the Logging tab: Set, the NGU autorange dialog, acquisition,
 ''' target file, export, charts of raw files, live charts and live statistics.
 ''' </summary>
 Public Class FastLoggingTests

@@ -4,8 +4,8 @@ Imports System.Threading.Tasks
 Imports System.Windows.Forms.DataVisualization.Charting
 
 ''' <summary>
-''' Histogram windows (jobs 40, 45-47) and operation modes (42, 43) of a MeasurementChart that
-''' Form1 opens from a raw fast-log file, and the Diagram window (48).
+''' Histogram windows and operation modes of a MeasurementChart that
+''' Form1 opens from a raw fast-log file, and the Diagram window.
 ''' </summary>
 Public Class HistogramTests
     ' Ten samples at 1 kSa/s. The chart (and so "Entire Waveform") holds all ten.

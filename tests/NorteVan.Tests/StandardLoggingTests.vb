@@ -2,7 +2,7 @@ Imports System.Globalization
 Imports System.Reflection
 
 ''' <summary>
-''' Standard logging on the instrument from the Logging tab (jobs 19-23): Set, Start/Stop, the
+''' Standard logging on the instrument from the Logging tab: Set, Start/Stop, the
 ''' list of the instrument's log files, saving one to the PC and charting a log file.
 ''' </summary>
 Public Class StandardLoggingTests
@@ -83,7 +83,7 @@ Public Class StandardLoggingTests
                       End Function)
     End Function
 
-    ' Job 19: each mode sends its own settings; interval and trigger are sent with all of them.
+    ' Each mode sends its own settings; interval and trigger are sent with all of them.
     <Theory>
     <InlineData("COUN")>
     <InlineData("DUR")>
@@ -120,7 +120,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 20: a Count run ends by itself; the program sees the end and lists the new file.
+    ' A Count run ends by itself; the program sees the end and lists the new file.
     <Fact>
     Public Sub CountRunEndsAndListsItsFile()
         App.NewAppData()
@@ -146,7 +146,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 20 after a data collection: LogTimer served the collection at its 5 s interval, which
+    ' After a data collection: LogTimer served the collection at its 5 s interval, which
     ' must not delay the end check of the next run past the watchdog.
     <Fact>
     Public Sub RunAfterADataCollectionEndsWithoutWatchdog()
@@ -172,7 +172,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 20: an Unlimited run has no planned end, so only Stop ends it (no watchdog stop).
+    ' An Unlimited run has no planned end, so only Stop ends it (no watchdog stop).
     <Fact>
     Public Sub UnlimitedRunGoesOnUntilStop()
         App.NewAppData()
@@ -194,7 +194,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 20: a Span run with a later start waits for it and then logs its duration; a triggered
+    ' A Span run with a later start waits for it and then logs its duration; a triggered
     ' run waits for the trigger. Neither is cut off by the watchdog.
     <Theory>
     <InlineData(False)>
@@ -226,7 +226,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 21: only the instrument's log-*.csv files, newest first.
+    ' Only the instrument's log-*.csv files, newest first.
     <Fact>
     Public Sub ListsTheLogFilesNewestFirst()
         App.NewAppData()
@@ -248,7 +248,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 22: the saved file holds the instrument's file, over several 1024-byte chunks.
+    ' The saved file holds the instrument's file, over several 1024-byte chunks.
     <Fact>
     Public Sub SaveCopiesTheLogFileToThePC()
         App.NewAppData()
@@ -273,7 +273,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 23: an instrument's log file gives a current/voltage chart per channel and a power chart,
+    ' An instrument's log file gives a current/voltage chart per channel and a power chart,
     ' with every row from the first (X = 0) to the last.
     <Fact>
     Public Sub ChartsTheInstrumentsLogFile()
@@ -309,7 +309,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 23: a file the instrument does not have is refused, and the next chart still works and
+    ' A file the instrument does not have is refused, and the next chart still works and
     ' no transfer window stays open.
     <Fact>
     Public Sub MissingLogFileLeavesTheNextChartWorking()
@@ -336,7 +336,7 @@ Public Class StandardLoggingTests
         End Using
     End Sub
 
-    ' Job 23: a local CSV maps each channel to its own columns, whether it holds channels 1-4 or
+    ' A local CSV maps each channel to its own columns, whether it holds channels 1-4 or
     ' channel 2 alone, and times count from the first row (here across 13:00).
     <Theory>
     <InlineData(New Integer() {1, 2, 3, 4})>
