@@ -315,8 +315,7 @@ Public Class FastLoggingTests
             Try
                 Dim Loaded = Path.Combine(App.AppData, "in.arg")
                 Dim Saved = Path.Combine(App.AppData, "out.arg")
-                ' An upshift threshold of 100 ms, which the dialog allows up to 130 ms.
-                Dim Lines = {"RS_1GP122_RNGSET", "1", "0.1", "0.002", "2", "0.0005", "0"}
+                Dim Lines = {"RS_1GP122_RNGSET", "1", "5E-05", "0.002", "2", "0.0005", "0"}
                 File.WriteAllLines(Loaded, Lines)
                 UI.FileAnswers.Enqueue(Loaded)
                 UI.FileAnswers.Enqueue(Saved)
