@@ -115,28 +115,26 @@ Public Class Diagram
         Dim FormerVoltage As Single = 0.0
         Dim FormerPower As Double = 0.0
         Dim ValueCounter As Integer = 0
-        ' Index 0 and 1 are the two channels. CurrTrace holds current, LogYTrace voltage and
-        ' LogXTrace power.
-        Dim CurrTrace(1) As Curve
-        Dim LogXTrace(1) As Curve
-        Dim LogYTrace(1) As Curve
+        ' Index 0 and 1 are the two channels.
+        Dim CurrentTrace(1) As Curve
+        Dim PowerTrace(1) As Curve
+        Dim VoltageTrace(1) As Curve
         Dim i As Integer = 0
-        ' Despite their names, these running bounds collect the current range (LeftX…), the
-        ' voltage range (RightX…) and the power range, over all buckets.
-        Dim LeftXValueMax As Double = -10000000000
-        Dim LeftXValueMin As Double = 10000000000
-        Dim RightXValueMax As Double = -1E+10
-        Dim RightXValueMin As Double = 1E+10
+        ' These running bounds collect the current, voltage and power ranges over all buckets.
+        Dim CurrentMax As Double = -10000000000
+        Dim CurrentMin As Double = 10000000000
+        Dim VoltageMax As Double = -1E+10
+        Dim VoltageMin As Double = 1E+10
         Dim PowerMax As Double = -1E+10
         Dim PowerMin As Double = 1E+10
         ' The -1E10 start values act as "no sample yet" for the per-bucket maxima.
-        Dim CurrMax() As Double = {-10000000000.0, -10000000000.0}
-        Dim CurrMin() As Double = {-10000000000.0, -10000000000.0}
-        Dim CurrSum() As Double = {-10000000000.0, -10000000000.0}
+        Dim BlockPowerMax() As Double = {-10000000000.0, -10000000000.0}
+        Dim BlockVoltageMax() As Double = {-10000000000.0, -10000000000.0}
+        Dim BlockCurrentMax() As Double = {-10000000000.0, -10000000000.0}
         Dim LogFileHeader As String = ""
         Dim ChanNo() As Integer = {-1, -1}
         Dim DataPresent(1) As Boolean
-        Dim CurrArrays As Integer = 0
+        Dim PointIndex As Integer = 0
         Dim LogFileStream As FileStream = Nothing
         Dim LogReader As BinaryReader
         Try
@@ -220,12 +218,12 @@ Public Class Diagram
                 End If
                 For i = 0 To 1
                     If DataPresent(i) Then
-                        ReDim CurrTrace(i).XArray(Instances - 1)
-                        ReDim CurrTrace(i).YArray(Instances - 1)
-                        ReDim LogYTrace(i).XArray(Instances - 1)
-                        ReDim LogYTrace(i).YArray(Instances - 1)
-                        ReDim LogXTrace(i).XArray(Instances - 1)
-                        ReDim LogXTrace(i).YArray(Instances - 1)
+                        ReDim CurrentTrace(i).XArray(Instances - 1)
+                        ReDim CurrentTrace(i).YArray(Instances - 1)
+                        ReDim VoltageTrace(i).XArray(Instances - 1)
+                        ReDim VoltageTrace(i).YArray(Instances - 1)
+                        ReDim PowerTrace(i).XArray(Instances - 1)
+                        ReDim PowerTrace(i).YArray(Instances - 1)
                     End If
                 Next
                 ' Skips LeftCompFactor - 999 lines, leaving about 1000 lines before the estimated
@@ -234,16 +232,16 @@ Public Class Diagram
                 For i = 0 To LeftCompFactor - 1000
                     LogFileHeader = LineInput(12)
                 Next
-                Dim CompressedValue As Double
+                Dim ElapsedSeconds As Double
                 ' Reads forward until a line's time reaches LeftXValue. That line stays in
                 ' LogFileHeader and is the first one handled by the next loop, because reading
                 ' happens at the end of each pass.
-                Do Until CompressedValue >= LeftXValue
+                Do Until ElapsedSeconds >= LeftXValue
                     LogFileHeader = LineInput(12)
                     Dim LogFileCommaSplit() As String = LogFileHeader.Split(CChar(","))
                     Dim CurrentDate As Date = Convert.ToDateTime(LogFileCommaSplit(0))
                     Dim TimeSpan As System.TimeSpan = CurrentDate.Subtract(Startdate)
-                    CompressedValue = TimeSpan.TotalSeconds
+                    ElapsedSeconds = TimeSpan.TotalSeconds
                 Loop
                 Do
                     If LogFileHeader <> "" Then
@@ -251,7 +249,7 @@ Public Class Diagram
                         ValueCounter = ValueCounter + 1
                         Dim CurrentDate As Date = Convert.ToDateTime(LogFileCommaSplit(0))
                         Dim TimeSpan As System.TimeSpan = CurrentDate.Subtract(Startdate)
-                        CompressedValue = TimeSpan.TotalSeconds
+                        ElapsedSeconds = TimeSpan.TotalSeconds
                         'Test auf Konsistenz geladener Daten vor Einordnung/Komprimierung:
                         'Grenzen sinnvoll wählen! Man erhält hier (immer) die Rohdaten!
                         For i = 0 To 1
@@ -260,53 +258,53 @@ Public Class Diagram
                                 FormerCurrent = (Val(LogFileCommaSplit(ChanNo(i) + 1)))
                                 FormerPower = Val(LogFileCommaSplit(ChanNo(i) + 2))
                                 'FormerVoltage und FormerCurrent können auch getrennt betrachtet werden.
-                                If FormerCurrent < 10000 And FormerCurrent > CurrSum(i) Then
-                                    CurrSum(i) = FormerCurrent
+                                If FormerCurrent < 10000 And FormerCurrent > BlockCurrentMax(i) Then
+                                    BlockCurrentMax(i) = FormerCurrent
                                 End If
-                                If FormerVoltage < 30 And FormerVoltage > CurrMin(i) Then
-                                    CurrMin(i) = FormerVoltage
+                                If FormerVoltage < 30 And FormerVoltage > BlockVoltageMax(i) Then
+                                    BlockVoltageMax(i) = FormerVoltage
                                 End If
-                                If FormerPower < 300000 And FormerPower > CurrMax(i) Then
-                                    CurrMax(i) = FormerPower
+                                If FormerPower < 300000 And FormerPower > BlockPowerMax(i) Then
+                                    BlockPowerMax(i) = FormerPower
                                 End If
                             End If
                         Next
                         If ValueCounter = CompFactor Then
                             For i = 0 To 1
                                 If DataPresent(i) And ChanNo(i) > -1 Then
-                                    If CurrSum(i) > LeftXValueMax Then
-                                        LeftXValueMax = CurrSum(i)
+                                    If BlockCurrentMax(i) > CurrentMax Then
+                                        CurrentMax = BlockCurrentMax(i)
                                     End If
-                                    If CurrSum(i) < LeftXValueMin Then
-                                        LeftXValueMin = CurrSum(i)
+                                    If BlockCurrentMax(i) < CurrentMin Then
+                                        CurrentMin = BlockCurrentMax(i)
                                     End If
-                                    If CurrMin(i) > RightXValueMax Then
-                                        RightXValueMax = CurrMin(i)
+                                    If BlockVoltageMax(i) > VoltageMax Then
+                                        VoltageMax = BlockVoltageMax(i)
                                     End If
-                                    If CurrMin(i) < RightXValueMin Then
-                                        RightXValueMin = CurrMin(i)
+                                    If BlockVoltageMax(i) < VoltageMin Then
+                                        VoltageMin = BlockVoltageMax(i)
                                     End If
-                                    If CurrMax(i) > PowerMax Then
-                                        PowerMax = CurrMax(i)
+                                    If BlockPowerMax(i) > PowerMax Then
+                                        PowerMax = BlockPowerMax(i)
                                     End If
-                                    If CurrMax(i) < PowerMin Then
-                                        PowerMin = CurrMax(i)
+                                    If BlockPowerMax(i) < PowerMin Then
+                                        PowerMin = BlockPowerMax(i)
                                     End If
-                                    If CurrArrays < Instances Then
-                                        CurrTrace(i).XArray(CurrArrays) = CompressedValue
-                                        CurrTrace(i).YArray(CurrArrays) = CurrSum(i)
-                                        LogYTrace(i).XArray(CurrArrays) = CompressedValue
-                                        LogYTrace(i).YArray(CurrArrays) = CurrMin(i)
-                                        LogXTrace(i).XArray(CurrArrays) = CompressedValue
-                                        LogXTrace(i).YArray(CurrArrays) = CurrMax(i)
+                                    If PointIndex < Instances Then
+                                        CurrentTrace(i).XArray(PointIndex) = ElapsedSeconds
+                                        CurrentTrace(i).YArray(PointIndex) = BlockCurrentMax(i)
+                                        VoltageTrace(i).XArray(PointIndex) = ElapsedSeconds
+                                        VoltageTrace(i).YArray(PointIndex) = BlockVoltageMax(i)
+                                        PowerTrace(i).XArray(PointIndex) = ElapsedSeconds
+                                        PowerTrace(i).YArray(PointIndex) = BlockPowerMax(i)
                                     End If
-                                    CurrSum(i) = -10000000000.0
-                                    CurrMin(i) = -10000000000.0
-                                    CurrMax(i) = -10000000000.0
+                                    BlockCurrentMax(i) = -10000000000.0
+                                    BlockVoltageMax(i) = -10000000000.0
+                                    BlockPowerMax(i) = -10000000000.0
                                 End If
                             Next
-                            CurrArrays = CurrArrays + 1
-                            ProgressWindow.ProgressValue = CurrArrays
+                            PointIndex = PointIndex + 1
+                            ProgressWindow.ProgressValue = PointIndex
                             ValueCounter = 0
                             ' DoEvents keeps the progress window painted, but it also lets other
                             ' UI events run during the read, including further zoom and rescan
@@ -317,17 +315,17 @@ Public Class Diagram
                     End If
                     If EOF(12) Then Exit Do
                     LogFileHeader = LineInput(12)
-                Loop Until CurrArrays >= Instances
+                Loop Until PointIndex >= Instances
                 FileClose(12)
             Else
                 ' The raw-file path fills only channel 0, and only its voltage and current arrays.
                 DataPresent(0) = True
-                ReDim CurrTrace(0).XArray(Instances - 1)
-                ReDim CurrTrace(0).YArray(Instances - 1)
+                ReDim CurrentTrace(0).XArray(Instances - 1)
+                ReDim CurrentTrace(0).YArray(Instances - 1)
                 'LogFile ist binary
                 'Voltage...
-                ReDim LogYTrace(0).XArray(Instances - 1)
-                ReDim LogYTrace(0).YArray(Instances - 1)
+                ReDim VoltageTrace(0).XArray(Instances - 1)
+                ReDim VoltageTrace(0).YArray(Instances - 1)
                 ' Records per raw file, assuming the value count is spread evenly over the files.
                 Dim CurrentValuesPerFile As Integer = CInt(_ValueCount / _FileCount)
                 ' The tiny amount above 0.5 makes the rounding act as floor plus one, so raw files
@@ -350,52 +348,52 @@ Public Class Diagram
                     ValueCounter = ValueCounter + 1
                     If LogFileStream.Position + 4 <= LogFileStream.Length Then
                         FormerVoltage = LogReader.ReadSingle
-                        If FormerVoltage < 30 And FormerVoltage > CurrMin(0) Then
-                            CurrMin(0) = FormerVoltage
+                        If FormerVoltage < 30 And FormerVoltage > BlockVoltageMax(0) Then
+                            BlockVoltageMax(0) = FormerVoltage
                         End If
                     End If
                     If LogFileStream.Position + 4 <= LogFileStream.Length Then
                         FormerCurrent = LogReader.ReadSingle
                         ' In raw files current samples of 10 or more are dropped, while the csv
                         ' path accepts values below 10000.
-                        If FormerCurrent < 10 And FormerCurrent > CurrSum(0) Then 'Verwirft bar-Zuweisungsfehler nach Zoom bei tieferen Loggingintervallen.
-                            CurrSum(0) = FormerCurrent
+                        If FormerCurrent < 10 And FormerCurrent > BlockCurrentMax(0) Then 'Verwirft bar-Zuweisungsfehler nach Zoom bei tieferen Loggingintervallen.
+                            BlockCurrentMax(0) = FormerCurrent
                         End If
                     End If
                     If ValueCounter = CompFactor Then
-                        If CurrSum(0) > LeftXValueMax Then
-                            LeftXValueMax = CurrSum(0)
+                        If BlockCurrentMax(0) > CurrentMax Then
+                            CurrentMax = BlockCurrentMax(0)
                         End If
-                        If CurrSum(0) < LeftXValueMin Then
-                            LeftXValueMin = CurrSum(0)
+                        If BlockCurrentMax(0) < CurrentMin Then
+                            CurrentMin = BlockCurrentMax(0)
                         End If
-                        If CurrMin(0) > RightXValueMax Then
-                            RightXValueMax = CurrMin(0)
+                        If BlockVoltageMax(0) > VoltageMax Then
+                            VoltageMax = BlockVoltageMax(0)
                         End If
-                        If CurrMin(0) < RightXValueMin Then
-                            RightXValueMin = CurrMin(0)
+                        If BlockVoltageMax(0) < VoltageMin Then
+                            VoltageMin = BlockVoltageMax(0)
                         End If
-                        If CurrArrays < Instances Then
+                        If PointIndex < Instances Then
                             ' Raw X values are computed from the bucket position, not read from
                             ' the file. For example, LeftXValue 60, Period 0.5, CompFactor 24 and
                             ' bucket 3 give 60 + 0.5 * 24 * 3 = 96. The csv path instead uses the
                             ' timestamp of the bucket's last line.
-                            CurrTrace(0).XArray(CurrArrays) = LeftXValue + Period * CompFactor * CurrArrays
-                            CurrTrace(0).YArray(CurrArrays) = CurrSum(0)
-                            LogYTrace(0).XArray(CurrArrays) = LeftXValue + Period * CompFactor * CurrArrays
-                            LogYTrace(0).YArray(CurrArrays) = CurrMin(0)
+                            CurrentTrace(0).XArray(PointIndex) = LeftXValue + Period * CompFactor * PointIndex
+                            CurrentTrace(0).YArray(PointIndex) = BlockCurrentMax(0)
+                            VoltageTrace(0).XArray(PointIndex) = LeftXValue + Period * CompFactor * PointIndex
+                            VoltageTrace(0).YArray(PointIndex) = BlockVoltageMax(0)
                         End If
-                        CurrArrays = CurrArrays + 1
-                        ProgressWindow.ProgressValue = CurrArrays
+                        PointIndex = PointIndex + 1
+                        ProgressWindow.ProgressValue = PointIndex
                         ValueCounter = 0
-                        CurrSum(0) = -10000000000.0
-                        CurrMin(0) = -10000000000.0
+                        BlockCurrentMax(0) = -10000000000.0
+                        BlockVoltageMax(0) = -10000000000.0
                         System.Windows.Forms.Application.DoEvents()
                     End If
                     ' Switches to the next numbered raw file once less than a full record is left.
                     ' Continuation files are read from record 0. A missing next file ends the
                     ' rescan without updating any series.
-                    If LogFileStream.Position > LogFileStream.Length - 8 And CurrArrays < Instances Then
+                    If LogFileStream.Position > LogFileStream.Length - 8 And PointIndex < Instances Then
                         LogReader = Nothing
                         LogFileStream.Close()
                         LeftIndexFileNo = LeftIndexFileNo + 1
@@ -408,7 +406,7 @@ Public Class Diagram
                         LogReader = New BinaryReader(LogFileStream)
                         LogFileStream.Position = 0
                     End If
-                Loop Until CurrArrays >= Instances
+                Loop Until PointIndex >= Instances
             End If
             'Datensätze adaptieren (Array von Double)
             i = 0
@@ -422,37 +420,37 @@ Public Class Diagram
                         ' Slots that were never filled keep X = 0, such as the ones left when the
                         ' data ends early. They are trimmed from the end before
                         ' the series is replaced.
-                        Do While CurrTrace(i).XArray((CurrTrace(i).XArray.Length) - 1) = 0
-                            ReDim Preserve CurrTrace(i).XArray(CurrTrace(i).XArray.Length - 2)
-                            ReDim Preserve CurrTrace(i).YArray(CurrTrace(i).YArray.Length - 2)
+                        Do While CurrentTrace(i).XArray((CurrentTrace(i).XArray.Length) - 1) = 0
+                            ReDim Preserve CurrentTrace(i).XArray(CurrentTrace(i).XArray.Length - 2)
+                            ReDim Preserve CurrentTrace(i).YArray(CurrentTrace(i).YArray.Length - 2)
                         Loop
                         ' The stored axis minima are only ever lowered here, never raised.
-                        If LeftXValueMin < _YAxisMin Then
-                            _YAxisMin = LeftXValueMin
+                        If CurrentMin < _YAxisMin Then
+                            _YAxisMin = CurrentMin
                         End If
-                        UpdateTrace(CurrTrace(i), HighestTrace)
+                        UpdateTrace(CurrentTrace(i), HighestTrace)
                         HighestTrace = HighestTrace + 1
                     End If
                     If _ShowVoltage = True Then
-                        Do While LogYTrace(i).XArray((LogYTrace(i).XArray.Length) - 1) = 0
-                            ReDim Preserve LogYTrace(i).XArray(LogYTrace(i).XArray.Length - 2)
-                            ReDim Preserve LogYTrace(i).YArray(LogYTrace(i).YArray.Length - 2)
+                        Do While VoltageTrace(i).XArray((VoltageTrace(i).XArray.Length) - 1) = 0
+                            ReDim Preserve VoltageTrace(i).XArray(VoltageTrace(i).XArray.Length - 2)
+                            ReDim Preserve VoltageTrace(i).YArray(VoltageTrace(i).YArray.Length - 2)
                         Loop
-                        If RightXValueMin < _Y2AxisMin Then
-                            _Y2AxisMin = RightXValueMin
+                        If VoltageMin < _Y2AxisMin Then
+                            _Y2AxisMin = VoltageMin
                         End If
-                        UpdateTrace(LogYTrace(i), HighestTrace)
+                        UpdateTrace(VoltageTrace(i), HighestTrace)
                         HighestTrace = HighestTrace + 1
                     End If
                     If _ShowPower = True Then
-                        Do While LogXTrace(i).XArray((LogXTrace(i).XArray.Length) - 1) = 0
-                            ReDim Preserve LogXTrace(i).XArray(LogXTrace(i).XArray.Length - 2)
-                            ReDim Preserve LogXTrace(i).YArray(LogXTrace(i).YArray.Length - 2)
+                        Do While PowerTrace(i).XArray((PowerTrace(i).XArray.Length) - 1) = 0
+                            ReDim Preserve PowerTrace(i).XArray(PowerTrace(i).XArray.Length - 2)
+                            ReDim Preserve PowerTrace(i).YArray(PowerTrace(i).YArray.Length - 2)
                         Loop
                         If PowerMin < _YAxisMin Then
                             _YAxisMin = PowerMin
                         End If
-                        UpdateTrace(LogXTrace(i), HighestTrace)
+                        UpdateTrace(PowerTrace(i), HighestTrace)
                         HighestTrace = HighestTrace + 1
                     End If
                 End If
@@ -800,11 +798,11 @@ Public Class Diagram
     ''' <remarks>Wird zum Export aus dem Programm heraus benötigt. Bild kann raufoverlayed oder abgespeichert werden.</remarks>
     Public ReadOnly Property Image() As Image
         Get
-            Dim alteBitmap As Bitmap = New Bitmap(Me.Chart1.Width, Me.Chart1.Height)
+            Dim Snapshot As Bitmap = New Bitmap(Me.Chart1.Width, Me.Chart1.Height)
             ' The chart is docked to fill the form, so its location is the origin and the bitmap
             ' holds the full chart.
-            Me.Chart1.DrawToBitmap(alteBitmap, New Rectangle(Me.Chart1.Location.X, Me.Chart1.Location.Y, Me.Chart1.Width, Me.Chart1.Height))
-            Return alteBitmap
+            Me.Chart1.DrawToBitmap(Snapshot, New Rectangle(Me.Chart1.Location.X, Me.Chart1.Location.Y, Me.Chart1.Width, Me.Chart1.Height))
+            Return Snapshot
         End Get
     End Property
     ''' <summary>
