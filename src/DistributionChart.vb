@@ -821,11 +821,11 @@ Public Class DistributionChart
         Dim Graph As Graphics = Me.CreateGraphics
         Dim bm As Image = New Bitmap(Me.Width, Me.Height, Graph)
         Dim gr As Graphics = Graphics.FromImage(bm)
-        Dim hdcDest As IntPtr = Graph.GetHdc
-        Dim hdcSrc As IntPtr = gr.GetHdc
-        BitBlt(hdcSrc, 0, 0, Me.Width, Me.Height, hdcDest, 0, 0, SRCCOPY)
-        Graph.ReleaseHdc(hdcDest)
-        gr.ReleaseHdc(hdcSrc)
+        Dim hdcSrc As IntPtr = Graph.GetHdc
+        Dim hdcDest As IntPtr = gr.GetHdc
+        BitBlt(hdcDest, 0, 0, Me.Width, Me.Height, hdcSrc, 0, 0, SRCCOPY)
+        Graph.ReleaseHdc(hdcSrc)
+        gr.ReleaseHdc(hdcDest)
 
         ' Matching ignores case; any other extension writes no file.
         Select Case UCase(Extension)
@@ -909,7 +909,7 @@ Public Class DistributionChart
         Dim FileExtension As String
         Dim TargetFile As String
         Dim Separator As Char
-        Dim Histogram As Integer
+        Dim HistogramIndex As Integer
         Dim Bin As Integer
 
         Try
@@ -933,13 +933,13 @@ Public Class DistributionChart
                     ' count.
                     FileOpen(19, TargetFile, OpenMode.Output)
                     PrintLine(19, "1GP122 Histogram Data")
-                    For Histogram = 0 To _HistogramData.Length - 1
-                        PrintLine(19, _HistogramName(Histogram))
+                    For HistogramIndex = 0 To _HistogramData.Length - 1
+                        PrintLine(19, _HistogramName(HistogramIndex))
                         PrintLine(19, "From" & Separator & "to" & Separator & "Occurence")
-                        For Bin = 0 To _HistogramData(Histogram).BinCount - 1
-                            PrintLine(19, (_HistogramData(Histogram).Lo + Bin * _HistogramData(Histogram).Interval).ToString & Separator & _
-                                          (_HistogramData(Histogram).Lo + (Bin + 1) * _HistogramData(Histogram).Interval).ToString & Separator & _
-                                          (_HistogramData(Histogram)(Bin)).ToString)
+                        For Bin = 0 To _HistogramData(HistogramIndex).BinCount - 1
+                            PrintLine(19, (_HistogramData(HistogramIndex).Lo + Bin * _HistogramData(HistogramIndex).Interval).ToString & Separator & _
+                                          (_HistogramData(HistogramIndex).Lo + (Bin + 1) * _HistogramData(HistogramIndex).Interval).ToString & Separator & _
+                                          (_HistogramData(HistogramIndex)(Bin)).ToString)
                         Next
                     Next
                 End If
@@ -974,7 +974,7 @@ Public Class DistributionChart
     ''' <summary>
     ''' Both axis steps depend on the form size, so they are recomputed on every resize.
     ''' </summary>
-    Private Sub StatisticsChart_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged
+    Private Sub DistributionChart_SizeChanged(sender As Object, e As EventArgs) Handles MyBase.SizeChanged
         Me.SetXAxis()
         Me.SetYAxis(_Log)
     End Sub
