@@ -32,16 +32,16 @@ Partial Public Class MeasurementChart
     End Sub
     Private Sub DoHist(ByVal ShowCurrent As Boolean, ByVal ShowVoltage As Boolean, ByVal ShowPower As Boolean, ByVal ShowPDF As Boolean, ByVal ShowCDF As Boolean, ByVal ShowCCDF As Boolean, ByVal CursorMode As Boolean)
         Dim I As Integer
-        Dim Y As Double
+        Dim LeftX As Double
         Dim Hist As Histogram
         Dim VMin As Double
         Dim VMax As Double
+        Dim IMin As Double
+        Dim IMax As Double
         Dim PMin As Double
         Dim PMax As Double
-        Dim XFirst As Double
-        Dim XLast As Double
         Dim Vhist As Histogram
-        Dim P As Double
+        Dim RightX As Double
         Dim Phist As Histogram
         ' All three histograms take their limits from the current Y axis ranges and use 1000 bins.
         ' Samples outside the visible axis range therefore fall outside the histogram limits.
@@ -55,24 +55,24 @@ Partial Public Class MeasurementChart
             If ShowCurrent Or ShowVoltage Or ShowPower Then
                 If CursorMode Then
                     ' The two cursors can be dragged past each other, so their positions are
-                    ' ordered here. Y always gets the lower X and P the higher, whichever cursor
-                    ' is on the left.
+                    ' ordered here. LeftX always gets the lower X and RightX the higher,
+                    ' whichever cursor is on the left.
                     If OCursor.XPosition > XCursor.XPosition Then
-                        Y = XCursor.XPosition
-                        P = OCursor.XPosition
+                        LeftX = XCursor.XPosition
+                        RightX = OCursor.XPosition
                     Else
-                        Y = OCursor.XPosition
-                        P = XCursor.XPosition
+                        LeftX = OCursor.XPosition
+                        RightX = XCursor.XPosition
                     End If
                 Else
                     ' Without cursors the whole record is analysed, using the bounds captured by
                     ' the Live setter rather than the current axis range.
-                    Y = _XLowest
-                    P = _XHighest
+                    LeftX = _XLowest
+                    RightX = _XHighest
                 End If
                 ' No chart opens unless CalculateHistogram returns True for the ordered interval
-                ' Y..P.
-                If CalculateHistogram(Y, P, Hist, Vhist, Phist, VMin, VMax, PMin, PMax, XFirst, XLast) Then
+                ' LeftX..RightX.
+                If CalculateHistogram(LeftX, RightX, Hist, Vhist, Phist, VMin, VMax, IMin, IMax, PMin, PMax) Then
                     ' A quantity is charted only if it was selected and its own histogram came
                     ' back Valid. Each of the three quantities is checked on its own.
                     If ShowCurrent And Hist.Valid Then
@@ -341,24 +341,24 @@ Partial Public Class MeasurementChart
     ''' only if CalculatePulse returns True and the result is Valid.
     ''' </summary>
     Private Sub PulseMeasurement(ByVal CursorMode As Boolean)
-        Dim Y As Double
-        Dim P As Double
+        Dim LeftX As Double
+        Dim RightX As Double
         Dim Pulse As PulseResults
         Pulse = New PulseResults
         Try
             If CursorMode Then
                 If OCursor.XPosition > XCursor.XPosition Then
-                    Y = XCursor.XPosition
-                    P = OCursor.XPosition
+                    LeftX = XCursor.XPosition
+                    RightX = OCursor.XPosition
                 Else
-                    Y = OCursor.XPosition
-                    P = XCursor.XPosition
+                    LeftX = OCursor.XPosition
+                    RightX = XCursor.XPosition
                 End If
             Else
-                Y = _XLowest
-                P = _XHighest
+                LeftX = _XLowest
+                RightX = _XHighest
             End If
-            If CalculatePulse(Y, P, Pulse) Then
+            If CalculatePulse(LeftX, RightX, Pulse) Then
                 If Pulse.Valid Then
                     With New PulseBox
                         .Title = Text.Substring(Text.LastIndexOf("\") + 1)
@@ -378,26 +378,26 @@ Partial Public Class MeasurementChart
     ''' </summary>
     <DebuggerStepThrough()> _
     Private Sub ModeAnalysis(ByVal CursorMode As Boolean)
-        Dim Y As Double
-        Dim P As Double
+        Dim LeftX As Double
+        Dim RightX As Double
         Dim Modes As DataTable
         Try
             If CursorMode Then
                 If OCursor.XPosition > XCursor.XPosition Then
-                    Y = XCursor.XPosition
-                    P = OCursor.XPosition
+                    LeftX = XCursor.XPosition
+                    RightX = OCursor.XPosition
                 Else
-                    Y = OCursor.XPosition
-                    P = XCursor.XPosition
+                    LeftX = OCursor.XPosition
+                    RightX = XCursor.XPosition
                 End If
             Else
-                Y = _XLowest
-                P = _XHighest
+                LeftX = _XLowest
+                RightX = _XHighest
             End If
             ' A fresh result table is made on every call. CalculateMode fills it from the mode
-            ' definitions in Form1.ModesTable for the interval Y..P.
+            ' definitions in Form1.ModesTable for the interval LeftX..RightX.
             Modes = New TableCollection.OperationModeResultsDataTable
-            If CalculateMode(Y, P, Form1.ModesTable, Modes) Then
+            If CalculateMode(LeftX, RightX, Form1.ModesTable, Modes) Then
                 With New ModeBox
                     .Title = Text.Substring(Text.LastIndexOf("\") + 1)
                     .Logo = Environment.GetFolderPath(Environment.SpecialFolder.ProgramFilesX86) & "\Bellefen-Prisator\1GP122\SELTEZO_Bildmarke_32x32_Rand.png"

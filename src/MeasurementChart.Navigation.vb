@@ -12,8 +12,8 @@ Partial Public Class MeasurementChart
 
         Dim Fs As FileStream  'Filestream for the corefile
         Dim BinReader As BinaryReader     'BinaryReader-> an dieses Objekt werden die Eingangsdaten geschickt. Dort Fs koppeln !
-        Dim ReadData As Single = 0 'contains the data direct from the file
-        Dim ReadDataF As Single = 0 'contains the data direct from the file
+        Dim Current As Single = 0 'contains the data direct from the file
+        Dim Voltage As Single = 0 'contains the data direct from the file
         Dim k As Integer   'Counter for Core file
         Dim Li As Integer     'Counter for the lines in the Corefile or for the data in the raw-file
         Dim Ueb As Integer
@@ -23,7 +23,7 @@ Partial Public Class MeasurementChart
         Dim RawFile As String
         Dim ValuesPerFile As Integer
         Dim j As Integer  'auxiliary variable
-        Dim Dummy As String = ""
+        Dim LogLine As String = ""
         Dim ch As Char
         Dim Z As Double         'Zeitdifferenz zwischen den einzelnen Werten in Sekunden
         Dim N As Integer 'Anzahl der Values
@@ -57,18 +57,18 @@ Partial Public Class MeasurementChart
         Dim CapacityArray(Modes.Rows.Count - 1) As Double
         Dim EnergyArray(Modes.Rows.Count - 1) As Double
         Dim TimeArray(Modes.Rows.Count - 1) As Double
-        Dim TimeSpan As Double
+        Dim ElapsedSeconds As Double
         Dim StartTime As Date 'first time in the file
 
 
         'index and value for the different modes
         '-> index = -1 means that the value is empty
-        Dim CurrentIndex(3) As Integer
+        Dim ChannelColumn(3) As Integer
         ' -1 marks a channel whose column was not found in the header.
-        CurrentIndex(0) = -1
-        CurrentIndex(1) = -1
-        CurrentIndex(2) = -1
-        CurrentIndex(3) = -1
+        ChannelColumn(0) = -1
+        ChannelColumn(1) = -1
+        ChannelColumn(2) = -1
+        ChannelColumn(3) = -1
 
         'List for the minimum and maximum values of every operation mode
         Dim MinValue(Modes.Rows.Count - 1) As Double
@@ -124,30 +124,30 @@ Partial Public Class MeasurementChart
                     ' Lines starting with "#" are skipped, and the first other line is taken as
                     ' the header.
                     Do
-                        Dummy = LineInput(12)
-                    Loop While Dummy.StartsWith("#") And Not EOF(12)
+                        LogLine = LineInput(12)
+                    Loop While LogLine.StartsWith("#") And Not EOF(12)
 
 
-                    If Not Dummy = "" And Not EOF(12) Then
-                        Dim strn As String() = Dummy.Split(_ValueSeparator)
+                    If Not LogLine = "" And Not EOF(12) Then
+                        Dim strn As String() = LogLine.Split(_ValueSeparator)
                         If strn.Length > 1 Then
                             ' Channels are detected from the second character of header columns 1,
-                            ' 4, 7 and 10. CurrentIndex holds the column of a channel's first
+                            ' 4, 7 and 10. ChannelColumn holds the column of a channel's first
                             ' value, and the column after it holds the value that is compared with
                             ' the mode ranges. A header cell shorter than two characters makes
                             ' Substring throw, and the function then returns False.
-                            If (strn(1).Substring(1, 1) = "1") Then CurrentIndex(0) = 1
-                            If (strn(1).Substring(1, 1) = "2") Then CurrentIndex(1) = 1
-                            If (strn(1).Substring(1, 1) = "3") Then CurrentIndex(2) = 1
-                            If (strn(1).Substring(1, 1) = "4") Then CurrentIndex(3) = 1
+                            If (strn(1).Substring(1, 1) = "1") Then ChannelColumn(0) = 1
+                            If (strn(1).Substring(1, 1) = "2") Then ChannelColumn(1) = 1
+                            If (strn(1).Substring(1, 1) = "3") Then ChannelColumn(2) = 1
+                            If (strn(1).Substring(1, 1) = "4") Then ChannelColumn(3) = 1
                             If strn.Length > 4 Then
-                                If (strn(4).Substring(1, 1) = "2") Then CurrentIndex(1) = 4
+                                If (strn(4).Substring(1, 1) = "2") Then ChannelColumn(1) = 4
                             End If
                             If strn.Length > 7 Then
-                                If (strn(7).Substring(1, 1) = "3") Then CurrentIndex(2) = 7
+                                If (strn(7).Substring(1, 1) = "3") Then ChannelColumn(2) = 7
                             End If
                             If strn.Length > 10 Then
-                                If (strn(10).Substring(1, 1) = "4") Then CurrentIndex(3) = 10
+                                If (strn(10).Substring(1, 1) = "4") Then ChannelColumn(3) = 10
                             End If
                         End If
                     End If
@@ -155,8 +155,8 @@ Partial Public Class MeasurementChart
                     ' The first data line fixes StartTime; every CSV time below is measured in
                     ' seconds since it.
                     If Not EOF(12) Then
-                        Dummy = LineInput(12) 'and -> first value set
-                        Dim strn As String() = Dummy.Split(_ValueSeparator) ' the first time read which is needed for the Time
+                        LogLine = LineInput(12) 'and -> first value set
+                        Dim strn As String() = LogLine.Split(_ValueSeparator) ' the first time read which is needed for the Time
                         StartTime = Convert.ToDateTime(strn(0))
                     End If
 
@@ -164,29 +164,29 @@ Partial Public Class MeasurementChart
                     'At first go away 1000 lines from left border of the area that should be rescanned
                     For j = 0 To RefLineMinXOld - 1000
                         If Not EOF(12) Then
-                            Dummy = LineInput(12)
+                            LogLine = LineInput(12)
                         End If
                     Next
 
                     'skips the lines so long until the border will be achieved
                     If Not EOF(12) Then
-                        Do While TimeSpan < LeftXValue And Not EOF(12)
-                            Dummy = LineInput(12)
+                        Do While ElapsedSeconds < LeftXValue And Not EOF(12)
+                            LogLine = LineInput(12)
                             'fetches the line and splits the splits from it
-                            Dim strn As String() = Dummy.Split(_ValueSeparator)
+                            Dim strn As String() = LogLine.Split(_ValueSeparator)
                             Dim ThisTime As Date = Convert.ToDateTime(strn(0))
                             Dim Difference As TimeSpan = ThisTime.Subtract(StartTime)
-                            TimeSpan = Difference.TotalSeconds
+                            ElapsedSeconds = Difference.TotalSeconds
                         Loop
                         ' First_Z is the time of the first line at or after LeftXValue. That line
-                        ' is still in Dummy, so its own Delta_Z is 0 and it adds no time.
-                        First_Z = TimeSpan
+                        ' is still in LogLine, so its own Delta_Z is 0 and it adds no time.
+                        First_Z = ElapsedSeconds
                     End If
 
                     If Not EOF(12) Then
                         Do
-                            If Dummy <> "" Then
-                                Dim strn As String() = Dummy.Split(_ValueSeparator)
+                            If LogLine <> "" Then
+                                Dim strn As String() = LogLine.Split(_ValueSeparator)
 
                                 ' Index2 counts every non-empty line, including skipped "nan"
                                 ' rows, and the loop stops after LineLength of them.
@@ -195,23 +195,23 @@ Partial Public Class MeasurementChart
                                 ' Rows whose value column starts with "nan" are skipped without
                                 ' moving First_Z. Their time is therefore added to the Delta_Z of
                                 ' the next valid row.
-                                If Not strn(CurrentIndex(_ChannelNumber) + 1).ToLower.StartsWith("nan") Then
+                                If Not strn(ChannelColumn(_ChannelNumber) + 1).ToLower.StartsWith("nan") Then
                                     Dim ThisTime As Date = Convert.ToDateTime(strn(0))
                                     Dim Difference As TimeSpan = ThisTime.Subtract(StartTime)
-                                    TimeSpan = Difference.TotalSeconds
+                                    ElapsedSeconds = Difference.TotalSeconds
 
-                                    ReadDataF = Val(strn(CurrentIndex(_ChannelNumber))) 'Messwerte aus String-Array auslesen
-                                    ReadData = Val(strn(CurrentIndex(_ChannelNumber) + 1))
+                                    Voltage = Val(strn(ChannelColumn(_ChannelNumber))) 'Messwerte aus String-Array auslesen
+                                    Current = Val(strn(ChannelColumn(_ChannelNumber) + 1))
 
                                     ' Capacity adds value times seconds, and energy adds value
-                                    ' times ReadDataF times seconds. For example, 0.5 held for
-                                    ' 0.01 s adds 0.005, and with ReadDataF at 4 it adds 0.02 of
+                                    ' times Voltage times seconds. For example, 0.5 held for
+                                    ' 0.01 s adds 0.005, and with Voltage at 4 it adds 0.02 of
                                     ' energy.
-                                    Delta_Z = TimeSpan - First_Z
-                                    First_Z = TimeSpan
+                                    Delta_Z = ElapsedSeconds - First_Z
+                                    First_Z = ElapsedSeconds
                                     TotalTime += Delta_Z
-                                    TotalCapacity += (ReadData * Delta_Z)
-                                    TotalEnergy += (CDbl(ReadData * ReadDataF * Delta_Z))
+                                    TotalCapacity += (Current * Delta_Z)
+                                    TotalEnergy += (CDbl(Current * Voltage * Delta_Z))
 
 
                                     j = 0 'assign the value to the work area
@@ -223,11 +223,11 @@ Partial Public Class MeasurementChart
                                         ' shares can add up to less than 1. The body runs before
                                         ' the count check, so Modes needs at least one row, or
                                         ' MinValue(0) throws.
-                                        If (ReadData >= MinValue(j) And ReadData < MaxValue(j)) Then
+                                        If (Current >= MinValue(j) And Current < MaxValue(j)) Then
 
                                             TimeArray(j) += Delta_Z '_ChannelNumber
-                                            CapacityArray(j) += (ReadData * Delta_Z) '_ChannelNumber
-                                            EnergyArray(j) += (CDbl(ReadData * ReadDataF * Delta_Z)) '_ChannelNumber
+                                            CapacityArray(j) += (Current * Delta_Z) '_ChannelNumber
+                                            EnergyArray(j) += (CDbl(Current * Voltage * Delta_Z)) '_ChannelNumber
                                             InModes = True
                                         End If
                                         j += 1
@@ -237,7 +237,7 @@ Partial Public Class MeasurementChart
 
                             If EOF(12) Then Exit Do
                             'Update of the progress bar
-                            Dummy = LineInput(12)
+                            LogLine = LineInput(12)
                             ' The bar starts at about half and reaches MaxProgress when Index2
                             ' equals LineLength, e.g. LineLength 300 gives 150 on the first line.
                             ProgressWindow.ProgressValue = CInt((LineLength + Index2) / 2)
@@ -286,31 +286,31 @@ Partial Public Class MeasurementChart
                     Index2 = 0
                     Do
                         Index2 += 1
-                        ' The first Single of a pair goes to ReadDataF and the second to ReadData.
+                        ' The first Single of a pair goes to Voltage and the second to Current.
                         ' Each read happens only while at least 4 bytes remain.
                         If Fs.Position + 4 <= Fs.Length Then
-                            ReadDataF = BinReader.ReadSingle  'Mess-Liste
+                            Voltage = BinReader.ReadSingle  'Mess-Liste
                         End If
                         If Fs.Position + 4 <= Fs.Length Then
-                            ReadData = BinReader.ReadSingle ' Zeiten
+                            Current = BinReader.ReadSingle ' Zeiten
                             ' Values of 10 or more are left out of the totals and out of every
                             ' mode.
-                            If ReadData < 10 Then
+                            If Current < 10 Then
                                 ' Each raw sample counts as exactly one Period of time, whereas
                                 ' the CSV branch uses the difference between timestamps.
                                 TotalTime += [Period]
-                                TotalCapacity = TotalCapacity + ReadData * [Period]
-                                TotalEnergy = TotalEnergy + (CDbl(ReadData * ReadDataF * [Period]))
+                                TotalCapacity = TotalCapacity + Current * [Period]
+                                TotalEnergy = TotalEnergy + (CDbl(Current * Voltage * [Period]))
                                 j = 0 'assign the value to the work area
                                 InModes = False
                                 Do
                                     ' Same mode assignment as in the CSV branch, with one Period
                                     ' per sample.
-                                    If (ReadData >= MinValue(j) And ReadData < MaxValue(j)) Then
+                                    If (Current >= MinValue(j) And Current < MaxValue(j)) Then
 
                                         TimeArray(j) += [Period] '_ChannelNumber
-                                        CapacityArray(j) += (ReadData * [Period]) '_ChannelNumber
-                                        EnergyArray(j) += (CDbl(ReadData * ReadDataF * [Period])) '_ChannelNumber
+                                        CapacityArray(j) += (Current * [Period]) '_ChannelNumber
+                                        EnergyArray(j) += (CDbl(Current * Voltage * [Period])) '_ChannelNumber
                                         InModes = True
                                     End If
                                     j += 1

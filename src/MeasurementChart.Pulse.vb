@@ -13,7 +13,7 @@ Partial Public Class MeasurementChart
         Dim BR As BinaryReader
         'in which file is what we are looking for
         'page number of fifo buffer file
-        Dim PageNumber As Integer
+        Dim FileIndex As Integer
 
         'This version works only for existing file (with at least one complete and correct page), the following variables get values from there
         Dim PulseStart As DateTime 'First DateTime value in the file = Pulse Start of datatsave datatable 
@@ -25,11 +25,11 @@ Partial Public Class MeasurementChart
         Dim CurrentValue As Single     'Temporary value for current
         Dim VoltageValue As Single     'Temporary value for voltage
         Dim Counter As Integer 'Counted number of measurements
-        Dim ValueName As String 'Name of channel as defined in the file
+        Dim LogLine As String 'Line read from the file
         Dim CurrentValueCount As Integer 'Number of current values (not NAN)
         Dim VoltageValueCount As Integer 'Number of voltages values (not NAN)
-        Dim Temperatures = New Integer(3) {}
-        Dim TemperatureValues As String() 'Parsed temperature values
+        Dim ChannelColumn = New Integer(3) {}
+        Dim LineParts As String() 'Fields of the line read
 
         'Variables for filling the value distribution array
         Dim CurrentClass As Integer
@@ -45,17 +45,17 @@ Partial Public Class MeasurementChart
         Dim IsNormal As Boolean 'everything has been OK
 
         Counter = 0
-        PageNumber = 0
+        FileIndex = 0
 
-        ValueName = ""
+        LogLine = ""
 
         CurrentValueCount = 0
         VoltageValueCount = 0
 
-        Temperatures(0) = -1
-        Temperatures(1) = -1
-        Temperatures(2) = -1
-        Temperatures(3) = -1
+        ChannelColumn(0) = -1
+        ChannelColumn(1) = -1
+        ChannelColumn(2) = -1
+        ChannelColumn(3) = -1
 
         CurrentValue = 0
         VoltageValue = 0
@@ -66,10 +66,10 @@ Partial Public Class MeasurementChart
             ' While a rescan is running nothing is read or changed, and the function returns True.
             If Not (_Rescanning) Then 'Otherwise scanned by another part of the program
                 With Pulse
-                    Dim ColumnCount As Integer
+                    Dim SamplesPerFile As Integer
                     'Prepare some variables before opening the connection
                     Dim FileName As String
-                    Dim FileNumber As Integer
+                    Dim PositionInFile As Integer
                     Dim i As Integer
 
                     Dim leftIndex As Integer
@@ -102,85 +102,85 @@ Partial Public Class MeasurementChart
                             FileOpen(12, CoreFileName, OpenMode.Input)
                             '---------First read the channel header and the start time ----------------
                             Do
-                                ValueName = LineInput(12)
-                            Loop While ValueName.StartsWith("#") And Not (EOF(12))
-                            If Not (ValueName = "") Then
-                                TemperatureValues = ValueName.Split(_ValueSeparator)
-                                If TemperatureValues.Length > 1 Then
+                                LogLine = LineInput(12)
+                            Loop While LogLine.StartsWith("#") And Not (EOF(12))
+                            If Not (LogLine = "") Then
+                                LineParts = LogLine.Split(_ValueSeparator)
+                                If LineParts.Length > 1 Then
                                     ' The second character of the header field tells which channel
-                                    ' a column belongs to. For each channel, Temperatures keeps
+                                    ' a column belongs to. For each channel, ChannelColumn keeps
                                     ' the column of its voltage, or -1 when the channel is absent;
                                     ' the current is in the next column. A field shorter than two
                                     ' characters throws here.
-                                    If TemperatureValues(1).Substring(1, 1) = "1" Then Temperatures(0) = 1
-                                    If TemperatureValues(1).Substring(1, 1) = "2" Then Temperatures(1) = 1
-                                    If TemperatureValues(1).Substring(1, 1) = "3" Then Temperatures(2) = 1
-                                    If TemperatureValues(1).Substring(1, 1) = "4" Then Temperatures(3) = 1
-                                    If TemperatureValues.Length > 4 Then
-                                        If TemperatureValues(4).Substring(1, 1) = "2" Then Temperatures(1) = 4
+                                    If LineParts(1).Substring(1, 1) = "1" Then ChannelColumn(0) = 1
+                                    If LineParts(1).Substring(1, 1) = "2" Then ChannelColumn(1) = 1
+                                    If LineParts(1).Substring(1, 1) = "3" Then ChannelColumn(2) = 1
+                                    If LineParts(1).Substring(1, 1) = "4" Then ChannelColumn(3) = 1
+                                    If LineParts.Length > 4 Then
+                                        If LineParts(4).Substring(1, 1) = "2" Then ChannelColumn(1) = 4
                                     End If
-                                    If TemperatureValues.Length > 7 Then
-                                        If TemperatureValues(7).Substring(1, 1) = "3" Then Temperatures(2) = 7
+                                    If LineParts.Length > 7 Then
+                                        If LineParts(7).Substring(1, 1) = "3" Then ChannelColumn(2) = 7
                                     End If
-                                    If TemperatureValues.Length > 10 Then
-                                        If TemperatureValues(10).Substring(1, 1) = "4" Then Temperatures(3) = 10
+                                    If LineParts.Length > 10 Then
+                                        If LineParts(10).Substring(1, 1) = "4" Then ChannelColumn(3) = 10
                                     End If
                                 End If
                             End If
                             ' The first data line gives the time origin. Every later line is
                             ' measured in seconds from it, in the same units as LeftXValue.
-                            If Not (EOF(12)) Then ValueName = LineInput(12)
-                            If Not (ValueName = "") Then
-                                TemperatureValues = ValueName.Split(_ValueSeparator)
-                                PulseStart = Convert.ToDateTime(TemperatureValues(0))
+                            If Not (EOF(12)) Then LogLine = LineInput(12)
+                            If Not (LogLine = "") Then
+                                LineParts = LogLine.Split(_ValueSeparator)
+                                PulseStart = Convert.ToDateTime(LineParts(0))
                             End If
 
                             '----------Finally read the data themselves--------------------------------------
                             For i = 0 To leftIndex - 1000
                                 If Not (EOF(12)) Then
-                                    ValueName = LineInput(12)
+                                    LogLine = LineInput(12)
                                 End If
                             Next
 
                             ' Stops on the first line at or after LeftXValue. That line is still
-                            ' in ValueName and is the first one the loop below handles, which is
+                            ' in LogLine and is the first one the loop below handles, which is
                             ' why that loop reads the next line only at its end.
                             If Not (EOF(12)) Then
                                 Do While CurrentDateValue < LeftXValue And Not (EOF(12))
-                                    ValueName = LineInput(12)
-                                    TemperatureValues = ValueName.Split(_ValueSeparator)
-                                    PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
+                                    LogLine = LineInput(12)
+                                    LineParts = LogLine.Split(_ValueSeparator)
+                                    PulseStartValue = Convert.ToDateTime(LineParts(0))
                                     CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
                                 Loop
                             End If
 
                             If Not (EOF(12)) Then
                                 Do
-                                    If Not (ValueName = "") Then
-                                        TemperatureValues = ValueName.Split(_ValueSeparator)
+                                    If Not (LogLine = "") Then
+                                        LineParts = LogLine.Split(_ValueSeparator)
                                         Counter += 1
-                                        PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
+                                        PulseStartValue = Convert.ToDateTime(LineParts(0))
                                         CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
 
                                         ' A channel left at -1 makes this index throw, and the
                                         ' Catch then makes the function return False. Fields
                                         ' starting with "nan" in any case are skipped and not
                                         ' counted.
-                                        If Not (TemperatureValues(Temperatures(_ChannelNumber)).ToLower.StartsWith("nan")) Then
-                                            VoltageValue = CSng(Val(TemperatureValues(Temperatures(_ChannelNumber))))
+                                        If Not (LineParts(ChannelColumn(_ChannelNumber)).ToLower.StartsWith("nan")) Then
+                                            VoltageValue = CSng(Val(LineParts(ChannelColumn(_ChannelNumber))))
                                             VoltageValueCount += 1
                                             If VoltageValue > .VMax Then .VMax = VoltageValue
                                             If VoltageValue < .VMin Then .VMin = VoltageValue
                                         End If
-                                        If Not (TemperatureValues(Temperatures(_ChannelNumber) + 1).ToLower.StartsWith("nan")) Then
-                                            CurrentValue = CSng(Val(TemperatureValues(Temperatures(_ChannelNumber) + 1)))
+                                        If Not (LineParts(ChannelColumn(_ChannelNumber) + 1).ToLower.StartsWith("nan")) Then
+                                            CurrentValue = CSng(Val(LineParts(ChannelColumn(_ChannelNumber) + 1)))
                                             CurrentValueCount += 1
                                             If CurrentValue > .IMax Then .IMax = CurrentValue
                                             If CurrentValue < .IMin Then .IMin = CurrentValue
                                         End If
                                     End If
                                     If EOF(12) Then Exit Do
-                                    ValueName = LineInput(12)
+                                    LogLine = LineInput(12)
                                     ' The first pass moves the bar to half of MaxProgress; the
                                     ' histogram pass takes it from half to full.
                                     ProgressWindow.ProgressValue = CInt(Counter / 2)
@@ -208,25 +208,25 @@ Partial Public Class MeasurementChart
                             ' comments, header, the same coarse skip and the same time search.
                             FileOpen(12, CoreFileName, OpenMode.Input)
                             Do
-                                ValueName = LineInput(12)
-                            Loop While ValueName.StartsWith("#") And Not (EOF(12))
+                                LogLine = LineInput(12)
+                            Loop While LogLine.StartsWith("#") And Not (EOF(12))
                             If Not (EOF(12)) Then
                                 ' The Do loop stops on the header, so this reads the first data
                                 ' line, as the first pass did when it took the time origin.
-                                ValueName = LineInput(12) 'Skip the header line
+                                LogLine = LineInput(12) 'Skip the header line
                                 CurrentDateValue = 0
                             End If
                             For i = 0 To leftIndex - 1000
                                 If Not (EOF(12)) Then
-                                    ValueName = LineInput(12)
+                                    LogLine = LineInput(12)
                                 End If
                             Next
 
                             If Not (EOF(12)) Then
                                 Do While CurrentDateValue < LeftXValue And Not (EOF(12))
-                                    ValueName = LineInput(12)
-                                    TemperatureValues = ValueName.Split(_ValueSeparator)
-                                    PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
+                                    LogLine = LineInput(12)
+                                    LineParts = LogLine.Split(_ValueSeparator)
+                                    PulseStartValue = Convert.ToDateTime(LineParts(0))
                                     CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
                                 Loop
                             End If
@@ -234,14 +234,14 @@ Partial Public Class MeasurementChart
                             Counter = 0
                             If Not (EOF(12)) Then
                                 Do
-                                    If Not (ValueName = "") Then
-                                        TemperatureValues = ValueName.Split(_ValueSeparator)
+                                    If Not (LogLine = "") Then
+                                        LineParts = LogLine.Split(_ValueSeparator)
                                         Counter += 1
-                                        PulseStartValue = Convert.ToDateTime(TemperatureValues(0))
+                                        PulseStartValue = Convert.ToDateTime(LineParts(0))
                                         CurrentDateValue = (PulseStartValue.Subtract(PulseStart)).TotalSeconds
 
-                                        If Not (TemperatureValues(Temperatures(_ChannelNumber)).ToLower.StartsWith("nan")) Then
-                                            VoltageValue = CSng(Val(TemperatureValues(Temperatures(_ChannelNumber))))
+                                        If Not (LineParts(ChannelColumn(_ChannelNumber)).ToLower.StartsWith("nan")) Then
+                                            VoltageValue = CSng(Val(LineParts(ChannelColumn(_ChannelNumber))))
                                             ' Round(x - 0.5) turns the offset into a class index
                                             ' 0..15, much like a floor. Math.Round rounds halves
                                             ' to even, so VMin gives -0.5, which becomes 0, and a
@@ -251,15 +251,15 @@ Partial Public Class MeasurementChart
                                             VoltageValueDistribution(VoltageClass) += 1
                                             VoltageSum(VoltageClass) += VoltageValue
                                         End If
-                                        If Not (TemperatureValues(Temperatures(_ChannelNumber) + 1).ToLower.StartsWith("nan")) Then
-                                            CurrentValue = CSng(Val(TemperatureValues(Temperatures(_ChannelNumber) + 1)))
+                                        If Not (LineParts(ChannelColumn(_ChannelNumber) + 1).ToLower.StartsWith("nan")) Then
+                                            CurrentValue = CSng(Val(LineParts(ChannelColumn(_ChannelNumber) + 1)))
                                             CurrentClass = CInt(Math.Round((CurrentValue - .IMin) / CurrentStep - 0.5))
                                             CurrentValueDistribution(CurrentClass) += 1
                                             CurrentSum(CurrentClass) += CurrentValue
                                         End If
                                     End If
                                     If EOF(12) Then Exit Do
-                                    ValueName = LineInput(12)
+                                    LogLine = LineInput(12)
                                     ProgressWindow.ProgressValue = CInt((MeasurementCount + Counter) / 2)
                                 Loop While (Counter < MeasurementCount)
                                 FileClose(12)
@@ -269,19 +269,19 @@ Partial Public Class MeasurementChart
                     Else
                         '' Reading from Binary file
                         '---------------------------------------------------------------------------
-                        'bug in ColumnCount valid only when all data is measured
-                        ColumnCount = CInt(_ValueCount / _FileCount)
+                        'bug in SamplesPerFile valid only when all data is measured
+                        SamplesPerFile = CInt(_ValueCount / _FileCount)
 
-                        ' Pages are numbered from 1 and hold ColumnCount measurements each. The
+                        ' Pages are numbered from 1 and hold SamplesPerFile measurements each. The
                         ' amount above 0.5 stops Convert.ToInt32 from rounding x.5 to even, so
-                        ' this gives floor(leftIndex / ColumnCount) + 1. With ColumnCount 1000,
+                        ' this gives floor(leftIndex / SamplesPerFile) + 1. With SamplesPerFile 1000,
                         ' leftIndex 2000 and 2500 both give page 3.
-                        PageNumber = Convert.ToInt32(leftIndex / ColumnCount + 0.50000000000001)
+                        FileIndex = Convert.ToInt32(leftIndex / SamplesPerFile + 0.50000000000001)
                         ' Offset of the first measurement within its page; 2500 with 1000 per page
                         ' gives 500.
-                        FileNumber = CInt(leftIndex - (PageNumber - 1) * ColumnCount)
+                        PositionInFile = CInt(leftIndex - (FileIndex - 1) * SamplesPerFile)
                         If _FileCount > 1 Then
-                            FileName = CoreFileName + PageNumber.ToString + ".raw"
+                            FileName = CoreFileName + FileIndex.ToString + ".raw"
                         Else
                             FileName = CoreFileName + ".raw"
                         End If
@@ -295,7 +295,7 @@ Partial Public Class MeasurementChart
 
                         ' Each measurement is 8 bytes, a Single voltage followed by a Single
                         ' current, so record n starts at byte n * 8.
-                        FS.Position = CLng((FileNumber) * 8)
+                        FS.Position = CLng((PositionInFile) * 8)
 
                         Do
                             Counter += 1
@@ -327,8 +327,8 @@ Partial Public Class MeasurementChart
                             If FS.Position > FS.Length - 8 And Counter < MeasurementCount Then 'Go to the next file
                                 BR = Nothing
                                 FS.Close()
-                                PageNumber += 1
-                                FileName = CoreFileName + PageNumber.ToString + ".raw"
+                                FileIndex += 1
+                                FileName = CoreFileName + FileIndex.ToString + ".raw"
                                 If Not (File.Exists(FileName)) Then
                                     Return False
                                 End If
@@ -356,17 +356,17 @@ Partial Public Class MeasurementChart
                         Next
 
                         ' The histogram pass starts at the same page and offset as the first pass;
-                        ' FileNumber is reused.
-                        PageNumber = Convert.ToInt32(leftIndex / ColumnCount + 0.50000000000001)
+                        ' PositionInFile is reused.
+                        FileIndex = Convert.ToInt32(leftIndex / SamplesPerFile + 0.50000000000001)
                         If _FileCount > 1 Then
-                            FileName = CoreFileName + PageNumber.ToString + ".raw"
+                            FileName = CoreFileName + FileIndex.ToString + ".raw"
                         Else
                             FileName = CoreFileName + ".raw"
                         End If
                         FS = New FileStream(FileName, FileMode.Open)
                         BR = New BinaryReader(FS)
 
-                        FS.Position = CLng((FileNumber) * 8)
+                        FS.Position = CLng((PositionInFile) * 8)
                         Counter = 0
                         Do
                             Counter += 1
@@ -391,8 +391,8 @@ Partial Public Class MeasurementChart
                             If FS.Position > FS.Length - 8 And Counter < MeasurementCount Then 'Go to the next file
                                 BR = Nothing
                                 FS.Close()
-                                PageNumber += 1
-                                FileName = CoreFileName + PageNumber.ToString + ".raw"
+                                FileIndex += 1
+                                FileName = CoreFileName + FileIndex.ToString + ".raw"
                                 If Not (File.Exists(FileName)) Then
                                     Return False
                                 End If

@@ -240,18 +240,18 @@ Partial Public Class MeasurementChart
                                                 ' three columns of a channel block are read from
                                                 ' chanArray(i), +1 and +2. A row with fewer columns
                                                 ' throws and ends the scan through the Catch.
-                                                CurrentData = CSng(Val(arrSplitString(chanArray(i))))
-                                                VoltageData = CSng(Val(arrSplitString(chanArray(i) + 1)))
+                                                VoltageData = CSng(Val(arrSplitString(chanArray(i))))
+                                                CurrentData = CSng(Val(arrSplitString(chanArray(i) + 1)))
                                                 PowerData = (Val(arrSplitString(chanArray(i) + 2)))
 
                                                 ' Readings at or above these caps are left out of
                                                 ' the block, but the row still counts toward
                                                 ' CompressionIndex.
-                                                If VoltageData < 10000.0 Then
-                                                    CurrentArray(i) = CurrentArray(i) + VoltageData
+                                                If CurrentData < 10000.0 Then
+                                                    CurrentArray(i) = CurrentArray(i) + CurrentData
                                                 End If
-                                                If CurrentData < 30 Then
-                                                    VoltageArray(i) = VoltageArray(i) + CurrentData
+                                                If VoltageData < 30 Then
+                                                    VoltageArray(i) = VoltageArray(i) + VoltageData
                                                 End If
                                                 If PowerData < 300000 Then
                                                     PowerArray(i) = PowerArray(i) + PowerData
@@ -367,18 +367,18 @@ Partial Public Class MeasurementChart
 
                                         For i = 0 To 3
                                             If ReadAhead(i) And chanArray(i) > -1 Then
-                                                CurrentData = CSng(Val(arrSplitString(chanArray(i))))
-                                                VoltageData = CSng(Val(arrSplitString(chanArray(i) + 1)))
+                                                VoltageData = CSng(Val(arrSplitString(chanArray(i))))
+                                                CurrentData = CSng(Val(arrSplitString(chanArray(i) + 1)))
                                                 PowerData = (Val(arrSplitString(chanArray(i) + 2)))
 
-                                                If VoltageData < 10000.0 Then
-                                                    If VoltageData < CurrentArray(i) Then
-                                                        CurrentArray(i) = VoltageData
+                                                If CurrentData < 10000.0 Then
+                                                    If CurrentData < CurrentArray(i) Then
+                                                        CurrentArray(i) = CurrentData
                                                     End If
                                                 End If
-                                                If CurrentData < 30 Then
-                                                    If CurrentData < VoltageArray(i) Then
-                                                        VoltageArray(i) = CurrentData
+                                                If VoltageData < 30 Then
+                                                    If VoltageData < VoltageArray(i) Then
+                                                        VoltageArray(i) = VoltageData
                                                     End If
                                                 End If
                                                 If PowerData < 300000 Then
@@ -479,18 +479,18 @@ Partial Public Class MeasurementChart
                                         For i = 0 To 3
                                             If ReadAhead(i) And chanArray(i) > -1 Then
 
-                                                CurrentData = CSng(Val(arrSplitString(chanArray(i))))
-                                                VoltageData = CSng(Val(arrSplitString(chanArray(i) + 1)))
+                                                VoltageData = CSng(Val(arrSplitString(chanArray(i))))
+                                                CurrentData = CSng(Val(arrSplitString(chanArray(i) + 1)))
                                                 PowerData = (Val(arrSplitString(chanArray(i) + 2)))
 
-                                                If VoltageData < 10000.0 Then
-                                                    If VoltageData > CurrentArray(i) Then
-                                                        CurrentArray(i) = VoltageData
+                                                If CurrentData < 10000.0 Then
+                                                    If CurrentData > CurrentArray(i) Then
+                                                        CurrentArray(i) = CurrentData
                                                     End If
                                                 End If
-                                                If CurrentData < 30 Then
-                                                    If CurrentData > VoltageArray(i) Then
-                                                        VoltageArray(i) = CurrentData
+                                                If VoltageData < 30 Then
+                                                    If VoltageData > VoltageArray(i) Then
+                                                        VoltageArray(i) = VoltageData
                                                     End If
                                                 End If
                                                 If PowerData < 300000 Then
@@ -613,8 +613,8 @@ Partial Public Class MeasurementChart
                     End If
                     RawFile = New FileStream(CurrentFileName, FileMode.Open)
                     TraceReader = New BinaryReader(RawFile)
-                    ' Each sample is 8 bytes: a Single read first into CurrentData and a Single
-                    ' read second into VoltageData. Sample 500 therefore starts at byte 4000.
+                    ' Each sample is 8 bytes: a Single read first into VoltageData and a Single
+                    ' read second into CurrentData. Sample 500 therefore starts at byte 4000.
                     RawFile.Position = PositionInCurrentFile * 8
 
                     Select Case Form1.DataCompression
@@ -626,20 +626,20 @@ Partial Public Class MeasurementChart
                                 ' A read happens only when at least 4 bytes remain.
                                 ' CompressionIndex advances even when nothing is read.
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read current from current file
-                                    CurrentData = TraceReader.ReadSingle
+                                    'Read voltage from current file
+                                    VoltageData = TraceReader.ReadSingle
                                     ' Raw readings use their own caps, 30 for the first Single and
                                     ' 10 for the second, and anything at or above them is left
                                     ' out.
-                                    If CurrentData < 30 Then
-                                        VoltageArray(0) = VoltageArray(0) + CurrentData
+                                    If VoltageData < 30 Then
+                                        VoltageArray(0) = VoltageArray(0) + VoltageData
                                     End If
                                 End If
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read voltage from current file
-                                    VoltageData = TraceReader.ReadSingle
-                                    If VoltageData < 10.0 Then
-                                        CurrentArray(0) = CurrentArray(0) + VoltageData
+                                    'Read current from current file
+                                    CurrentData = TraceReader.ReadSingle
+                                    If CurrentData < 10.0 Then
+                                        CurrentArray(0) = CurrentArray(0) + CurrentData
                                     End If
                                 End If
                                 If CompressionIndex = CompressionCount Then
@@ -710,20 +710,20 @@ Partial Public Class MeasurementChart
                             Do
                                 CompressionIndex = CompressionIndex + 1
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read current from current file
-                                    CurrentData = TraceReader.ReadSingle
-                                    If CurrentData < 30 Then
-                                        If CurrentData < VoltageArray(0) Then
-                                            VoltageArray(0) = CurrentData
+                                    'Read voltage from current file
+                                    VoltageData = TraceReader.ReadSingle
+                                    If VoltageData < 30 Then
+                                        If VoltageData < VoltageArray(0) Then
+                                            VoltageArray(0) = VoltageData
                                         End If
                                     End If
                                 End If
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read voltage from current file
-                                    VoltageData = TraceReader.ReadSingle
-                                    If VoltageData < 10.0 Then
-                                        If VoltageData < CurrentArray(0) Then
-                                            CurrentArray(0) = VoltageData
+                                    'Read current from current file
+                                    CurrentData = TraceReader.ReadSingle
+                                    If CurrentData < 10.0 Then
+                                        If CurrentData < CurrentArray(0) Then
+                                            CurrentArray(0) = CurrentData
                                         End If
                                     End If
                                 End If
@@ -790,20 +790,20 @@ Partial Public Class MeasurementChart
                             Do
                                 CompressionIndex = CompressionIndex + 1
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read current from current file
-                                    CurrentData = TraceReader.ReadSingle
-                                    If CurrentData < 30 Then
-                                        If CurrentData > VoltageArray(0) Then
-                                            VoltageArray(0) = CurrentData
+                                    'Read voltage from current file
+                                    VoltageData = TraceReader.ReadSingle
+                                    If VoltageData < 30 Then
+                                        If VoltageData > VoltageArray(0) Then
+                                            VoltageArray(0) = VoltageData
                                         End If
                                     End If
                                 End If
                                 If RawFile.Position + 4 <= RawFile.Length Then
-                                    'Read voltage from current file
-                                    VoltageData = TraceReader.ReadSingle
-                                    If VoltageData < 10.0 Then
-                                        If VoltageData > CurrentArray(0) Then
-                                            CurrentArray(0) = VoltageData
+                                    'Read current from current file
+                                    CurrentData = TraceReader.ReadSingle
+                                    If CurrentData < 10.0 Then
+                                        If CurrentData > CurrentArray(0) Then
+                                            CurrentArray(0) = CurrentData
                                         End If
                                     End If
                                 End If
