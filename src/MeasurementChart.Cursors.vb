@@ -417,164 +417,164 @@ Partial Public Class MeasurementChart
     'Do Calculations between cursors
     Private Sub DoCalc()
         Dim result As New CalculationResults
-        Dim onexc, oneic As Double
+        Dim LeftX, RightX As Double
         Try
             If Me._ShowCurrent Or Me._ShowVoltage Then
-                Dim cals As New ValueBox
+                Dim ResultBox As New ValueBox
                 ' LastIndexOf returns -1 when there is no backslash, so the whole caption becomes
                 ' the title.
-                cals.Title = Me.Text.Substring((Me.Text.LastIndexOf("\") + 1))
-                cals.Location = New Point(Me.Location.X + 20, Me.Location.Y + 20)
-                ' Equal positions count as O on the left, so onexc is always the smaller X and
-                ' oneic the larger one passed to CalculateIU.
-                cals.XCursorIsLeft = Me.OCursor.XPosition > Me.XCursor.XPosition
-                If cals.XCursorIsLeft() Then
-                    onexc = Me.XCursor.XPosition
-                    oneic = Me.OCursor.XPosition
+                ResultBox.Title = Me.Text.Substring((Me.Text.LastIndexOf("\") + 1))
+                ResultBox.Location = New Point(Me.Location.X + 20, Me.Location.Y + 20)
+                ' Equal positions count as O on the left, so LeftX is always the smaller X and
+                ' RightX the larger one passed to CalculateIU.
+                ResultBox.XCursorIsLeft = Me.OCursor.XPosition > Me.XCursor.XPosition
+                If ResultBox.XCursorIsLeft() Then
+                    LeftX = Me.XCursor.XPosition
+                    RightX = Me.OCursor.XPosition
                 Else
-                    onexc = Me.OCursor.XPosition
-                    oneic = Me.XCursor.XPosition
+                    LeftX = Me.OCursor.XPosition
+                    RightX = Me.XCursor.XPosition
                 End If
-                cals.XTime = Me.XCursor.XPosition
-                cals.OTime = Me.OCursor.XPosition
+                ResultBox.XTime = Me.XCursor.XPosition
+                ResultBox.OTime = Me.OCursor.XPosition
                 If Me._ShowCurrent Then
-                    cals.XCurrent = Me.XCursor.YPosition
-                    cals.OCurrent = Me.OCursor.YPosition
+                    ResultBox.XCurrent = Me.XCursor.YPosition
+                    ResultBox.OCurrent = Me.OCursor.YPosition
                 End If
                 If Me._ShowVoltage Then
                     If Me._ShowCurrent Then
                         ' With both current and voltage shown, the main cursors read current and
                         ' the second pair reads voltage. Power is their product, so 2 A at 5 V
                         ' gives 10 W.
-                        cals.XVoltage = Me.XCursor2.YPosition
-                        cals.OVoltage = Me.OCursor2.YPosition
-                        cals.XPower = Me.XCursor.YPosition * Me.XCursor2.YPosition
-                        cals.OPower = Me.OCursor.YPosition * Me.OCursor2.YPosition
+                        ResultBox.XVoltage = Me.XCursor2.YPosition
+                        ResultBox.OVoltage = Me.OCursor2.YPosition
+                        ResultBox.XPower = Me.XCursor.YPosition * Me.XCursor2.YPosition
+                        ResultBox.OPower = Me.OCursor.YPosition * Me.OCursor2.YPosition
                     Else
-                        cals.XVoltage = Me.XCursor.YPosition
-                        cals.OVoltage = Me.OCursor.YPosition
+                        ResultBox.XVoltage = Me.XCursor.YPosition
+                        ResultBox.OVoltage = Me.OCursor.YPosition
                     End If
                 End If
                 ' A power trace replaces any product computed above with the cursor Y values.
                 If Me._ShowPower Then
-                    cals.XPower = Me.XCursor.YPosition
-                    cals.OPower = Me.OCursor.YPosition
+                    ResultBox.XPower = Me.XCursor.YPosition
+                    ResultBox.OPower = Me.OCursor.YPosition
                 End If
                 ' Deltas are always the right cursor minus the left cursor, so DeltaTime is never
                 ' negative; X at 3 s and O at 1 s give 2 s.
-                If cals.XCursorIsLeft() Then
-                    cals.DeltaTime = Me.OCursor.XPosition - Me.XCursor.XPosition
+                If ResultBox.XCursorIsLeft() Then
+                    ResultBox.DeltaTime = Me.OCursor.XPosition - Me.XCursor.XPosition
                     If Me._ShowCurrent Then
-                        cals.DeltaCurrent = Me.OCursor.YPosition - Me.XCursor.YPosition
+                        ResultBox.DeltaCurrent = Me.OCursor.YPosition - Me.XCursor.YPosition
                     End If
                     If Me._ShowVoltage Then
                         If Me._ShowCurrent Then
-                            cals.DeltaVoltage = Me.OCursor2.YPosition - Me.XCursor2.YPosition
-                            cals.DeltaPower = Me.OCursor.YPosition * Me.OCursor2.YPosition - Me.XCursor.YPosition * Me.XCursor2.YPosition
+                            ResultBox.DeltaVoltage = Me.OCursor2.YPosition - Me.XCursor2.YPosition
+                            ResultBox.DeltaPower = Me.OCursor.YPosition * Me.OCursor2.YPosition - Me.XCursor.YPosition * Me.XCursor2.YPosition
                         Else
-                            cals.DeltaVoltage = Me.OCursor.YPosition - Me.XCursor.YPosition
+                            ResultBox.DeltaVoltage = Me.OCursor.YPosition - Me.XCursor.YPosition
                         End If
                     End If
                     If Me._ShowPower Then
-                        cals.DeltaPower = Me.OCursor.YPosition - Me.XCursor.YPosition
+                        ResultBox.DeltaPower = Me.OCursor.YPosition - Me.XCursor.YPosition
                     End If
                 Else
-                    cals.DeltaTime = Me.XCursor.XPosition - Me.OCursor.XPosition
+                    ResultBox.DeltaTime = Me.XCursor.XPosition - Me.OCursor.XPosition
                     If Me._ShowCurrent Then
-                        cals.DeltaCurrent = Me.XCursor.YPosition - Me.OCursor.YPosition
+                        ResultBox.DeltaCurrent = Me.XCursor.YPosition - Me.OCursor.YPosition
                     End If
                     If Me._ShowVoltage Then
                         If Me._ShowCurrent Then
-                            cals.DeltaVoltage = Me.XCursor2.YPosition - Me.OCursor2.YPosition
-                            cals.DeltaPower = Me.XCursor.YPosition * Me.XCursor2.YPosition - Me.OCursor.YPosition * Me.OCursor2.YPosition
+                            ResultBox.DeltaVoltage = Me.XCursor2.YPosition - Me.OCursor2.YPosition
+                            ResultBox.DeltaPower = Me.XCursor.YPosition * Me.XCursor2.YPosition - Me.OCursor.YPosition * Me.OCursor2.YPosition
                         Else
-                            cals.DeltaVoltage = Me.XCursor.YPosition - Me.OCursor.YPosition
+                            ResultBox.DeltaVoltage = Me.XCursor.YPosition - Me.OCursor.YPosition
                         End If
                     End If
                     If Me._ShowPower Then
-                        cals.DeltaPower = Me.XCursor.YPosition - Me.OCursor.YPosition
+                        ResultBox.DeltaPower = Me.XCursor.YPosition - Me.OCursor.YPosition
                     End If
                 End If
                 ' Statistics are filled only when CalculateIU returns True and the result is
                 ' valid; otherwise the box still opens with the cursor readings only.
-                If Me.CalculateIU(onexc, oneic, result) Then
+                If Me.CalculateIU(LeftX, RightX, result) Then
                     If result.Valid Then
-                        cals.Energy = result.Energy
-                        cals.Charge = result.Charge
-                        cals.MinimumCurrent = result.IMin
-                        cals.MinimumVoltage = result.VMin
-                        cals.MinimumPower = result.PMin
-                        cals.AverageCurrent = result.IAvg
-                        cals.AverageVoltage = result.VAvg
-                        cals.AveragePower = result.PAVg
-                        cals.MaximumCurrent = result.IMax
-                        cals.MaximumVoltage = result.VMax
-                        cals.MaximumPower = result.PMax
+                        ResultBox.Energy = result.Energy
+                        ResultBox.Charge = result.Charge
+                        ResultBox.MinimumCurrent = result.IMin
+                        ResultBox.MinimumVoltage = result.VMin
+                        ResultBox.MinimumPower = result.PMin
+                        ResultBox.AverageCurrent = result.IAvg
+                        ResultBox.AverageVoltage = result.VAvg
+                        ResultBox.AveragePower = result.PAVg
+                        ResultBox.MaximumCurrent = result.IMax
+                        ResultBox.MaximumVoltage = result.VMax
+                        ResultBox.MaximumPower = result.PMax
                         ' The RMS rows stay hidden unless at least one RMS value is above zero.
                         If result.IRms > 0 Or result.VRms > 0 Or result.IAcRms > 0 Or result.VAcRms > 0 Then
-                            cals.RMSVisible = True
-                            cals.AcRMSVisible = True
-                            cals.RMSCurrent = result.IRms
-                            cals.RMSVoltage = result.VRms
-                            cals.AcRMSCurrent = result.IAcRms
-                            cals.AcRMSVoltage = result.VAcRms
+                            ResultBox.RMSVisible = True
+                            ResultBox.AcRMSVisible = True
+                            ResultBox.RMSCurrent = result.IRms
+                            ResultBox.RMSVoltage = result.VRms
+                            ResultBox.AcRMSCurrent = result.IAcRms
+                            ResultBox.AcRMSVoltage = result.VAcRms
                         Else
-                            cals.RMSVisible = False
-                            cals.AcRMSVisible = False
+                            ResultBox.RMSVisible = False
+                            ResultBox.AcRMSVisible = False
                         End If
                     End If
                 End If
                 ' The box is shown modeless, and clearing the local reference on the next line
                 ' does not close it.
-                cals.Show()
-                cals = Nothing
+                ResultBox.Show()
+                ResultBox = Nothing
             Else
                 If Me._ShowPower Then
                     ' A power chart holds one or two power traces: P1 is read by the main cursors,
                     ' P2 by the second pair, and ΔP is P1 - P2. The statistics of each come from its
                     ' channel's columns in the file.
-                    Dim cals As New PowerBox
+                    Dim ResultBox As New PowerBox
                     Dim result2 As New CalculationResults
                     Dim channel As Integer = Me._ChannelNumber
-                    cals.Title = Me.Text.Substring((Me.Text.LastIndexOf("\") + 1))
-                    cals.Location = New Point(Me.Location.X + 20, Me.Location.Y + 20)
-                    cals.XCursorIsLeft = Me.OCursor.XPosition > Me.XCursor.XPosition
-                    If cals.XCursorIsLeft() Then
-                        onexc = Me.XCursor.XPosition
-                        oneic = Me.OCursor.XPosition
+                    ResultBox.Title = Me.Text.Substring((Me.Text.LastIndexOf("\") + 1))
+                    ResultBox.Location = New Point(Me.Location.X + 20, Me.Location.Y + 20)
+                    ResultBox.XCursorIsLeft = Me.OCursor.XPosition > Me.XCursor.XPosition
+                    If ResultBox.XCursorIsLeft() Then
+                        LeftX = Me.XCursor.XPosition
+                        RightX = Me.OCursor.XPosition
                     Else
-                        onexc = Me.OCursor.XPosition
-                        oneic = Me.XCursor.XPosition
+                        LeftX = Me.OCursor.XPosition
+                        RightX = Me.XCursor.XPosition
                     End If
-                    cals.XTime = Me.XCursor.XPosition
-                    cals.OTime = Me.OCursor.XPosition
-                    cals.XPower1 = Me.XCursor.YPosition
-                    cals.OPower1 = Me.OCursor.YPosition
+                    ResultBox.XTime = Me.XCursor.XPosition
+                    ResultBox.OTime = Me.OCursor.XPosition
+                    ResultBox.XPower1 = Me.XCursor.YPosition
+                    ResultBox.OPower1 = Me.OCursor.YPosition
                     Me._ChannelNumber = Me.PowerTraceChannel(0)
-                    If Me.CalculateIU(onexc, oneic, result) AndAlso result.Valid Then
-                        cals.Energy1 = result.Energy
-                        cals.MinimumPower1 = result.PMin
-                        cals.AveragePower1 = result.PAVg
-                        cals.MaximumPower1 = result.PMax
+                    If Me.CalculateIU(LeftX, RightX, result) AndAlso result.Valid Then
+                        ResultBox.Energy1 = result.Energy
+                        ResultBox.MinimumPower1 = result.PMin
+                        ResultBox.AveragePower1 = result.PAVg
+                        ResultBox.MaximumPower1 = result.PMax
                     End If
                     If Me._Cursor2Visible Then
-                        cals.XPower2 = Me.XCursor2.YPosition
-                        cals.OPower2 = Me.OCursor2.YPosition
-                        cals.XDeltaPower = Me.XCursor.YPosition - Me.XCursor2.YPosition
-                        cals.ODeltaPower = Me.OCursor.YPosition - Me.OCursor2.YPosition
+                        ResultBox.XPower2 = Me.XCursor2.YPosition
+                        ResultBox.OPower2 = Me.OCursor2.YPosition
+                        ResultBox.XDeltaPower = Me.XCursor.YPosition - Me.XCursor2.YPosition
+                        ResultBox.ODeltaPower = Me.OCursor.YPosition - Me.OCursor2.YPosition
                         Me._ChannelNumber = Me.PowerTraceChannel(1)
-                        If Me.CalculateIU(onexc, oneic, result2) AndAlso result2.Valid Then
-                            cals.Energy2 = result2.Energy
-                            cals.MinimumPower2 = result2.PMin
-                            cals.AveragePower2 = result2.PAVg
-                            cals.MaximumPower2 = result2.PMax
-                            cals.DeltaEnergy = result.Energy - result2.Energy
-                            cals.AverageDeltaPower = result.PAVg - result2.PAVg
+                        If Me.CalculateIU(LeftX, RightX, result2) AndAlso result2.Valid Then
+                            ResultBox.Energy2 = result2.Energy
+                            ResultBox.MinimumPower2 = result2.PMin
+                            ResultBox.AveragePower2 = result2.PAVg
+                            ResultBox.MaximumPower2 = result2.PMax
+                            ResultBox.DeltaEnergy = result.Energy - result2.Energy
+                            ResultBox.AverageDeltaPower = result.PAVg - result2.PAVg
                         End If
                     End If
                     Me._ChannelNumber = channel
-                    cals.Show()
-                    cals = Nothing
+                    ResultBox.Show()
+                    ResultBox = Nothing
                 End If
             End If
         Catch ex As Exception

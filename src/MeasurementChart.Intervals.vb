@@ -189,7 +189,7 @@ Partial Public Class MeasurementChart
     ''' </summary>
     Private Function Decimals(ByVal Value As Double) As Integer
 
-        Dim TruncatedPart As Double
+        Dim FractionalPart As Double
         Dim VariablePart As Double
         Dim DecimalCount As Integer
 
@@ -197,10 +197,10 @@ Partial Public Class MeasurementChart
         VariablePart = Value
         Try
             Do
-                TruncatedPart = VariablePart - Truncate(VariablePart)
+                FractionalPart = VariablePart - Truncate(VariablePart)
                 DecimalCount += 1
                 VariablePart *= 10
-            Loop While TruncatedPart > 0
+            Loop While FractionalPart > 0
             If DecimalCount < 0 Then DecimalCount = 0
 
         Catch ex As Exception
