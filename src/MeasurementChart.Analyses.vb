@@ -440,7 +440,7 @@ Partial Public Class MeasurementChart
                 ' The bounds come from the first and last X values of plot 0, matching the
                 ' leftmost and rightmost notes on the fields. Plot 0 must hold at least one point,
                 ' because an empty X array makes tempArray(0) throw.
-                tempArray = CType(WaveformGraph1.Plots(0), XYPlot).GetXData
+                tempArray = WaveformGraph1.Plots(0).GetXData
                 _XLowest = tempArray(0)
                 _XHighest = tempArray(tempArray.Length - 1)
             End If

@@ -33,7 +33,7 @@ Partial Public Class MeasurementChart
             Dim DeltaX As Double
 
             'Get the x-axis data from the actual plot in case there are gaps
-            Dim X1Data As Double() = CType(WaveformGraph1.Plots(0), XYPlot).GetXData()
+            Dim X1Data As Double() = WaveformGraph1.Plots(0).GetXData()
             'In "Live" mode, the X1Data contains all previous data in addition to WaveformData...
             'Otherwise, the X1Data contains only WaveformData...
             If _Live Then

@@ -211,7 +211,7 @@ Partial Public Class MeasurementChart
                                     First_Z = ElapsedSeconds
                                     TotalTime += Delta_Z
                                     TotalCapacity += (Current * Delta_Z)
-                                    TotalEnergy += (CDbl(Current * Voltage * Delta_Z))
+                                    TotalEnergy += (Current * Voltage * Delta_Z)
 
 
                                     j = 0 'assign the value to the work area
@@ -227,7 +227,7 @@ Partial Public Class MeasurementChart
 
                                             TimeArray(j) += Delta_Z '_ChannelNumber
                                             CapacityArray(j) += (Current * Delta_Z) '_ChannelNumber
-                                            EnergyArray(j) += (CDbl(Current * Voltage * Delta_Z)) '_ChannelNumber
+                                            EnergyArray(j) += (Current * Voltage * Delta_Z) '_ChannelNumber
                                             InModes = True
                                         End If
                                         j += 1
@@ -300,7 +300,7 @@ Partial Public Class MeasurementChart
                                 ' the CSV branch uses the difference between timestamps.
                                 TotalTime += [Period]
                                 TotalCapacity = TotalCapacity + Current * [Period]
-                                TotalEnergy = TotalEnergy + (CDbl(Current * Voltage * [Period]))
+                                TotalEnergy = TotalEnergy + (Current * Voltage * [Period])
                                 j = 0 'assign the value to the work area
                                 InModes = False
                                 Do
@@ -310,7 +310,7 @@ Partial Public Class MeasurementChart
 
                                         TimeArray(j) += [Period] '_ChannelNumber
                                         CapacityArray(j) += (Current * [Period]) '_ChannelNumber
-                                        EnergyArray(j) += (CDbl(Current * Voltage * [Period])) '_ChannelNumber
+                                        EnergyArray(j) += (Current * Voltage * [Period]) '_ChannelNumber
                                         InModes = True
                                     End If
                                     j += 1

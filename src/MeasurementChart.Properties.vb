@@ -28,7 +28,7 @@ Partial Public Class MeasurementChart
             _YRange(1) = _Y2AxisMax - _Y2AxisMin
             Dim range As New Range(_Y2AxisMin, _Y2AxisMax)
 
-            CType(WaveformGraph1.YAxes.Item(1), Scale).Range = range
+            WaveformGraph1.YAxes.Item(1).Range = range
 
             ' An explicitly set Y2 range clears the first rezoomable flag.
             _Rezoomable(0) = False
@@ -56,7 +56,7 @@ Partial Public Class MeasurementChart
             _YRange(1) = _Y2AxisMax - _Y2AxisMin
             Dim range As New Range(_Y2AxisMin, _Y2AxisMax)
 
-            CType(WaveformGraph1.YAxes.Item(1), Scale).Range = range
+            WaveformGraph1.YAxes.Item(1).Range = range
             ' SetYAxes runs only when both stored spans are positive and automatic Y axes are
             ' enabled. The Y2AxisMin setter never triggers it, so set the minimum before the
             ' maximum when both change.
@@ -80,10 +80,10 @@ Partial Public Class MeasurementChart
         Get
             ' This reads straight from the graph, so it reflects the scale as the graph currently
             ' has it.
-            Return CType(WaveformGraph1.YAxes.Item(1), Axis).MajorDivisions.Interval
+            Return WaveformGraph1.YAxes.Item(1).MajorDivisions.Interval
         End Get
         Set(ByVal value As Double)
-            CType(WaveformGraph1.YAxes.Item(1), Axis).MajorDivisions.Interval = value
+            WaveformGraph1.YAxes.Item(1).MajorDivisions.Interval = value
         End Set
     End Property
     ''' <summary>
@@ -91,19 +91,19 @@ Partial Public Class MeasurementChart
     ''' </summary>
     Public Property XMajorInterval() As Double
         Get
-            Return CType(WaveformGraph1.XAxes.Item(0), Axis).MajorDivisions.Interval
+            Return WaveformGraph1.XAxes.Item(0).MajorDivisions.Interval
         End Get
         Set(ByVal value As Double)
-            CType(WaveformGraph1.XAxes.Item(0), Axis).MajorDivisions.Interval = value
+            WaveformGraph1.XAxes.Item(0).MajorDivisions.Interval = value
         End Set
     End Property
 
     Public Property XMinorInterval() As Double
         Get
-            Return CType(WaveformGraph1.XAxes.Item(0), Axis).MinorDivisions.Interval
+            Return WaveformGraph1.XAxes.Item(0).MinorDivisions.Interval
         End Get
         Set(ByVal value As Double)
-            CType(WaveformGraph1.XAxes.Item(0), Axis).MinorDivisions.Interval = value
+            WaveformGraph1.XAxes.Item(0).MinorDivisions.Interval = value
         End Set
     End Property
 
@@ -113,18 +113,18 @@ Partial Public Class MeasurementChart
     ''' </summary>
     Public Property YMajorInterval() As Double
         Get
-            Return CType(WaveformGraph1.YAxes.Item(0), Axis).MajorDivisions.Interval
+            Return WaveformGraph1.YAxes.Item(0).MajorDivisions.Interval
         End Get
         Set(ByVal value As Double)
-            CType(WaveformGraph1.YAxes.Item(0), Axis).MajorDivisions.Interval = value
+            WaveformGraph1.YAxes.Item(0).MajorDivisions.Interval = value
         End Set
     End Property
     Public Property YMinorInterval() As Double
         Get
-            Return CType(WaveformGraph1.YAxes.Item(0), Axis).MinorDivisions.Interval
+            Return WaveformGraph1.YAxes.Item(0).MinorDivisions.Interval
         End Get
         Set(ByVal value As Double)
-            CType(WaveformGraph1.YAxes.Item(0), Axis).MinorDivisions.Interval = value
+            WaveformGraph1.YAxes.Item(0).MinorDivisions.Interval = value
         End Set
     End Property
 
@@ -178,7 +178,7 @@ Partial Public Class MeasurementChart
             ' UpdateSection runs only once the first plot has X data, so changing Period on an
             ' empty graph only stores it.
             If WaveformGraph1.Plots.Count > 0 Then
-                If CType(WaveformGraph1.Plots(0), XYPlot).GetXData.Length > 0 Then
+                If WaveformGraph1.Plots(0).GetXData.Length > 0 Then
                     UpdateSection()
                 End If
             End If
@@ -374,7 +374,7 @@ Partial Public Class MeasurementChart
         Else
             SplitContainer1.SplitterDistance = 100
         End If
-        If CType(WaveformGraph1.YAxes(1), NationalInstruments.UI.Axis).Visible Then
+        If WaveformGraph1.YAxes(1).Visible Then
             Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 95, Me.LogoLabel.Location.Y)
         Else
             Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 35, Me.LogoLabel.Location.Y)
@@ -418,7 +418,7 @@ Partial Public Class MeasurementChart
                     VoltTraceCount += CByte(1)
                     ' Channel is zero-based and the caption is one-based; Channel 0 shows as
                     ' "Ch1".
-                    CType(WaveformGraph1.YAxes(1), Axis).Caption = "Voltage Ch" & (Channel + 1).ToString & " / V"
+                    WaveformGraph1.YAxes(1).Caption = "Voltage Ch" & (Channel + 1).ToString & " / V"
                     WaveformGraph1.YAxes(1).Visible = True
                 Case TraceType.Current
                     CType(plot1, XYPlot).YAxis = WaveformGraph1.YAxes(0)
@@ -426,7 +426,7 @@ Partial Public Class MeasurementChart
                     plot1.LineColor = CurrentPlotColor(CurrentTraceCount)
                     CurrentTraceChannel(CurrentTraceCount) = Channel
                     CurrentTraceCount += CByte(1)
-                    CType(WaveformGraph1.YAxes(0), Axis).Caption = "Current Ch" & (Channel + 1).ToString & " / A"
+                    WaveformGraph1.YAxes(0).Caption = "Current Ch" & (Channel + 1).ToString & " / A"
                     WaveformGraph1.YAxes(0).Visible = True
                 Case TraceType.Power
                     CType(plot1, XYPlot).YAxis = WaveformGraph1.YAxes(0)
@@ -434,8 +434,8 @@ Partial Public Class MeasurementChart
                     plot1.LineColor = PowerPlotColor(PowerTraceCount)
                     PowerTraceChannel(PowerTraceCount) = Channel
                     PowerTraceCount += CByte(1)
-                    CType(WaveformGraph1.YAxes(0), Axis).Caption = "Power / W"
-                    CType(WaveformGraph1.YAxes(0), Axis).CaptionForeColor = Color.Black
+                    WaveformGraph1.YAxes(0).Caption = "Power / W"
+                    WaveformGraph1.YAxes(0).CaptionForeColor = Color.Black
                     WaveformGraph1.YAxes(0).Visible = True
             End Select
 
@@ -538,7 +538,7 @@ Partial Public Class MeasurementChart
             ' The logo sits 95 px from the right edge when the second Y axis is shown and 35 px
             ' otherwise, leaving room for that axis. ShowControls and StartTrace use the same
             ' offsets and must stay in step.
-            If CType(WaveformGraph1.YAxes(1), NationalInstruments.UI.Axis).Visible Then
+            If WaveformGraph1.YAxes(1).Visible Then
                 Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 95, Me.LogoLabel.Location.Y)
             Else
                 Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 35, Me.LogoLabel.Location.Y)
@@ -566,7 +566,7 @@ Partial Public Class MeasurementChart
             End If
 
 
-            If CType(WaveformGraph1.YAxes(1), NationalInstruments.UI.Axis).Visible Then
+            If WaveformGraph1.YAxes(1).Visible Then
                 Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 95, Me.LogoLabel.Location.Y)
             Else
                 Me.LogoLabel.Location = New Point(Me.Width - Me.LogoLabel.Width - 35, Me.LogoLabel.Location.Y)

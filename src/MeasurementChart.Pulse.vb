@@ -279,7 +279,7 @@ Partial Public Class MeasurementChart
                         FileIndex = Convert.ToInt32(leftIndex / SamplesPerFile + 0.50000000000001)
                         ' Offset of the first measurement within its page; 2500 with 1000 per page
                         ' gives 500.
-                        PositionInFile = CInt(leftIndex - (FileIndex - 1) * SamplesPerFile)
+                        PositionInFile = leftIndex - (FileIndex - 1) * SamplesPerFile
                         If _FileCount > 1 Then
                             FileName = CoreFileName + FileIndex.ToString + ".raw"
                         Else
