@@ -307,11 +307,9 @@ Partial Public Class MeasurementChart
                     NumberOfDivisions(0) = -lowerY(0) / VerticalStep(0)
                     NumberOfDivisions(1) = -lowerY(1) / VerticalStep(1)
 
-                    Dim Y_Range As New Range(lowerY(0), higherY(0))
-                    WaveformGraph1.YAxes.Item(0).Range = Y_Range
+                    WaveformGraph1.YAxes.Item(0).Range = New Range(lowerY(0), higherY(0))
 
-                    Dim Y2_Range As New Range(lowerY(1), higherY(1))
-                    WaveformGraph1.YAxes.Item(1).Range = Y2_Range
+                    WaveformGraph1.YAxes.Item(1).Range = New Range(lowerY(1), higherY(1))
 
                     WaveformGraph1.YAxes.Item(0).MajorDivisions.Interval = VerticalStep(0)
                     ' Five minor divisions per major one, so a step of 5 gives minor ticks every
@@ -331,8 +329,7 @@ Partial Public Class MeasurementChart
                     lowerY(0) = Math.Round(lowerY(0), Incrementer(0) + 3)
                     higherY(0) = Math.Round(higherY(0), Incrementer(0) + 3)
 
-                    Dim Y_Range As New Range(lowerY(0), higherY(0))
-                    WaveformGraph1.YAxes.Item(0).Range = Y_Range
+                    WaveformGraph1.YAxes.Item(0).Range = New Range(lowerY(0), higherY(0))
 
                     WaveformGraph1.YAxes.Item(0).MajorDivisions.Interval = VerticalStep(0)
                     WaveformGraph1.YAxes.Item(0).MinorDivisions.Interval = VerticalStep(0) / 5
@@ -345,8 +342,7 @@ Partial Public Class MeasurementChart
                 lowerY(1) = Math.Round(lowerY(1), Incrementer(1) + 3)
                 higherY(1) = Math.Round(higherY(1), Incrementer(1) + 3)
 
-                Dim Y2_Range As New Range(lowerY(1), higherY(1))
-                WaveformGraph1.YAxes.Item(1).Range = Y2_Range
+                WaveformGraph1.YAxes.Item(1).Range = New Range(lowerY(1), higherY(1))
 
                 WaveformGraph1.YAxes.Item(1).MajorDivisions.Interval = VerticalStep(1)
                 WaveformGraph1.YAxes.Item(1).MinorDivisions.Interval = VerticalStep(1) / 5
