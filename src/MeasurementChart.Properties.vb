@@ -468,7 +468,7 @@ Partial Public Class MeasurementChart
             If WaveformGraph1.Plots.Count = 1 Then
                 XCursor = New NationalInstruments.UI.XYCursor
                 XCursor.Visible = False
-                XCursor.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                XCursor.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 XCursor.HorizontalCrosshairMode = CursorCrosshairMode.Hidden
                 XCursor.VerticalCrosshairMode = CursorCrosshairMode.Extended
                 XCursor.PointStyle = PointStyle.Cross
@@ -476,7 +476,7 @@ Partial Public Class MeasurementChart
 
                 OCursor = New NationalInstruments.UI.XYCursor
                 OCursor.Visible = False
-                OCursor.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                OCursor.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 OCursor.HorizontalCrosshairMode = CursorCrosshairMode.Hidden
                 OCursor.VerticalCrosshairMode = CursorCrosshairMode.Extended
                 OCursor.PointStyle = PointStyle.EmptyCircle
@@ -485,7 +485,7 @@ Partial Public Class MeasurementChart
 
                 HCursor1 = New NationalInstruments.UI.XYCursor
                 HCursor1.Visible = False
-                HCursor1.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                HCursor1.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 HCursor1.HorizontalCrosshairMode = CursorCrosshairMode.Extended
                 HCursor1.VerticalCrosshairMode = CursorCrosshairMode.Hidden
                 HCursor1.PointStyle = PointStyle.None
@@ -495,7 +495,7 @@ Partial Public Class MeasurementChart
 
                 HCursor2 = New NationalInstruments.UI.XYCursor
                 HCursor2.Visible = False
-                HCursor2.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                HCursor2.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 HCursor2.HorizontalCrosshairMode = CursorCrosshairMode.Extended
                 HCursor2.VerticalCrosshairMode = CursorCrosshairMode.Hidden
                 HCursor2.PointStyle = PointStyle.None
@@ -507,7 +507,7 @@ Partial Public Class MeasurementChart
 
                 XCursor2 = New NationalInstruments.UI.XYCursor
                 XCursor2.Visible = False
-                XCursor2.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                XCursor2.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 XCursor2.HorizontalCrosshairMode = CursorCrosshairMode.Hidden
                 XCursor2.VerticalCrosshairMode = CursorCrosshairMode.Extended
                 XCursor2.PointStyle = PointStyle.Cross
@@ -516,7 +516,7 @@ Partial Public Class MeasurementChart
 
                 OCursor2 = New NationalInstruments.UI.XYCursor
                 OCursor2.Visible = False
-                OCursor2.Plot = CType(WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1), XYPlot)
+                OCursor2.Plot = WaveformGraph1.Plots(WaveformGraph1.Plots.Count - 1)
                 OCursor2.HorizontalCrosshairMode = CursorCrosshairMode.Hidden
                 OCursor2.VerticalCrosshairMode = CursorCrosshairMode.Extended
                 OCursor2.PointStyle = PointStyle.EmptyCircle
