@@ -24,13 +24,13 @@ Partial Public Class Form1
     ''' with no underscore is passed to ImportData as a single file.
     ''' </summary>
     Private Sub ImportMulti(ByVal PathName As String)
-        Dim SingleWhole As Single = 0.0
-        Dim SingleDecimal As Single = 0.0
+        Dim CurrentSample As Single = 0.0
+        Dim VoltageSample As Single = 0.0
         Dim SingleCount As Integer = 0
-        Dim SingleMax As Double = -10000000000.0
-        Dim SingleMin As Double = 10000000000.0
-        Dim SingleMax2 As Double = -10000000000.0
-        Dim SingleMin2 As Double = 10000000000.0
+        Dim CurrentMax As Double = -10000000000.0
+        Dim CurrentMin As Double = 10000000000.0
+        Dim VoltageMax As Double = -10000000000.0
+        Dim VoltageMin As Double = 10000000000.0
         Dim ArrayCount As Integer = 0
         Dim CurrentTemp As Double = -10000000000.0
         Dim VoltageTemp As Double = -10000000000.0
@@ -166,15 +166,15 @@ Partial Public Class Form1
                                         ' In a series file the first Single of a pair is the
                                         ' voltage and the second is the current. Voltages of 30 or
                                         ' more and currents of 10000 or more are skipped.
-                                        SingleDecimal = bi.ReadSingle
-                                        If SingleDecimal < 30 Then
-                                            VoltageTemp += SingleDecimal
+                                        VoltageSample = bi.ReadSingle
+                                        If VoltageSample < 30 Then
+                                            VoltageTemp += VoltageSample
                                         End If
                                     End If
                                     If fs.Position + 4 <= fs.Length Then
-                                        SingleWhole = bi.ReadSingle
-                                        If SingleWhole < 10000 Then
-                                            CurrentTemp += SingleWhole
+                                        CurrentSample = bi.ReadSingle
+                                        If CurrentSample < 10000 Then
+                                            CurrentTemp += CurrentSample
                                         End If
                                     End If
                                     If SingleCount = GapSize Then
@@ -183,10 +183,10 @@ Partial Public Class Form1
                                         ' counts as zero in the mean.
                                         CurrentTemp = CurrentTemp / GapSize
                                         VoltageTemp = VoltageTemp / GapSize
-                                        If CurrentTemp > SingleMax Then SingleMax = CurrentTemp
-                                        If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
-                                        If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                                        If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                                        If CurrentTemp > CurrentMax Then CurrentMax = CurrentTemp
+                                        If CurrentTemp < CurrentMin Then CurrentMin = CurrentTemp
+                                        If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                                        If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                                         ' Points past HighX - 1 are counted but not stored. This
                                         ' keeps the writes inside the arrays when the series holds
                                         ' more samples than the first file predicted.
@@ -210,26 +210,26 @@ Partial Public Class Form1
                                 Do
                                     SingleCount = SingleCount + 1
                                     If fs.Position + 4 <= fs.Length Then
-                                        SingleDecimal = bi.ReadSingle
-                                        If SingleDecimal < 30 Then
+                                        VoltageSample = bi.ReadSingle
+                                        If VoltageSample < 30 Then
                                             ' If every sample in the bucket is rejected, the 1e10
                                             ' start value is stored as that point's value.
-                                            If SingleDecimal < VoltageTemp Then VoltageTemp = SingleDecimal
+                                            If VoltageSample < VoltageTemp Then VoltageTemp = VoltageSample
                                         End If
                                     End If
                                     If fs.Position + 4 <= fs.Length Then
-                                        SingleWhole = bi.ReadSingle
-                                        If SingleWhole < 10000 Then
-                                            If SingleWhole < CurrentTemp Then CurrentTemp = SingleWhole
+                                        CurrentSample = bi.ReadSingle
+                                        If CurrentSample < 10000 Then
+                                            If CurrentSample < CurrentTemp Then CurrentTemp = CurrentSample
                                         End If
                                     End If
 
 
                                     If SingleCount = GapSize Then
-                                        If CurrentTemp > SingleMax Then SingleMax = CurrentTemp
-                                        If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
-                                        If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                                        If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                                        If CurrentTemp > CurrentMax Then CurrentMax = CurrentTemp
+                                        If CurrentTemp < CurrentMin Then CurrentMin = CurrentTemp
+                                        If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                                        If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                                         If ArrayCount < HighX Then
                                             CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                             CurrentFile.YArray(ArrayCount) = CurrentTemp
@@ -247,22 +247,22 @@ Partial Public Class Form1
                                 Do
                                     SingleCount = SingleCount + 1
                                     If fs.Position + 4 <= fs.Length Then
-                                        SingleDecimal = bi.ReadSingle
-                                        If SingleDecimal < 30 Then
-                                            If SingleDecimal > VoltageTemp Then VoltageTemp = SingleDecimal
+                                        VoltageSample = bi.ReadSingle
+                                        If VoltageSample < 30 Then
+                                            If VoltageSample > VoltageTemp Then VoltageTemp = VoltageSample
                                         End If
                                     End If
                                     If fs.Position + 4 <= fs.Length Then
-                                        SingleWhole = bi.ReadSingle
-                                        If SingleWhole < 10000 Then
-                                            If SingleWhole > CurrentTemp Then CurrentTemp = SingleWhole
+                                        CurrentSample = bi.ReadSingle
+                                        If CurrentSample < 10000 Then
+                                            If CurrentSample > CurrentTemp Then CurrentTemp = CurrentSample
                                         End If
                                     End If
                                     If SingleCount = GapSize Then
-                                        If CurrentTemp > SingleMax Then SingleMax = CurrentTemp
-                                        If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
-                                        If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                                        If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                                        If CurrentTemp > CurrentMax Then CurrentMax = CurrentTemp
+                                        If CurrentTemp < CurrentMin Then CurrentMin = CurrentTemp
+                                        If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                                        If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                                         If ArrayCount < HighX Then
                                             CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                             CurrentFile.YArray(ArrayCount) = CurrentTemp
@@ -301,14 +301,14 @@ Partial Public Class Form1
                 m.XAxisMax = CurrentFile.XArray(CurrentFile.XArray.Length - 1)
                 m.XAxisTitle = "Time / s"
                 If Me.CurrentDataCheckBox.Checked = True Then
-                    m.YAxisMin = SingleMin
-                    m.YAxisMax = SingleMax
+                    m.YAxisMin = CurrentMin
+                    m.YAxisMax = CurrentMax
                     m.AddTrace(CurrentFile, "Current", MeasurementChart.TraceType.Current, 0)
                 End If
                 If Me.VoltageDataCheckBox.Checked = True Then
-                    m.Y2AxisMin = SingleMin2
+                    m.Y2AxisMin = VoltageMin
                     m.Y2AxisIsVisible = True
-                    m.Y2AxisMax = SingleMax2
+                    m.Y2AxisMax = VoltageMax
                     m.AddTrace(VoltageFile, "Voltage", MeasurementChart.TraceType.Voltage, 0)
                 End If
                 ' Axis limits stay at ±1e10 if no bucket was completed.
@@ -348,13 +348,13 @@ Partial Public Class Form1
     ''' the current on Y and the voltage on Y2.
     ''' </summary>
     Private Sub ImportData(ByVal PathName As String)
-        Dim SingleWhole As Single = 0.0
-        Dim SingleDecimal As Single = 0.0
+        Dim VoltageSample As Single = 0.0
+        Dim CurrentSample As Single = 0.0
         Dim SingleCount As Integer = 0
-        Dim SingleMax As Double = -10000000000.0
-        Dim SingleMin As Double = 10000000000.0
-        Dim SingleMax2 As Double = -10000000000.0
-        Dim SingleMin2 As Double = 10000000000.0
+        Dim CurrentMax As Double = -10000000000.0
+        Dim CurrentMin As Double = 10000000000.0
+        Dim VoltageMax As Double = -10000000000.0
+        Dim VoltageMin As Double = 10000000000.0
         Dim ArrayCount As Integer = 0
         Dim CurrentTemp As Double = -10000000000.0
         Dim VoltageTemp As Double = -10000000000.0
@@ -422,30 +422,27 @@ Partial Public Class Form1
                     VoltageTemp = 0.0
                     Do
                         SingleCount = SingleCount + 1
-                        ' Here SingleWhole holds the voltage (first Single) and SingleDecimal
-                        ' holds the current (second Single), the reverse of the names in
-                        ' ImportMulti. The voltage is only added once the current read has also
-                        ' succeeded.
+                        ' The voltage is only added once the current read has also succeeded.
                         If fs.Position + 4 <= fs.Length Then
-                            SingleWhole = bi.ReadSingle
+                            VoltageSample = bi.ReadSingle
                         End If
                         If fs.Position + 4 <= fs.Length Then
-                            SingleDecimal = bi.ReadSingle
-                            If SingleDecimal < 10 Then
-                                CurrentTemp += SingleDecimal
+                            CurrentSample = bi.ReadSingle
+                            If CurrentSample < 10 Then
+                                CurrentTemp += CurrentSample
                             End If
-                            If SingleWhole < 30 Then
-                                VoltageTemp += SingleWhole
+                            If VoltageSample < 30 Then
+                                VoltageTemp += VoltageSample
                             End If
                         End If
 
                         If SingleCount = GapSize Then
                             CurrentTemp = CurrentTemp / GapSize
                             VoltageTemp = VoltageTemp / GapSize
-                            If CurrentTemp > SingleMax Then SingleMax = CurrentTemp
-                            If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
-                            If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                            If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                            If CurrentTemp > CurrentMax Then CurrentMax = CurrentTemp
+                            If CurrentTemp < CurrentMin Then CurrentMin = CurrentTemp
+                            If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                            If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                             If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
@@ -465,24 +462,24 @@ Partial Public Class Form1
                     Do
                         SingleCount = SingleCount + 1
                         If fs.Position + 4 <= fs.Length Then
-                            SingleWhole = bi.ReadSingle
+                            VoltageSample = bi.ReadSingle
                         End If
                         If fs.Position + 4 <= fs.Length Then
-                            SingleDecimal = bi.ReadSingle
-                            If SingleDecimal < 10 Then
-                                If SingleDecimal < CurrentTemp Then CurrentTemp = SingleDecimal
+                            CurrentSample = bi.ReadSingle
+                            If CurrentSample < 10 Then
+                                If CurrentSample < CurrentTemp Then CurrentTemp = CurrentSample
                             End If
-                            If SingleWhole < 30 Then
-                                If SingleWhole < VoltageTemp Then VoltageTemp = SingleWhole
+                            If VoltageSample < 30 Then
+                                If VoltageSample < VoltageTemp Then VoltageTemp = VoltageSample
                             End If
                         End If
 
 
                         If SingleCount = GapSize Then
-                            If CurrentTemp > SingleMax Then SingleMax = CurrentTemp
-                            If CurrentTemp < SingleMin Then SingleMin = CurrentTemp
-                            If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                            If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                            If CurrentTemp > CurrentMax Then CurrentMax = CurrentTemp
+                            If CurrentTemp < CurrentMin Then CurrentMin = CurrentTemp
+                            If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                            If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                             If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
@@ -502,15 +499,15 @@ Partial Public Class Form1
                     Do
                         SingleCount = SingleCount + 1
                         If fs.Position + 4 <= fs.Length Then
-                            SingleWhole = bi.ReadSingle
+                            VoltageSample = bi.ReadSingle
                         End If
                         If fs.Position + 4 <= fs.Length Then
-                            SingleDecimal = bi.ReadSingle
-                            If SingleDecimal < 10 Then
-                                If SingleDecimal > CurrentTemp Then CurrentTemp = SingleDecimal
+                            CurrentSample = bi.ReadSingle
+                            If CurrentSample < 10 Then
+                                If CurrentSample > CurrentTemp Then CurrentTemp = CurrentSample
                             End If
-                            If SingleWhole < 30 Then
-                                If SingleWhole > VoltageTemp Then VoltageTemp = SingleWhole
+                            If VoltageSample < 30 Then
+                                If VoltageSample > VoltageTemp Then VoltageTemp = VoltageSample
                             End If
                         End If
 
@@ -519,10 +516,10 @@ Partial Public Class Form1
                             ' Only current peaks strictly between -10 and 10 widen the Y range. A
                             ' bucket whose samples were all rejected keeps the -1e10 start value,
                             ' which is then excluded from the range.
-                            If CurrentTemp > SingleMax AndAlso CurrentTemp < 10 Then SingleMax = CurrentTemp
-                            If CurrentTemp < SingleMin AndAlso CurrentTemp > -10 Then SingleMin = CurrentTemp
-                            If VoltageTemp > SingleMax2 Then SingleMax2 = VoltageTemp
-                            If VoltageTemp < SingleMin2 Then SingleMin2 = VoltageTemp
+                            If CurrentTemp > CurrentMax AndAlso CurrentTemp < 10 Then CurrentMax = CurrentTemp
+                            If CurrentTemp < CurrentMin AndAlso CurrentTemp > -10 Then CurrentMin = CurrentTemp
+                            If VoltageTemp > VoltageMax Then VoltageMax = VoltageTemp
+                            If VoltageTemp < VoltageMin Then VoltageMin = VoltageTemp
                             If ArrayCount < HighX Then
                                 CurrentFile.XArray(ArrayCount) = Period * GapSize * ArrayCount
                                 CurrentFile.YArray(ArrayCount) = CurrentTemp
@@ -558,14 +555,14 @@ Partial Public Class Form1
             m.XAxisMax = CurrentFile.XArray(CurrentFile.XArray.Length - 1)
             m.XAxisTitle = "Time / s"
             If Me.CurrentDataCheckBox.Checked = True Then
-                m.YAxisMin = SingleMin
-                m.YAxisMax = SingleMax
+                m.YAxisMin = CurrentMin
+                m.YAxisMax = CurrentMax
                 m.AddTrace(CurrentFile, "Current", MeasurementChart.TraceType.Current, 0)
             End If
             If Me.VoltageDataCheckBox.Checked = True Then
-                m.Y2AxisMin = SingleMin2
+                m.Y2AxisMin = VoltageMin
                 m.Y2AxisIsVisible = True
-                m.Y2AxisMax = SingleMax2
+                m.Y2AxisMax = VoltageMax
                 m.AddTrace(VoltageFile, "Voltage", MeasurementChart.TraceType.Voltage, 0)
             End If
             m.SetYAxes()
