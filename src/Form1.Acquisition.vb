@@ -409,7 +409,7 @@ Partial Public Class Form1
         Dim v() As Single = New Single(NGx.ChannelCount - 1) {}
         Dim a() As Single = New Single(NGx.ChannelCount - 1) {}
         Dim Value As String = ""
-        Dim ObjectInstrument As Boolean = False
+        Dim CollectionEnded As Boolean = False
         Dim Channel As Byte
         Dim TempString As String = ""
         Dim TimeStamp As DateTime
@@ -487,15 +487,15 @@ Partial Public Class Form1
                     PrintLine(97, Value)
                     If DCCountModeRadioButton.Checked Then
                         'Count one measurement for channel logging and check if requested count is reached.
-                        ObjectInstrument = CollectionCount >= DCCountNumericUpDown.Value
+                        CollectionEnded = CollectionCount >= DCCountNumericUpDown.Value
                     ElseIf DCDurationModeRadioButton.Checked Then
-                        ObjectInstrument = DateTime.Now.Subtract(LogStartTime).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
+                        CollectionEnded = DateTime.Now.Subtract(LogStartTime).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
                     ElseIf DCSpanModeRadioButton.Checked Then
-                        ObjectInstrument = DateTime.Now.Subtract(LogStartTime).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
+                        CollectionEnded = DateTime.Now.Subtract(LogStartTime).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
                     End If
                 End If
                 CollectionOngoing(0) = False
-                If ObjectInstrument Then StopLogging()
+                If CollectionEnded Then StopLogging()
             End If
         Catch ex As Exception
             ProgramLogging(ex.ToString)
@@ -512,7 +512,7 @@ Partial Public Class Form1
         Dim v As Single
         Dim a As Single
         Dim Value As String = ""
-        Dim ObjectInstrument As Boolean = False
+        Dim CollectionEnded As Boolean = False
         Dim TempString As String = ""
         Dim ElapsedTime As TimeSpan
 
@@ -544,14 +544,14 @@ Partial Public Class Form1
                 ChannelCollectionCount(Channel) += 1
                 If DCCountModeRadioButton.Checked Then
                     'Count one measurement for channel logging and check if requested count is reached.
-                    ObjectInstrument = ChannelCollectionCount(Channel) >= DCCountNumericUpDown.Value
+                    CollectionEnded = ChannelCollectionCount(Channel) >= DCCountNumericUpDown.Value
                 ElseIf DCDurationModeRadioButton.Checked Then
-                    ObjectInstrument = DateTime.Now.Subtract(ChannelStartTime(Channel)).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
+                    CollectionEnded = DateTime.Now.Subtract(ChannelStartTime(Channel)).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
                 ElseIf DCSpanModeRadioButton.Checked Then
-                    ObjectInstrument = DateTime.Now.Subtract(ChannelStartTime(Channel)).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
+                    CollectionEnded = DateTime.Now.Subtract(ChannelStartTime(Channel)).TotalSeconds >= Convert.ToDouble(DCDurationNumericUpDown.Value)
                 End If
                 CollectionOngoing(Channel) = False
-                If ObjectInstrument Then
+                If CollectionEnded Then
                     StopLogging(Channel)
                 End If
             End If
@@ -564,27 +564,27 @@ Partial Public Class Form1
     Private Sub SortLogFiles()
         'This subroutine sorts the logfiles by type and chronologically
         Dim SortedFiles() As String = {} 'Empty array to receive sorted values
-        Dim oldest As Integer = 0 'Index pointing to most recent file in sort
+        Dim Newest As Integer = 0 'Index pointing to most recent file in sort
 
         Try
             If LogFileComboBox.Items.Count > 0 Then
                 ' With a single item the loop is skipped and that item is simply re-added.
                 Do Until LogFileComboBox.Items.Count = 1 'Finally one file is left
-                    oldest = 0 'Reset pointer
+                    Newest = 0 'Reset pointer
                     For i As Integer = 1 To LogFileComboBox.Items.Count - 1
                         ' Keys are the text after the last '-' and are compared as strings, so
                         ' only equal-length keys order numerically; for example, "9" sorts above
                         ' "10". Without a '-', the whole name is the key.
                         If LogFileComboBox.Items.Item(i).ToString.Substring(LogFileComboBox.Items(i).ToString.LastIndexOf("-") + 1) > _
-                        LogFileComboBox.Items.Item(oldest).ToString.Substring(LogFileComboBox.Items.Item(oldest).ToString.LastIndexOf("-") + 1) Then
-                            'The file at index i is more recent than the one at index oldest
-                            oldest = i
+                        LogFileComboBox.Items.Item(Newest).ToString.Substring(LogFileComboBox.Items.Item(Newest).ToString.LastIndexOf("-") + 1) Then
+                            'The file at index i is more recent than the one at index Newest
+                            Newest = i
                         End If
                     Next i
                     'Write the most recent file 
                     ReDim Preserve SortedFiles(SortedFiles.Length)
-                    SortedFiles(SortedFiles.Length - 1) = LogFileComboBox.Items(oldest).ToString
-                    LogFileComboBox.Items.RemoveAt(oldest)
+                    SortedFiles(SortedFiles.Length - 1) = LogFileComboBox.Items(Newest).ToString
+                    LogFileComboBox.Items.RemoveAt(Newest)
                 Loop
                 'The last file can be appended now, write it into SortedFiles()
                 ReDim Preserve SortedFiles(SortedFiles.Length)

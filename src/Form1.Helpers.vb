@@ -127,17 +127,17 @@ Partial Public Class Form1
 
     Public Function CenterWindow(ByVal ContainingWindow As Form, ByVal CenteredWindow As Form) As Point
         Dim RetVal As Point = New Point(0, 0)
-        Dim ContainingWindowX As Integer = 0
-        Dim ContainingWindowY As Integer = 0
+        Dim CenteredX As Integer = 0
+        Dim CenteredY As Integer = 0
 
         Try
             ' The result is half the size difference offset from the container's corner. For
             ' example, X = 100, container width 800 and window width 300 give 350. A window larger
             ' than the container gives a position left of or above it. Any failure returns (0, 0).
-            ContainingWindowX = ContainingWindow.Location.X + 0.5 * (ContainingWindow.Width - CenteredWindow.Width)
-            ContainingWindowY = ContainingWindow.Location.Y + 0.5 * (ContainingWindow.Height - CenteredWindow.Height)
+            CenteredX = ContainingWindow.Location.X + 0.5 * (ContainingWindow.Width - CenteredWindow.Width)
+            CenteredY = ContainingWindow.Location.Y + 0.5 * (ContainingWindow.Height - CenteredWindow.Height)
 
-            RetVal = New Point(ContainingWindowX, ContainingWindowY)
+            RetVal = New Point(CenteredX, CenteredY)
 
         Catch ex As Exception
         End Try

@@ -18,8 +18,8 @@ Partial Public Class Form1
         Dim SourceFile, ErrorSource, PrevLinePart As String
         Dim TimeStamp, CurrentTimeStamp As Date
         Dim ChDataCurve(), ChVoltageCurve(), ChPmaxData() As Diagram.Curve
-        Dim ChUavg(), ChIavg(), ChPavg(), TimeOffset As Double
-        Dim err As Boolean
+        Dim ChUBlockMax(), ChIBlockMax(), ChPBlockMax(), TimeOffset As Double
+        Dim MoreChannelsChecked As Boolean
 
         Dim NextLineArray() As String
         Dim CurrentValue, VoltageValue, PowerValue As Double
@@ -31,7 +31,7 @@ Partial Public Class Form1
         Dim DelimiterChar, EndOfLineChar As Char
         Dim TransferBox As TransferringData
         Dim LogLine As String
-        Dim StartPos As Integer
+        Dim TracesInWindow As Integer
         Dim MC, MC_P As MeasurementChart
 
         Const TempLogFile As String = "TempLog.csv"
@@ -65,9 +65,9 @@ Partial Public Class Form1
         ' These start far below any reading, so the first sample of each block always replaces
         ' them. Each plotted point is therefore the block maximum, and the values are reset to the
         ' same number after every block.
-        ChIavg = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
-        ChUavg = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
-        ChPavg = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
+        ChIBlockMax = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
+        ChUBlockMax = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
+        ChPBlockMax = {-1.0E+10, -1.0E+10, -1.0E+10, -1.0E+10}
 
         T0 = 0
         ' -1 means the channel has no columns in the header and is skipped everywhere. Otherwise
@@ -81,7 +81,7 @@ Partial Public Class Form1
         DelimiterChar = "?"c
         ErrorSource = "Error while preparing Log Diagram"
 
-        err = False
+        MoreChannelsChecked = False
         SpecialCharacters = {ControlChars.Quote}
 
         Try
@@ -336,20 +336,20 @@ Partial Public Class Form1
                                     ' Samples at or above these limits never enter the block
                                     ' maximum.
                                     If CurrentValue < 10000.0 Then
-                                        If CurrentValue > ChIavg(k) Then
-                                            ChIavg(k) = CurrentValue
+                                        If CurrentValue > ChIBlockMax(k) Then
+                                            ChIBlockMax(k) = CurrentValue
                                         End If
                                     End If
 
                                     If VoltageValue < 30 Then
-                                        If VoltageValue > ChUavg(k) Then
-                                            ChUavg(k) = VoltageValue
+                                        If VoltageValue > ChUBlockMax(k) Then
+                                            ChUBlockMax(k) = VoltageValue
                                         End If
                                     End If
 
                                     If PowerValue < 300000.0 Then
-                                        If PowerValue > ChPavg(k) Then
-                                            ChPavg(k) = PowerValue
+                                        If PowerValue > ChPBlockMax(k) Then
+                                            ChPBlockMax(k) = PowerValue
                                         End If
                                     End If
 
@@ -362,25 +362,25 @@ Partial Public Class Form1
                             If LinesPerDataPoint = CompressionFactor Then
                                 For k = 0 To 3
                                     If ChDataCheckBox(k).Checked And ChDataNo(k) > -1 Then
-                                        If ChIavg(k) > ChMaxCurrent(k) Then
-                                            ChMaxCurrent(k) = ChIavg(k)
+                                        If ChIBlockMax(k) > ChMaxCurrent(k) Then
+                                            ChMaxCurrent(k) = ChIBlockMax(k)
                                         End If
-                                        If ChIavg(k) < ChMinCurrent(k) Then
-                                            ChMinCurrent(k) = ChIavg(k)
-                                        End If
-
-                                        If ChUavg(k) > ChMaxVoltage(k) Then
-                                            ChMaxVoltage(k) = ChUavg(k)
-                                        End If
-                                        If ChUavg(k) < ChMinVoltage(k) Then
-                                            ChMinVoltage(k) = ChUavg(k)
+                                        If ChIBlockMax(k) < ChMinCurrent(k) Then
+                                            ChMinCurrent(k) = ChIBlockMax(k)
                                         End If
 
-                                        If ChPavg(k) > ChMaxPower(k) Then
-                                            ChMaxPower(k) = ChPavg(k)
+                                        If ChUBlockMax(k) > ChMaxVoltage(k) Then
+                                            ChMaxVoltage(k) = ChUBlockMax(k)
                                         End If
-                                        If ChPavg(k) < ChMinPower(k) Then
-                                            ChMinPower(k) = ChPavg(k)
+                                        If ChUBlockMax(k) < ChMinVoltage(k) Then
+                                            ChMinVoltage(k) = ChUBlockMax(k)
+                                        End If
+
+                                        If ChPBlockMax(k) > ChMaxPower(k) Then
+                                            ChMaxPower(k) = ChPBlockMax(k)
+                                        End If
+                                        If ChPBlockMax(k) < ChMinPower(k) Then
+                                            ChMinPower(k) = ChPBlockMax(k)
                                         End If
 
 
@@ -388,18 +388,18 @@ Partial Public Class Form1
                                         If DataPointIndex < PointsPerDiagram Then
 
                                             ChDataCurve(k).XArray(DataPointIndex) = TimeOffset
-                                            ChDataCurve(k).YArray(DataPointIndex) = ChIavg(k)
+                                            ChDataCurve(k).YArray(DataPointIndex) = ChIBlockMax(k)
 
                                             ChVoltageCurve(k).XArray(DataPointIndex) = TimeOffset
-                                            ChVoltageCurve(k).YArray(DataPointIndex) = ChUavg(k)
+                                            ChVoltageCurve(k).YArray(DataPointIndex) = ChUBlockMax(k)
 
                                             ChPmaxData(k).XArray(DataPointIndex) = TimeOffset
-                                            ChPmaxData(k).YArray(DataPointIndex) = ChPavg(k)
+                                            ChPmaxData(k).YArray(DataPointIndex) = ChPBlockMax(k)
                                         End If
 
-                                        ChIavg(k) = -1.0E+10
-                                        ChUavg(k) = -1.0E+10
-                                        ChPavg(k) = -1.0E+10
+                                        ChIBlockMax(k) = -1.0E+10
+                                        ChUBlockMax(k) = -1.0E+10
+                                        ChPBlockMax(k) = -1.0E+10
                                     End If
                                 Next
 
@@ -542,7 +542,7 @@ Partial Public Class Form1
                             .ValueSeparator = DelimiterChar
 
                             k = 0
-                            StartPos = 0
+                            TracesInWindow = 0
                             Do
                                 If ChDataCheckBox(k).Checked And ChDataNo(k) > -1 Then
 
@@ -566,12 +566,12 @@ Partial Public Class Form1
                                     .AutoRescan = False
                                     .Show()
 
-                                    StartPos += 1
+                                    TracesInWindow += 1
 
                                 End If
 
                                 k += 1
-                            Loop Until k >= 4 Or StartPos >= 2
+                            Loop Until k >= 4 Or TracesInWindow >= 2
 
 
                             .SetYAxes()
@@ -583,11 +583,11 @@ Partial Public Class Form1
                         ' window plots up to two more, starting where the first one stopped.
                         If k < 4 Then
                             For j = k To 3
-                                err = err Or ChDataCheckBox(j).Checked
+                                MoreChannelsChecked = MoreChannelsChecked Or ChDataCheckBox(j).Checked
                             Next
                         End If
 
-                        If err Then
+                        If MoreChannelsChecked Then
                             MC_P = New MeasurementChart
 
                             With MC_P
@@ -600,7 +600,7 @@ Partial Public Class Form1
                                 .SectionVisible = True
                                 .ValueSeparator = DelimiterChar
 
-                                StartPos = 0
+                                TracesInWindow = 0
                                 Do
                                     If ChDataCheckBox(k).Checked And ChDataNo(k) > -1 Then
                                         .XAxisMax = ChPmaxData(k).XArray(ChPmaxData(k).XArray.Length - 1)
@@ -621,10 +621,10 @@ Partial Public Class Form1
                                         .Rescannable = False
                                         .AutoRescan = False
                                         .Show()
-                                        StartPos += 1
+                                        TracesInWindow += 1
                                     End If
                                     k += 1
-                                Loop Until k >= 4 Or StartPos >= 2
+                                Loop Until k >= 4 Or TracesInWindow >= 2
 
                                 .SetYAxes()
                             End With

@@ -13,17 +13,17 @@ Partial Public Class Form1
         Dim i As Integer
 
         Dim response As String = ""
-        Dim ng_ch As String
+        Dim LogName As String
         Dim folder As String
-        Dim temp_vc() As String
-        Dim CursorTimer As WaitingForStart
-        Dim FLogTrigger As WaitingForTrigger
+        Dim IdnFields() As String
+        Dim StartWaitDialog As WaitingForStart
+        Dim TriggerWin As WaitingForTrigger
         Dim ScpiError As String = ""
 
-        FLogTrigger = New WaitingForTrigger
-        temp_vc = Nothing
-        ng_ch = ""
-        CursorTimer = New WaitingForStart
+        TriggerWin = New WaitingForTrigger
+        IdnFields = Nothing
+        LogName = ""
+        StartWaitDialog = New WaitingForStart
         Try
             If NGx.IsOpen Or OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
                 ChangeProgBarColor(LoggingProgressBar, ProgressBarColor.Green)
@@ -93,11 +93,11 @@ Partial Public Class Form1
                         If ActiveChannels(0) And ActiveChannels(1) Then
                             LiveChartContainer = New ChartContainer
                             LiveChartContainer.ChartCount = 2
-                            temp_vc = NGx.IDString.Split(","c)
+                            IdnFields = NGx.IDString.Split(","c)
                             ' Fields 1 and 2 of the comma-separated ID string. From field 2 only
                             ' the text after the first "/" is kept; if there is no "/", IndexOf
                             ' gives -1 and the whole field remains.
-                            LiveChartContainer.WindowTitle = temp_vc(1) + " " + temp_vc(2).Substring(temp_vc(2).IndexOf("/") + 1) + "  " + Date.Now.ToString
+                            LiveChartContainer.WindowTitle = IdnFields(1) + " " + IdnFields(2).Substring(IdnFields(2).IndexOf("/") + 1) + "  " + Date.Now.ToString
                             LiveChartContainer.Show()
                         End If
 
@@ -110,7 +110,7 @@ Partial Public Class Form1
                                     .MaxLength = LiveChartLength
                                     .HideControls()
                                     .Live = True
-                                    temp_vc = NGx.IDString.Split(","c)
+                                    IdnFields = NGx.IDString.Split(","c)
                                     .XAxisTitle = "Time / s"
                                     .ClearTraces()
                                     .SectionVisible = True
@@ -181,12 +181,12 @@ Partial Public Class Form1
                         Dim State As String
                         'Triggered logging has been started; do nothing more at this point.
                         'Display window telling user to press button to force trigger.
-                        FLogTrigger.StartPosition = FormStartPosition.Manual
-                        FLogTrigger.Location = CenterWindow(Me, FLogTrigger)
+                        TriggerWin.StartPosition = FormStartPosition.Manual
+                        TriggerWin.Location = CenterWindow(Me, TriggerWin)
                         ' Lets pending UI messages be processed before the trigger window is
                         ' shown.
                         Application.DoEvents()
-                        FLogTrigger.Show()
+                        TriggerWin.Show()
                         Do
                             Delay(50) 'Check trigger status every 50 ms.
                             For i = 1 To 4
@@ -200,8 +200,8 @@ Partial Public Class Form1
                                     TriggerDetected = TriggerDetected Or ((CLng(Val(State)) And &H1800L) > 0)
                                 End If
                             Next
-                        Loop Until FLogTrigger.Cancelled Or TriggerDetected
-                        FLogTrigger.Close()
+                        Loop Until TriggerWin.Cancelled Or TriggerDetected
+                        TriggerWin.Close()
                         If Not TriggerDetected Then
                             'No trigger, must have been canceled.
                             'Cancel triggered logging if TORNETRA is still recording.
@@ -263,7 +263,7 @@ Partial Public Class Form1
                         End If
                     Next i
                 ElseIf DataCollectionRadioButton.Checked Then
-                    ng_ch = "log-" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
+                    LogName = "log-" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
 
                     'First iteration of code adapted from triggered logging
                         LiveChartLength = CDbl(ChartLengthNumericUpDown.Value)
@@ -305,7 +305,7 @@ Partial Public Class Form1
                                 If LiveChartCheckBox.Checked Then
                                 RollingChart(i - 1) = New MeasurementChart
                                 With RollingChart(i - 1)
-                                    .CoreFileName = DataFolder & ng_ch
+                                    .CoreFileName = DataFolder & LogName
                                     .FileType = "csv"
                                     .XAxisTitle = "Time / s"
                                     .ChannelNumber = i - 1
@@ -351,21 +351,21 @@ Partial Public Class Form1
                     LogTimer.Interval = CInt(1000 * DCIntervalNumericUpDown.Value)
 
                     If DCSpanModeRadioButton.Checked Then
-                        CursorTimer.StartPosition = FormStartPosition.Manual
-                        CursorTimer.Location = CenterWindow(Me, CursorTimer)
+                        StartWaitDialog.StartPosition = FormStartPosition.Manual
+                        StartWaitDialog.Location = CenterWindow(Me, StartWaitDialog)
                         ' The date comes from the date picker and the time of day from the time
                         ' picker.
-                        CursorTimer.StartDateTime = DCDatePicker.Value.Date.AddSeconds(DCTimePicker.Value.TimeOfDay.TotalSeconds)
+                        StartWaitDialog.StartDateTime = DCDatePicker.Value.Date.AddSeconds(DCTimePicker.Value.TimeOfDay.TotalSeconds)
                         ' Any result but OK aborts before the log file is created or the timer
                         ' started.
-                        If CursorTimer.ShowDialog <> Windows.Forms.DialogResult.OK Then
+                        If StartWaitDialog.ShowDialog <> Windows.Forms.DialogResult.OK Then
                             Throw New AbortException("Cancelled by user.")
                         End If
                     End If
 
                     ' The -1 channel argument is used for the combined file; the single-channel
                     ' start passes the one-based channel number instead.
-                    StartLogFile(DataFolder & ng_ch, 97, NGx, -1)
+                    StartLogFile(DataFolder & LogName, 97, NGx, -1)
 
                     CollectionCount = 0
                     ' Taken after the start-time wait and after the log file is opened. All
@@ -376,14 +376,14 @@ Partial Public Class Form1
                             ChannelStartTime(i - 1) = LogStartTime
                             If LiveChartCheckBox.Checked Then
                                 RollingChart(i - 1).StartTime = ChannelStartTime(i - 1)
-                                temp_vc = NGx.IDString.Split(","c)
+                                IdnFields = NGx.IDString.Split(","c)
                                 ' A lone chart carries the title itself; with a container the
                                 ' container gets the title and the charts get none.
                                 If ActiveChannelCount = 1 Then
-                                    RollingChart(i - 1).WindowTitle = temp_vc(1) + " " + temp_vc(2).Substring(temp_vc(2).IndexOf("/") + 1) + "  Ch" + i.ToString + "  " + ChannelStartTime(i - 1).ToString
+                                    RollingChart(i - 1).WindowTitle = IdnFields(1) + " " + IdnFields(2).Substring(IdnFields(2).IndexOf("/") + 1) + "  Ch" + i.ToString + "  " + ChannelStartTime(i - 1).ToString
                                 Else
                                     RollingChart(i - 1).WindowTitle = ""
-                                    LiveChartContainer.WindowTitle = temp_vc(1) + " " + temp_vc(2).Substring(temp_vc(2).IndexOf("/") + 1) + "  " + ChannelStartTime(i - 1).ToString
+                                    LiveChartContainer.WindowTitle = IdnFields(1) + " " + IdnFields(2).Substring(IdnFields(2).IndexOf("/") + 1) + "  " + ChannelStartTime(i - 1).ToString
                                 End If
                             End If
                         End If
@@ -464,16 +464,16 @@ Partial Public Class Form1
     Private Sub StartLogging(ByVal Channel As Byte)
         ' Indexed by the zero-based Channel, so index 0 is Ch1Timer.
         Dim ChTimer() As Timer = {Ch1Timer, Ch2Timer, Ch3Timer, Ch4Timer}
-        Dim temp_vc() As String
-        Dim ng_ch As String = ""
+        Dim IdnFields() As String
+        Dim LogName As String = ""
         Dim response As String = ""
         Dim folder As String = ""
-        Dim CursorTimer As New WaitingForStart
+        Dim StartWaitDialog As New WaitingForStart
 
         Try
             If NGx.IsOpen Or OpenVISA(NGx, TORNETRAResourceComboBox.Text, 1000) Then
                 ' The file name uses the one-based channel number.
-                ng_ch = "log-" & (Channel + 1).ToString & "_" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
+                LogName = "log-" & (Channel + 1).ToString & "_" & Date.Now.ToString("yyyyMMddTHHmmss.fff") & ".csv"
                 DCChannelButton(Channel).BackColor = Color.Cyan
                 LogRunning(Channel) = True
 
@@ -481,7 +481,7 @@ Partial Public Class Form1
                     LiveChartLength = CDbl(ChartLengthNumericUpDown.Value)
                     RollingChart(Channel) = New MeasurementChart
                     With RollingChart(Channel)
-                        .CoreFileName = DataFolder & ng_ch
+                        .CoreFileName = DataFolder & LogName
                         .FileType = "csv"
                         .XAxisTitle = "Time / s"
                         .ChannelNumber = Channel
@@ -513,17 +513,17 @@ Partial Public Class Form1
                 ' independently.
                 ChTimer(Channel).Interval = CInt(1000 * DCIntervalNumericUpDown.Value)
                 If DCSpanModeRadioButton.Checked Then
-                    CursorTimer.StartPosition = FormStartPosition.Manual
-                    CursorTimer.Location = CenterWindow(Me, CursorTimer)
-                    CursorTimer.StartDateTime = DCDatePicker.Value.Date.AddSeconds(DCTimePicker.Value.TimeOfDay.TotalSeconds)
-                    If CursorTimer.ShowDialog <> Windows.Forms.DialogResult.OK Then
+                    StartWaitDialog.StartPosition = FormStartPosition.Manual
+                    StartWaitDialog.Location = CenterWindow(Me, StartWaitDialog)
+                    StartWaitDialog.StartDateTime = DCDatePicker.Value.Date.AddSeconds(DCTimePicker.Value.TimeOfDay.TotalSeconds)
+                    If StartWaitDialog.ShowDialog <> Windows.Forms.DialogResult.OK Then
                         Throw New AbortException("Cancelled by user.")
                     End If
                 End If
 
                 ' The file number 97 + Channel gives each of the four channels its own number, 97
                 ' to 100. The channel is passed one based.
-                StartLogFile(DataFolder & ng_ch, 97 + Channel, NGx, Channel + 1)
+                StartLogFile(DataFolder & LogName, 97 + Channel, NGx, Channel + 1)
 
                 ' The start time is taken just before the timer starts, after the log file is
                 ' opened and after any start-time wait.
@@ -531,8 +531,8 @@ Partial Public Class Form1
                 ChTimer(Channel).Start()
                 If LiveChartCheckBox.Checked Then
                     RollingChart(Channel).StartTime = ChannelStartTime(Channel)
-                    temp_vc = NGx.IDString.Split(","c)
-                    RollingChart(Channel).WindowTitle = temp_vc(1) & " " & temp_vc(2).Substring(temp_vc(2).IndexOf("/") + 1) & "  Ch" & (Channel + 1).ToString & "  " & ChannelStartTime(Channel).ToString
+                    IdnFields = NGx.IDString.Split(","c)
+                    RollingChart(Channel).WindowTitle = IdnFields(1) & " " & IdnFields(2).Substring(IdnFields(2).IndexOf("/") + 1) & "  Ch" & (Channel + 1).ToString & "  " & ChannelStartTime(Channel).ToString
                 End If
 
             End If

@@ -699,7 +699,7 @@ Partial Public Class Form1
 
     Private Function VISAOk(ByRef Instr As Form1.InstrumentConnection) As Boolean
         Dim Response As String
-        Dim VISAerr As Boolean = False
+        Dim NoError As Boolean = False
 
         Try
 
@@ -709,7 +709,7 @@ Partial Public Class Form1
             ' empty one, is passed to the caller as an SCPIException, while other exceptions are
             ' only logged and give False.
             If Response.StartsWith("0") Then
-                VISAerr = True
+                NoError = True
             Else
                 ' Process SCPI errors (this can raise exceptions)
                 Throw New SCPIException(Response)
@@ -724,7 +724,7 @@ Partial Public Class Form1
 
         End Try
 
-        Return VISAerr
+        Return NoError
     End Function
 
     Private Sub FlushVISAErrorQueue(ByRef Instr As Form1.InstrumentConnection)
