@@ -255,7 +255,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FLogTimer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles FLogTimer.Tick
-        Dim Temp As String = LookForFLogData()
+        LookForFLogData()
     End Sub
 
     Private Sub LoggingDiagramButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles LoggingDiagramButton.Click

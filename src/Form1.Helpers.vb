@@ -365,19 +365,11 @@ Partial Public Class Form1
     ''' the LOG:STIM argument.
     ''' </summary>
     Private Function DateToString(ByVal DateToConvert As DateTime) As String
-        Dim RetStr As String
-
-        RetStr = DateToConvert.Year & "," & DateToConvert.Month & "," & DateToConvert.Day
-
-        Return RetStr
+        Return DateToConvert.Year & "," & DateToConvert.Month & "," & DateToConvert.Day
     End Function
 
     Private Function TimeToString(ByVal TimeToConvert As DateTime) As String
-        Dim RetStr As String
-
-        RetStr = TimeToConvert.Hour & "," & TimeToConvert.Minute & "," & TimeToConvert.Second
-
-        Return RetStr
+        Return TimeToConvert.Hour & "," & TimeToConvert.Minute & "," & TimeToConvert.Second
     End Function
 
     ''' <summary>

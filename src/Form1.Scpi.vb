@@ -284,7 +284,6 @@ Partial Public Class Form1
     Private Sub OpenFTP()
         Dim FTPName As String
         Dim _win As New Process
-        Dim _exe As String
         Dim tempStr As String = ""
         Dim Quote As String = ControlChars.Quote
 
@@ -298,8 +297,7 @@ Partial Public Class Form1
         ' The instrument type is the FTP user name and the serial number is the password.
         FTPName = FTPName & NGx.Type & ":" & NGx.Serial & "@" & tempStr
 
-        _exe = "explorer.exe"
-        _win.StartInfo.FileName = _exe
+        _win.StartInfo.FileName = "explorer.exe"
         ' The quotes keep the whole URL as a single argument to explorer.exe.
         _win.StartInfo.Arguments = Quote & FTPName & Quote
         _win.Start()

@@ -557,8 +557,6 @@ Partial Public Class Form1
 
     Private Function VISAReceive(ByRef Instr As Form1.InstrumentConnection, ByVal Filename As String, ByVal Destination As String) As Boolean
 
-        Dim stdEvent As Boolean = False
-
         Try
 
             If Instr.IsOpen Then
@@ -568,7 +566,7 @@ Partial Public Class Form1
                 If Not VISAWrite(Instr, "DATA:DATA? '" + Filename + "'" + ControlChars.Lf) Then
                     Return False
                 End If
-                stdEvent = VISAReceive(Instr, Destination)
+                Return VISAReceive(Instr, Destination)
             Else
                 ' Abort if there is no open connection
                 MessageBox.Show("No connection open", "VISAReceive", _
@@ -584,8 +582,6 @@ Partial Public Class Form1
             Return False
 
         End Try
-
-        Return stdEvent
 
     End Function
 
@@ -801,14 +797,11 @@ Partial Public Class Form1
                                ByVal Message As String, _
                                ByRef Response As String) As Boolean
         ' Write command and check for SCPI error
-        Dim StatusMessage As String = String.Empty
         ' The reply is read before SYST:ERR? is sent, otherwise the pending answer would be taken
         ' as the error-queue reply.
-        Dim SCPIStatus As Boolean = False
         VISAWrite(Instr, Message + ControlChars.Lf)
         VISARead(Instr, Response)
-        SCPIStatus = VISAOk(Instr)
-        Return SCPIStatus
+        Return VISAOk(Instr)
     End Function
 
     Private Sub SCPIWriteNC(ByRef Instr As Form1.InstrumentConnection, _
@@ -822,7 +815,6 @@ Partial Public Class Form1
     Private Function SCPIQueryNC(ByRef Instr As Form1.InstrumentConnection, _
                                   ByVal Message As String) As String
         'Write without SCPI error check
-        Dim StatusMessage As String = String.Empty
         Dim Response As String = ""
         VISAWrite(Instr, Message + ControlChars.Lf)
         VISARead(Instr, Response)
