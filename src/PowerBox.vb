@@ -64,16 +64,10 @@ Public Class PowerBox
 
     ''' <summary>
     ''' Reads text written by Engineeringstring plus a base unit back into a value, e.g. "4.7000 ms"
-    ''' gives 0.0047, for the getters below; other text is read with the VB Val.
+    ''' gives 0.0047, for the getters below, as ValueBox does.
     ''' </summary>
-    Private Function Val(ByVal Text As String) As Double
-        Dim Prefixes As String = "afpnµm kMGT"
-        Dim Parts() As String = Text.Trim().Split(" "c)
-        Dim Mantissa As Double
-        If Parts.Length < 2 OrElse Not Double.TryParse(Parts(0), Mantissa) Then Return Microsoft.VisualBasic.Conversion.Val(Text)
-        Dim Index As Integer = If(Parts(1).Length > 1, Prefixes.IndexOf(Parts(1)(0)), -1)
-        If Index < 0 Then Return Mantissa
-        Return Mantissa * Math.Pow(10, 3 * (Index - 6))
+    Private Shared Function Val(ByVal Text As String) As Double
+        Return ValueBox.Val(Text)
     End Function
 
     Public Property Title() As String

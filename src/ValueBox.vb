@@ -90,7 +90,7 @@ Public Class ValueBox
     ''' Reads back text written by Engineeringstring: the number in the current culture, a space,
     ''' an optional SI prefix and the unit symbol. Other text falls back to the VB Val.
     ''' </summary>
-    Private Function Val(ByVal Text As String) As Double
+    Friend Shared Function Val(ByVal Text As String) As Double
         Dim Unit() As String = {"a", "f", "p", "n", "µ", "m", "", "k", "M", "G", "T"}
         Dim Parts() As String = Text.Split(" "c)
         Dim Number As Double
