@@ -41,6 +41,11 @@ Public Class FastLoggingTests
         Return Directory.GetDirectories(App.WorkingFolder, "Log*").Single
     End Function
 
+    ''' <summary>The run's file stem: the time in it is read again after the folder is made, so it may be a second later.</summary>
+    Private Shared Function RunCore() As String
+        Return Path.GetFileNameWithoutExtension(Directory.GetFiles(RunFolder(), "*.inf").Single)
+    End Function
+
     ''' <summary>"Export ..." of a raw file (the parts of its run or the one file, as Choice says) to a target; returns the target's lines.</summary>
     Private Shared Function Export(ByVal Main As NorteVan.Form1, ByVal Source As String, ByVal Target As String, ByVal Choice As RadioButton) As String()
         UI.FileAnswers.Enqueue(Source)
@@ -109,7 +114,7 @@ Public Class FastLoggingTests
                 Assert.Equal("0", Device.Query("INST 1", "FLOG?"))
                 Dim Folder = RunFolder()
                 Dim Names = Directory.GetFiles(Folder).Select(Function(F) Path.GetFileName(F)).ToList
-                Dim Core = Path.GetFileName(Folder)
+                Dim Core = RunCore()
                 Assert.Equal({"RS_FLOG", "1000"}, File.ReadAllLines(Path.Combine(Folder, Core & ".inf")).Take(2))
                 Assert.Contains("Samplerate" & vbTab & "1000", File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
                 Dim Parts = Names.Where(Function(N) N.EndsWith(".raw")).ToList
@@ -192,7 +197,7 @@ Public Class FastLoggingTests
                 Acquire(Main)
                 Dim Folder = RunFolder()
                 ' A Windows path, as the dialog gives there (the chart titles are cut at the last "\").
-                Dim Core = Folder & "\" & Path.GetFileName(Folder) & "_1_"
+                Dim Core = Folder & "\" & RunCore() & "_1_"
                 Dim Parts = Directory.GetFiles(Folder, "*.raw").Length
                 Dim Samples = Directory.GetFiles(Folder, "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 UI.FileAnswers.Enqueue(Folder & "\" & Path.GetFileName(Directory.GetFiles(Folder, "*.raw").Max))
@@ -371,7 +376,7 @@ Public Class FastLoggingTests
                                Assert.Equal("Current Ch" & Channel & " / A", Chart.WaveformGraph1.YAxes(0).Caption)
                                Dim Current = Values(Chart.WaveformGraph1.Plots(0))
                                ' Every block is charted, the last of each part too, at the time of its last sample.
-                               Dim Samples = Directory.GetFiles(RunFolder(), Path.GetFileName(RunFolder()) & "_" & Channel & "_*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
+                               Dim Samples = Directory.GetFiles(RunFolder(), RunCore() & "_" & Channel & "_*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                                Assert.Equal(Samples \ 10, Current.Length)
                                Assert.Equal((Samples - 1) * 0.001, Chart.WaveformGraph1.Plots(0).GetXData.Last, 6)
                                Assert.All(Current, Sub(I) Assert.Equal(0.4 + 0.1 * Channel, I, 4))
