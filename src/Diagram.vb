@@ -91,6 +91,10 @@ Public Class Diagram
     Private _ShowVoltage As Boolean = False
     Private _ShowPower As Boolean = False
     Private _AutoRescan As Boolean = False
+    ''' <summary>
+    ''' True while Rescan reads file 12. A rescan asked for during its DoEvents is not started.
+    ''' </summary>
+    Private _Rescanning As Boolean = False
     Private VoltTraceCount As Byte = 0
     Private CurrentTraceCount As Byte = 0
     Private PowerTraceCount As Byte = 0
@@ -137,7 +141,9 @@ Public Class Diagram
         Dim PointIndex As Integer = 0
         Dim LogFileStream As FileStream = Nothing
         Dim LogReader As BinaryReader
+        If _Rescanning Then Exit Sub
         Try
+            _Rescanning = True
             'Paarung 1: Links / Rechts
             Dim LeftCompFactor As Integer = LeftXValue / (Period)
             Dim RightCompFactor As Integer = RightXValue / (Period)
@@ -307,8 +313,8 @@ Public Class Diagram
                             ProgressWindow.ProgressValue = PointIndex
                             ValueCounter = 0
                             ' DoEvents keeps the progress window painted, but it also lets other
-                            ' UI events run during the read, including further zoom and rescan
-                            ' clicks.
+                            ' UI events run during the read, including further zoom clicks; a
+                            ' rescan they ask for is skipped while this one runs.
                             System.Windows.Forms.Application.DoEvents()
                         End If
 
@@ -392,15 +398,14 @@ Public Class Diagram
                     End If
                     ' Switches to the next numbered raw file once less than a full record is left.
                     ' Continuation files are read from record 0. A missing next file ends the
-                    ' rescan without updating any series.
+                    ' reading, and the series take the points read so far.
                     If LogFileStream.Position > LogFileStream.Length - 8 And PointIndex < Instances Then
                         LogReader = Nothing
                         LogFileStream.Close()
                         LeftIndexFileNo = LeftIndexFileNo + 1
                         CurrFileName = CoreFileName + LeftIndexFileNo.ToString + ".raw"
                         If Not System.IO.File.Exists(CurrFileName) Then
-                            ProgressWindow.Hide()
-                            Exit Sub
+                            Exit Do
                         End If
                         LogFileStream = New FileStream(CurrFileName, FileMode.Open)
                         LogReader = New BinaryReader(LogFileStream)
@@ -420,7 +425,7 @@ Public Class Diagram
                         ' Slots that were never filled keep X = 0, such as the ones left when the
                         ' data ends early. They are trimmed from the end before
                         ' the series is replaced.
-                        Do While CurrentTrace(i).XArray((CurrentTrace(i).XArray.Length) - 1) = 0
+                        Do While CurrentTrace(i).XArray.Length > 0 AndAlso CurrentTrace(i).XArray((CurrentTrace(i).XArray.Length) - 1) = 0
                             ReDim Preserve CurrentTrace(i).XArray(CurrentTrace(i).XArray.Length - 2)
                             ReDim Preserve CurrentTrace(i).YArray(CurrentTrace(i).YArray.Length - 2)
                         Loop
@@ -432,7 +437,7 @@ Public Class Diagram
                         HighestTrace = HighestTrace + 1
                     End If
                     If _ShowVoltage = True Then
-                        Do While VoltageTrace(i).XArray((VoltageTrace(i).XArray.Length) - 1) = 0
+                        Do While VoltageTrace(i).XArray.Length > 0 AndAlso VoltageTrace(i).XArray((VoltageTrace(i).XArray.Length) - 1) = 0
                             ReDim Preserve VoltageTrace(i).XArray(VoltageTrace(i).XArray.Length - 2)
                             ReDim Preserve VoltageTrace(i).YArray(VoltageTrace(i).YArray.Length - 2)
                         Loop
@@ -443,7 +448,7 @@ Public Class Diagram
                         HighestTrace = HighestTrace + 1
                     End If
                     If _ShowPower = True Then
-                        Do While PowerTrace(i).XArray((PowerTrace(i).XArray.Length) - 1) = 0
+                        Do While PowerTrace(i).XArray.Length > 0 AndAlso PowerTrace(i).XArray((PowerTrace(i).XArray.Length) - 1) = 0
                             ReDim Preserve PowerTrace(i).XArray(PowerTrace(i).XArray.Length - 2)
                             ReDim Preserve PowerTrace(i).YArray(PowerTrace(i).YArray.Length - 2)
                         Loop
@@ -470,6 +475,8 @@ Public Class Diagram
             ' Closes file 12 if the read stopped partway.
             FileClose(12)
             Form1.ProgramLogging(ex.ToString)
+        Finally
+            _Rescanning = False
         End Try
         ' Closes the raw stream after both a normal run and a caught exception. The Exit Sub paths
         ' return before this point.
@@ -838,9 +845,17 @@ Public Class Diagram
     ''' <remarks>Wird beim Start eines neuen Analysierten Loggingtreams im Einsatzfall zurückgegeben, bevor die Daten geladen 
     ''' und die Kurven zugewiesen werden.</remarks>
     Public Sub ClearTraces()
-        ' Only the chart series are removed. The per-kind counters, channel slots and _Show flags
-        ' keep their values.
+        ' The per-kind counters, channel slots and _Show flags start again with the series.
         Chart1.Series.Clear()
+        VoltTraceCount = 0
+        CurrentTraceCount = 0
+        PowerTraceCount = 0
+        VoltTraceChannel = New Integer() {-1, -1, -1, -1}
+        CurrentTraceChannel = New Integer() {-1, -1, -1, -1}
+        PowerTraceChannel = New Integer() {-1, -1, -1, -1}
+        _ShowCurrent = False
+        _ShowVoltage = False
+        _ShowPower = False
     End Sub
     ''' <summary>
     ''' Die Funktion ermöglicht das partielle und nachträgliche hinzufügen von Kurvendaten zu einer instanziierten 

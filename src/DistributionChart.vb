@@ -232,14 +232,14 @@ Public Class DistributionChart
             ' Index is a Byte, so only the upper bound matters; out-of-range reads give an empty
             ' string and writes are ignored.
             If Index >= 0 And Index <= Me.Chart1.Series.Count - 1 Then
-                Return (Me.Chart1.Series.Item(Index).Legend)
+                Return (Me.Chart1.Series.Item(Index).LegendText)
             Else
                 Return String.Empty
             End If
         End Get
         Set(value As String)
             If Index >= 0 And Index <= Me.Chart1.Series.Count - 1 Then
-                Me.Chart1.Series.Item(Index).Legend = value
+                Me.Chart1.Series.Item(Index).LegendText = value
             End If
         End Set
     End Property

@@ -41,6 +41,8 @@ Partial Public Class Form1
         DataWriter = New IO.BinaryWriter(FLogChB)
         DataReader = New IO.BinaryReader(FLogChB)
 
+        ' Only the call that sets the busy flag clears it.
+        Dim Skipped As Boolean = FLogDataOperationRunning
         Try
             ' Guard against a second call starting while a download is still running. The flag is
             ' set just below and cleared after the Try block.
@@ -92,7 +94,7 @@ Partial Public Class Form1
                                             SCPIWriteNC(NGx, "FLOG:DATA?")
                                             Do
                                                 If Not VISARead(NGx, 2, StatusString) Then
-                                                    Exit Sub
+                                                    Exit Try
                                                 End If
                                             Loop Until StatusString <> String.Empty ' Look for the # char as data start indicator
                                             ' The header is a definite-length block: '#', one
@@ -102,7 +104,7 @@ Partial Public Class Form1
                                             If StatusString.Substring(0, 1) = "#" Then ' Use the # char as data start indicator
                                                 FLogCharCount = Val(StatusString.Substring(1, 1))
                                                 If Not VISARead(NGx, FLogCharCount, StatusString) Then
-                                                    Exit Sub
+                                                    Exit Try
                                                 End If
                                                 FLogDataByteCount = Val(StatusString)
                                                 FLogDataByteLeft = FLogDataByteCount
@@ -263,11 +265,11 @@ Partial Public Class Form1
                                             VISAByteRead(NGx, 8, FLogDataChunk)
 
                                             ' Purge points with 0 x value before rolling to chart
-                                            Do While Curve.XArray(Curve.XArray.Length - 1) = 0
+                                            Do While Curve.XArray.Length > 0 AndAlso Curve.XArray(Curve.XArray.Length - 1) = 0
                                                 ReDim Preserve Curve.XArray(Curve.XArray.Length - 2)
                                                 ReDim Preserve Curve.YArray(Curve.YArray.Length - 2)
                                             Loop
-                                            Do While Curve2.XArray(Curve2.XArray.Length - 1) = 0
+                                            Do While Curve2.XArray.Length > 0 AndAlso Curve2.XArray(Curve2.XArray.Length - 1) = 0
                                                 ReDim Preserve Curve2.XArray(Curve2.XArray.Length - 2)
                                                 ReDim Preserve Curve2.YArray(Curve2.YArray.Length - 2)
                                             Loop
@@ -361,8 +363,8 @@ Partial Public Class Form1
             ' Errors here are only logged; no message is shown.
             ProgramLogging(ex.ToString)
         End Try
-        ' Reached after normal completion or a caught exception, so the next call can run.
-        FLogDataOperationRunning = False
+        ' Reached after normal completion, a failed read or a caught exception, so the next call can run.
+        If Not Skipped Then FLogDataOperationRunning = False
     End Sub
 
     '-----------------------------------------------------------------------------------------------------------------------------------------------

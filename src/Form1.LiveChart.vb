@@ -121,6 +121,8 @@ Partial Public Class Form1
                                     Else    'put into carryover list
                                         VoltageCarryOver(Channel - 1).Add(VoltageSample)
                                         CurrentCarryOver(Channel - 1).Add(CurrentSample)
+                                        ' A parked sample is counted when it is read back.
+                                        Continue Do
                                     End If
                                 End If
 
@@ -198,6 +200,8 @@ Partial Public Class Form1
                                     Else    'put into carryover list
                                         VoltageCarryOver(Channel - 1).Add(VoltageSample)
                                         CurrentCarryOver(Channel - 1).Add(CurrentSample)
+                                        ' A parked sample is counted when it is read back.
+                                        Continue Do
                                     End If
                                 End If
 
@@ -266,6 +270,8 @@ Partial Public Class Form1
                                     Else    'put into carryover list
                                         VoltageCarryOver(Channel - 1).Add(VoltageSample)
                                         CurrentCarryOver(Channel - 1).Add(CurrentSample)
+                                        ' A parked sample is counted when it is read back.
+                                        Continue Do
                                     End If
                                 End If
 
@@ -314,15 +320,15 @@ Partial Public Class Form1
                 End Select
 
                 'wait until signal has at least 1 point
-                Do Until TempCurve.XArray(TempCurve.XArray.Length - 1) <> 0
+                Do Until TempCurve.XArray.Length = 0 OrElse TempCurve.XArray(TempCurve.XArray.Length - 1) <> 0
                     ' Drops trailing slots whose X is still 0. A written slot always has X above 0
-                    ' because X is a running time. With RemainingCount 0 the arrays are empty, the
-                    ' index checked here is -1, and the handler below stops logging.
+                    ' because X is a running time. With RemainingCount 0 the arrays are empty and
+                    ' nothing is added to the chart.
                     ReDim Preserve TempCurve.XArray(TempCurve.XArray.Length - 2)
                     ReDim Preserve TempCurve.YArray(TempCurve.YArray.Length - 2)
                 Loop
 
-                Do Until TempVCurve.XArray(TempVCurve.XArray.Length - 1) <> 0
+                Do Until TempVCurve.XArray.Length = 0 OrElse TempVCurve.XArray(TempVCurve.XArray.Length - 1) <> 0
                     ReDim Preserve TempVCurve.XArray(TempVCurve.XArray.Length - 2)
                     ReDim Preserve TempVCurve.YArray(TempVCurve.YArray.Length - 2)
                 Loop
@@ -557,6 +563,8 @@ Partial Public Class Form1
 
         ' The function-name variable serves only as scratch space for query replies.
         LookForFLogData = ""
+        ' Only the poll that sets the busy flag clears it.
+        Dim Skipped As Boolean = FLogDataOperationRunning
         Try
 
             ' Keeps a new poll from starting while one is still in progress.
@@ -658,7 +666,7 @@ Partial Public Class Form1
             LoggingProgressBar.Hide()
         End If
 
-        FLogDataOperationRunning = False
+        If Not Skipped Then FLogDataOperationRunning = False
         Return LatestFLogFile
 
     End Function

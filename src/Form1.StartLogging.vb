@@ -166,9 +166,10 @@ Partial Public Class Form1
                                 Catch ex As Exception
                                     MessageBox.Show("Triggered fast logging not available.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                     ' Unticking here makes the trigger wait and the start-time
-                                    ' offset below behave as untriggered. Channels still left in
-                                    ' this loop also get plain FLOG 1.
+                                    ' offset below behave as untriggered. This channel and those
+                                    ' still left in this loop get plain FLOG 1.
                                     TriggeredFLogCheckBox.Checked = False
+                                    SCPIWriteNC(NGx, "FLOG 1")
                                 End Try
                             Else
                                 SCPIWriteNC(NGx, "FLOG 1")
@@ -257,7 +258,7 @@ Partial Public Class Form1
                             PrintLine(31, "DeviceType" + vbTab + NGx.Type)
                             PrintLine(31, "Samplerate" + vbTab + SRate(SampleRateComboBox.SelectedIndex).ToString)
                             PrintLine(31, "Serialnumber" + vbTab + NGx.Serial)
-                            PrintLine(31, "Time" + vbTab + FLogStartTime.ToString("hh:mm:ss"))
+                            PrintLine(31, "Time" + vbTab + FLogStartTime.ToString("HH:mm:ss"))
                             PrintLine(31, "Version" + vbTab + NGx.VersionString)
                             FileClose(31)
                         End If

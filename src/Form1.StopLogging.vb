@@ -473,7 +473,7 @@ Partial Public Class Form1
                     If FileCount2 = 0 Then
                         MessageBox.Show("The selected file is not one of multiple raw files." & vbCrLf & "Try 'Single'!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         FileClose(44)
-                        Return False
+                        Exit Try
                     End If
 
                     ImportProgressBar.Maximum = FileCount2
@@ -503,7 +503,7 @@ Partial Public Class Form1
 
                 If FileCount2 = 0 Then
                     MessageBox.Show("The selected file is not one of multiple raw files." & vbCrLf & "Try 'Single'!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Return False
+                    Exit Try
                 Else
 
                     '' Save ".inf" file with Fast Log rate and Start information to destination folder

@@ -115,7 +115,7 @@ Partial Public Class MeasurementChart
                                     TopPoint(0) = 0.000000001
                                     BottomPoint(0) = 0
                                 Else
-                                    TopPoint(0) = _YAxisMin * Scalar(1)
+                                    TopPoint(0) = _YAxisMin / Scalar(1)
                                     BottomPoint(0) = _YAxisMin
                                 End If
                             End If
@@ -139,7 +139,7 @@ Partial Public Class MeasurementChart
                                     TopPoint(1) = _Y2AxisMin / Scalar(0)
                                 End If
                             Else
-                                TopPoint(1) = _Y2AxisMin * Scalar(0)
+                                TopPoint(1) = _Y2AxisMin / Scalar(0)
                                 BottomPoint(1) = _Y2AxisMin
                             End If
                             If _YAxisMax = 0 And _YAxisMin = 0 Then

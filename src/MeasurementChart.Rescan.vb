@@ -49,9 +49,11 @@ Partial Public Class MeasurementChart
         Dim ReadAhead As Boolean() = {False, False, False, False}
         Dim TraceIndex As Integer = 0
         Dim CompressionCount As Integer
+        ' Application.DoEvents in the loops below lets UI events run mid-scan. This flag keeps a
+        ' call made during that time from starting a second scan, and from resetting the first
+        ' one's flags and progress window.
+        If _Rescanning Then Exit Sub
         Try
-            ' Application.DoEvents in the loops below lets UI events run mid-scan. This flag keeps
-            ' a call made during that time from starting a second scan body.
             If Not _Rescanning Then
                 _Rescanning = True
                 _AutoYAxesEnabled = False
@@ -875,8 +877,9 @@ Partial Public Class MeasurementChart
                     If ReadAhead(i) Then
                         If _ShowCurrent Then
                             ' Trailing slots whose X is still 0 are dropped. These are points
-                            ' never written because the data ran out.
-                            Do Until CurrentTrace(i).XArray(CurrentTrace(i).XArray.Length - 1) <> 0
+                            ' never written because the data ran out; a channel missing from
+                            ' the file leaves an empty trace.
+                            Do Until CurrentTrace(i).XArray.Length = 0 OrElse CurrentTrace(i).XArray(CurrentTrace(i).XArray.Length - 1) <> 0
                                 ReDim Preserve CurrentTrace(i).XArray(0 To CurrentTrace(i).XArray.Length - 2)
                                 ReDim Preserve CurrentTrace(i).YArray(0 To CurrentTrace(i).YArray.Length - 2)
                             Loop
@@ -900,7 +903,7 @@ Partial Public Class MeasurementChart
                         End If
 
                         If _ShowVoltage Then
-                            Do Until VoltageTrace(i).XArray(VoltageTrace(i).XArray.Length - 1) <> 0
+                            Do Until VoltageTrace(i).XArray.Length = 0 OrElse VoltageTrace(i).XArray(VoltageTrace(i).XArray.Length - 1) <> 0
                                 ReDim Preserve VoltageTrace(i).XArray(0 To VoltageTrace(i).XArray.Length - 2)
                                 ReDim Preserve VoltageTrace(i).YArray(0 To VoltageTrace(i).YArray.Length - 2)
                             Loop
@@ -915,7 +918,7 @@ Partial Public Class MeasurementChart
                         End If
 
                         If _ShowPower Then
-                            Do Until PowerTrace(i).XArray(PowerTrace(i).XArray.Length - 1) <> 0
+                            Do Until PowerTrace(i).XArray.Length = 0 OrElse PowerTrace(i).XArray(PowerTrace(i).XArray.Length - 1) <> 0
                                 ReDim Preserve PowerTrace(i).XArray(0 To PowerTrace(i).XArray.Length - 2)
                                 ReDim Preserve PowerTrace(i).YArray(0 To PowerTrace(i).YArray.Length - 2)
                             Loop

@@ -253,17 +253,16 @@ Public Class StatisticsChart
 
     Default Public Property LegendText(ByVal Index As Byte) As String
         Get
-            ' Out-of-range indexes read as empty and writes are ignored. Series.Legend holds the
-            ' name of the legend the series belongs to.
+            ' Out-of-range indexes read as empty and writes are ignored.
             If Index >= 0 And Index <= Chart1.Series.Count - 1 Then
-                Return Chart1.Series.Item(Index).Legend
+                Return Chart1.Series.Item(Index).LegendText
             Else
                 Return String.Empty
             End If
         End Get
         Set(ByVal Value As String)
             If Index >= 0 And Index <= Chart1.Series.Count - 1 Then
-                Chart1.Series.Item(Index).Legend = Value
+                Chart1.Series.Item(Index).LegendText = Value
             End If
         End Set
     End Property
@@ -325,7 +324,7 @@ Public Class StatisticsChart
             Return _Log
         End Get
         Set(ByVal Value As Boolean)
-            _Log = True
+            _Log = Value
         End Set
     End Property
 

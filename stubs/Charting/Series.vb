@@ -15,6 +15,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
         Public Property Name As String = ""
         Public Property ChartArea As String = ""
         Public Property Legend As String = ""
+        Public Property LegendText As String = ""
         Public Property ChartType As SeriesChartType = SeriesChartType.Column
         Public Property XAxisType As AxisType = AxisType.Primary ' AxisX or AxisX2
         Public Property YAxisType As AxisType = AxisType.Primary ' AxisY or AxisY2

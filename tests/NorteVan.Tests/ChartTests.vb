@@ -260,6 +260,28 @@ Public Class ChartTests
         End Try
     End Sub
 
+    ' Rescans clicked while one reads the log are not started, and that one still loads the view
+    <Fact>
+    Public Sub RescansClickedDuringARescanLeaveItToFinish()
+        App.NewAppData()
+        Dim C = OpenCsv(False, AutoRescan:=False).Single(Function(X) UI.Run(Function() X.Text.EndsWith("Ch1")))
+        Try
+            UI.Run(Sub()
+                       C.Rescannable = True
+                       C.WaveformGraph1.ZoomToSelection(5, 6)
+                   End Sub)
+            UI.Run(Sub()
+                       C.BeginInvoke(Sub() C.RescanToolStripMenuItem.PerformClick())
+                       C.BeginInvoke(Sub() C.RescanToolStripMenuItem.PerformClick())
+                       C.RescanToolStripMenuItem.PerformClick()
+                   End Sub)
+            ' The view and five view widths on each side: 0 to 11 s
+            Assert.Equal(11, UI.Run(Function() C.WaveformGraph1.Plots(0).GetXData.Last), 6)
+        Finally
+            App.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RescansTheVisibleRangeFromTheFile()
         Dim C = OpenRaw(PulseFile(), AutoRescan:=False)

@@ -117,6 +117,8 @@ Public Class FastLoggingTests
                 Dim Core = RunCore()
                 Assert.Equal({"RS_FLOG", "1000"}, File.ReadAllLines(Path.Combine(Folder, Core & ".inf")).Take(2))
                 Assert.Contains("Samplerate" & vbTab & "1000", File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
+                ' The start time of day in 24-hour form, as in the .inf
+                Assert.Contains("Time" & vbTab & Date.Parse(File.ReadAllLines(Path.Combine(Folder, Core & ".inf"))(2)).ToString("HH:mm:ss"), File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
                 Dim Parts = Names.Where(Function(N) N.EndsWith(".raw")).ToList
                 Assert.True(Parts.Count >= 2, String.Join(" ", Names))
                 For K = 1 To Parts.Count
@@ -163,6 +165,10 @@ Public Class FastLoggingTests
                 Assert.NotEqual("#Logging Start,", Lines(1))
                 ' Its times start at 0, not at the count of values its .inf ends with.
                 Assert.Equal("0,5,0.5", Lines(3))
+                ' It has no numbered parts: exported as all parts it is refused, and the "Saving data ..." box closes.
+                Export(Main, Path.Combine(App.WorkingFolder, "result-Ch1.raw"), Path.Combine(App.WorkingFolder, "parts.csv"), Main.AllFilesRadioButton)
+                Assert.Equal({"The selected file is not one of multiple raw files." & vbCrLf & "Try 'Single'!"}, UI.TakeMessages())
+                Assert.Empty(OpenForms(Of NorteVan.Announcement).Where(Function(F) F.Visible))
             Finally
                 App.Close()
             End Try
@@ -419,9 +425,13 @@ Public Class FastLoggingTests
                            Main.LoggingCh1CheckBox.Checked = False
                            Main.LoggingCh2CheckBox.Checked = True
                        End Sub)
-                LiveRun(Main, Main.NegPeakRadioButton, True)
+                ' Chart length 20000 s: blocks of 200 samples, so a block spans two parts of 250.
+                LiveRun(Main, Main.NegPeakRadioButton, True, 20000)
                 Dim Box = OpenForms(Of NorteVan.ValueBox).Single
+                Dim Samples = Directory.GetFiles(RunFolder(), "*.raw").Sum(Function(F) New FileInfo(F).Length) \ 8
                 UI.Run(Sub()
+                           ' Each sample counts once in the charge; the run's last one may wait for a next part.
+                           Assert.InRange(Math.Round(Box.Charge / 0.0006), Samples - 1, Samples)
                            Assert.Equal("600.00 mA", Box.MaximumCurrentTextBox.Text)
                            Assert.Equal("600.00 mA", Box.MinimumCurrentTextBox.Text)
                            Assert.Equal("6.0000 V", Box.AverageVoltageTextBox.Text)
