@@ -49,11 +49,9 @@ Partial Public Class MeasurementChart
         Dim ReadAhead As Boolean() = {False, False, False, False}
         Dim TraceIndex As Integer = 0
         Dim CompressionCount As Integer
-        ' Application.DoEvents in the loops below lets UI events run mid-scan. This flag keeps a
-        ' call made during that time from starting a second scan, and from resetting the first
-        ' one's flags and progress window.
-        If _Rescanning Then Exit Sub
         Try
+            ' Application.DoEvents in the loops below lets UI events run mid-scan. This flag keeps
+            ' a call made during that time from starting a second scan body.
             If Not _Rescanning Then
                 _Rescanning = True
                 _AutoYAxesEnabled = False
@@ -945,6 +943,9 @@ Partial Public Class MeasurementChart
                 SetYAxes()
                 _Rescanning = False
 
+            Else
+                ' The running scan keeps its flags and progress window.
+                Exit Sub
             End If
 
         Catch ex As Exception
@@ -965,8 +966,8 @@ Partial Public Class MeasurementChart
             Form1.ProgramLogging(ex.ToString)
         End Try
 
-        ' This is reached after a finished or failed scan, but not after the early Exit Sub paths,
-        ' which reset these values themselves.
+        ' This is reached after a finished or failed scan, but not after the early Exit Sub paths.
+        ' Those for missing files reset these values themselves.
         _Rescanning = False
         _AutoYAxesEnabled = True
         ProgressWindow.Hide()

@@ -115,10 +115,12 @@ Public Class FastLoggingTests
                 Dim Folder = RunFolder()
                 Dim Names = Directory.GetFiles(Folder).Select(Function(F) Path.GetFileName(F)).ToList
                 Dim Core = RunCore()
-                Assert.Equal({"RS_FLOG", "1000"}, File.ReadAllLines(Path.Combine(Folder, Core & ".inf")).Take(2))
-                Assert.Contains("Samplerate" & vbTab & "1000", File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
+                Dim Inf = File.ReadAllLines(Path.Combine(Folder, Core & ".inf"))
+                Dim Meta = File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta"))
+                Assert.Equal({"RS_FLOG", "1000"}, Inf.Take(2))
+                Assert.Contains("Samplerate" & vbTab & "1000", Meta)
                 ' The start time of day in 24-hour form, as in the .inf
-                Assert.Contains("Time" & vbTab & Date.Parse(File.ReadAllLines(Path.Combine(Folder, Core & ".inf"))(2)).ToString("HH:mm:ss"), File.ReadAllLines(Path.Combine(Folder, Core & "_1.meta")))
+                Assert.Contains("Time" & vbTab & Date.Parse(Inf(2)).ToString("HH:mm:ss"), Meta)
                 Dim Parts = Names.Where(Function(N) N.EndsWith(".raw")).ToList
                 Assert.True(Parts.Count >= 2, String.Join(" ", Names))
                 For K = 1 To Parts.Count
